@@ -1,7 +1,7 @@
-Imports DL54.BL
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioServices
-Imports GalmelioMais.Core
+Imports DL54
+Imports InovarMais.Core.Extensions
+Imports InovarServices
+Imports InovarMais.Core
 
 ''' <summary>
 ''' Holds the accommodation sections of one school year and measure, and validates, orders, toggles

@@ -1,16 +1,14 @@
 Imports System.Collections.Generic
 Imports DL54
-Imports GalmelioMais.Core.Web.Extensions.UI
-Imports GalmelioMais.Core.Web.Style
+Imports InovarMais.Core.Web.Extensions.UI
+Imports InovarMais.Core.Web.Style
 Imports EnsinoBasico
 Imports System.Drawing
 Imports System.Globalization
-Imports DL54.Client
-Imports DL54.Core
 Imports Gizmox.WebGUI.Forms
 
 Partial Public Class DL54_AcomodacoesAlunoDisciplina
-    Inherits GalmelioMais.Core.Web.UserControlBase
+    Inherits InovarMais.Core.Web.UserControlBase
 
 #Region "Members"
     Private dirtyWarning As New WarningOnDirty

@@ -2,10 +2,10 @@ Imports System.ComponentModel
 Imports System.Drawing
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core.Shared
-Imports MilaLia.Core.Web.Extensions.UI
-Imports MilaLia.Core.Web.Style
-Imports TalroZo
+Imports InovarMais.Core.Shared
+Imports InovarMais.Core.Web.Extensions.UI
+Imports InovarMais.Core.Web.Style
+Imports InovarServices
 
 ''' <summary>
 ''' Editor for a pupil's sub-measures per subject. Each grid row is a sub-measure and each check box
@@ -632,7 +632,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
         ' the first record's enrolment. A class with no name found is listed as "-Sem turma-".
         Dim aplicacoes = subMedidas.GroupBy(Function(x) x.DadosAlunoDisciplina.AplicacaoOrigem)
         For Each ga In aplicacoes
-            Dim dicTurmaNome = TalroZo.API.Turmas.TurmaRegularService.GetNomesTurmas(ga.Key, ga.Select(Function(x) x.DadosAlunoDisciplina.IdTurma).Distinct.ToList)
+            Dim dicTurmaNome = InovarServices.API.Turmas.TurmaRegularService.GetNomesTurmas(ga.Key, ga.Select(Function(x) x.DadosAlunoDisciplina.IdTurma).Distinct.ToList)
             For Each turmaGrp In ga.GroupBy(Function(x) x.DadosAlunoDisciplina.IdTurma)
                 Dim m = turmaGrp.First
                 Dim turmaNome = "-Sem turma-"

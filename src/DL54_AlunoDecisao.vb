@@ -1,9 +1,9 @@
 Imports InovarServices.GLOBAL_
-Imports DL54_MenuAluno
+Imports DL54.UI.DL54_MenuAluno
 Imports EnsinoBasico
 Imports System.Drawing
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core.Extensions
+Imports InovarMais.Core.Extensions
 
 Public Class DL54_AlunoDecisao
     Inherits Gizmox.WebGUI.Forms.UserControl

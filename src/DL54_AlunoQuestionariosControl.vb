@@ -2,20 +2,20 @@ Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
 Imports EnsinoBasico.CustomValidations
 Imports System.Drawing
-Imports GalmelioServices.GLOBAL_
-Imports GalmelioServices
+Imports InovarServices.GLOBAL_
+Imports InovarServices
 Imports System.Linq
-Imports GalmelioDal.QuestionariosCommonObjects
-Imports GalmelioMais.Core
-Imports GalmelioDal.IdentOrmModel
-Imports GalmelioServices.DALDTOs
+Imports InovarDal.QuestionariosCommonObjects
+Imports InovarMais.Core
+Imports InovarDal.IdentOrmModel
+Imports InovarServices.DALDTOs
 
 ''' <summary>
 ''' Tab that shows one DL54 document (RTP, PEI or PIT, chosen by Tipo) of a case file as a
 ''' questionnaire, or an add button or info message when it cannot be shown.
 ''' </summary>
 Public Class DL54_AlunoQuestionariosControl
-    Inherits GalmelioMais.Core.Web.UserControlBase
+    Inherits InovarMais.Core.Web.UserControlBase
     Implements DL54_MenuAluno.IDL54_MenuAlunoControl
 
 #Region "PROPERTIES"
@@ -26,7 +26,7 @@ Public Class DL54_AlunoQuestionariosControl
     Public Property DirtyWarning As New WarningOnDirty Implements DL54_MenuAluno.IDL54_MenuAlunoControl.DirtyWarning
     Public Property OnShouldReload As System.Action Implements DL54_MenuAluno.IDL54_MenuAlunoControl.OnShouldReload
     Public Property Viewer As QQuestionarioViewer
-    Public Property Tipo As GalmelioDal.IdentOrmModel.DL54_TipoQuestionario
+    Public Property Tipo As InovarDal.IdentOrmModel.DL54_TipoQuestionario
 #End Region
     Private Const EMPTY_DATE_STRING As String = "__-__-____"
     Private Const INFO_MEDIDAS As String = "As medidas aplicadas não contemplam este item"
@@ -122,7 +122,7 @@ Public Class DL54_AlunoQuestionariosControl
         End If
     End Sub
 
-    Public Sub FillQuestionarioViewer(questionario As GalmelioDal.QuestionariosCommonObjects.QQuestionario, questionarioRespostas As GalmelioDal.IdentOrmModel.DL54_QuestionarioRespostas, isReadonly As Boolean, comSeccaoResponsaveis As Boolean, nomeSeccao As String, resps As List(Of DTOElemento), comSeccaoEducEspecial As Boolean)
+    Public Sub FillQuestionarioViewer(questionario As InovarDal.QuestionariosCommonObjects.QQuestionario, questionarioRespostas As InovarDal.IdentOrmModel.DL54_QuestionarioRespostas, isReadonly As Boolean, comSeccaoResponsaveis As Boolean, nomeSeccao As String, resps As List(Of DTOElemento), comSeccaoEducEspecial As Boolean)
         ' Relies on CheckAndSetMostraQuestionario having run first; if the add button or info
         ' panel is showing, no questionnaire is drawn.
         If pnlAdd.Visible OrElse pnlInfo.Visible Then
@@ -190,7 +190,7 @@ Public Class DL54_AlunoQuestionariosControl
             txt.OnTextChangedAction = OnDirtyChanged
         Next
     End Sub
-    Public Sub FillQuestionarioViewer(questionario As GalmelioDal.QuestionariosCommonObjects.QQuestionario, questionarioRespostas As GalmelioDal.IdentOrmModel.DL54_QuestionarioRespostas, isReadonly As Boolean)
+    Public Sub FillQuestionarioViewer(questionario As InovarDal.QuestionariosCommonObjects.QQuestionario, questionarioRespostas As InovarDal.IdentOrmModel.DL54_QuestionarioRespostas, isReadonly As Boolean)
         ' Without the responsible and special-education sections; the PIT internship section and
         ' the date section are still added.
         FillQuestionarioViewer(questionario, questionarioRespostas, isReadonly, False, "", New List(Of DTOElemento), False)

@@ -1,8 +1,8 @@
-Imports GalmelioServices
+Imports InovarServices
 Imports EnsinoBasico
-Imports GalmelioMais.Core
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 Imports Gizmox.WebGUI.Forms
 Imports Gizmox.WebGUI.Common.Resources
 Imports Gizmox.WebGUI.Common
@@ -15,7 +15,7 @@ Imports DL54
 ''' reports back through _onSave with False and Nothing.
 ''' </summary>
 Public Class DL54_Anexos
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 #Region "Load"
     Private _Module As GalmelioModule
     Private _user As String

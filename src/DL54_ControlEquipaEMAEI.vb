@@ -1,7 +1,7 @@
 Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 
 ''' <summary>
 ''' Lists either the EMAEI coordinators or its permanent members for one school year.

@@ -1,7 +1,7 @@
 Option Strict On
-Imports DL54.Business.DL54_FundamentacaoProfessorService
+Imports DL54.DL54_FundamentacaoProfessorService
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core.Web
+Imports InovarMais.Core.Web
 Public Class DL54_FundamentacaoControl
     Inherits UserControlBase
 

@@ -1,13 +1,13 @@
 Imports System.Drawing
-Imports DL54.DL54
+Imports DL54
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Common.Resources
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioAlunos.EmbeddedResources
-Imports GalmelioMais.Core
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web
-Imports GalmelioMais.Core.Web.Extensions.UI
+Imports InovarAlunos.EmbeddedResources
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
+Imports InovarMais.Core.Web.Extensions.UI
 
 Partial Public Class DL54_GestorAcomodacoes
     Inherits UserControlBase

@@ -1,9 +1,9 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Common.Resources
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioAlunos.EmbeddedResources
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web.Extensions.UI
+Imports InovarAlunos.EmbeddedResources
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web.Extensions.UI
 
 ''' <summary>
 ''' Lists one school year's support measures grouped by type, and lets staff add, edit, delete,

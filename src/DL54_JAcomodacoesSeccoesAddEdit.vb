@@ -1,6 +1,6 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core.Web
 
 Public Class DL54_JAcomodacoesSeccoesAddEdit
     Inherits FormBase

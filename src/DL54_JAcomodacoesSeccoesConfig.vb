@@ -1,8 +1,8 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioAlunos
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web
+Imports InovarAlunos
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 Imports Gizmox.WebGUI.Common.Resources
 
 Public Class DL54_JAcomodacoesSeccoesConfig

@@ -1,8 +1,8 @@
-Imports MilaLia.Core.Web.Extensions.UI
+Imports InovarMais.Core.Web.Extensions.UI
 Imports EnsinoBasico.MessageForms
 Imports InovarServices.GLOBAL_
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
 Imports Relatorios.Alunos
 Imports EnsinoBasico
 Imports DL54
@@ -101,7 +101,7 @@ Public Class DL54_JAddMedidaOuAcomodacao
 
         ' The edit is accepted only when the value returned here is 0.9 or more. Anything lower
         ' blocks saving a measure that is in use.
-        Dim distancia As Double = MilaLia.Core.TextSimilarity.LevenshteinDistance(antigaDescricao, novaDescricao)
+        Dim distancia As Double = InovarMais.Core.TextSimilarity.LevenshteinDistance(antigaDescricao, novaDescricao)
         Return distancia >= 0.9
     End Function
 

@@ -1,7 +1,6 @@
 Imports Gizmox.WebGUI.Common.Resources
 
-Imports GalmelioMais.Model
-Imports GalmelioMais.BLL.DL54
+Imports DL54
 Imports EnsinoBasico
 
 Public Class DL54_JLogAlunoViewer

@@ -1,10 +1,10 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Common
 Imports Gizmox.WebGUI.Forms
-Imports TalroZo
+Imports InovarServices
 Imports LorroTix
-Imports MilaLia.Core.Extensions
-Imports MilaLia.Core.Web
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 
 Public Class DL54_JMedidasDataValidacao
 
@@ -88,7 +88,7 @@ Public Class DL54_JMedidasDataValidacao
         Dim nMedidasAlteradas As New List(Of DL54_ProcessoMedidas)
         For Each row As DataGridViewRow In dg.Rows
             Dim medida = DirectCast(row.Tag, DL54_ProcessoMedidas)
-            Dim dataVal = TalroZo.GLOBAL_.UtilService.CDateMinhaNullable(CStr(row.Cells(colData.Index).Value))
+            Dim dataVal = InovarServices.GLOBAL_.UtilService.CDateMinhaNullable(CStr(row.Cells(colData.Index).Value))
             ' GetValueOrDefault treats no date and the default date as equal, so a date only
             ' counts as changed when the two values actually differ; a cleared cell against an
             ' existing date does count.

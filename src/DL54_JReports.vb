@@ -1,7 +1,7 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core.Extensions
-Imports MilaLia.Core.Web
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 
 Partial Public Class DL54_JReports
     Inherits FormBase

@@ -1,8 +1,8 @@
 Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Extensions.Collections
-Imports GalmelioServices
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Extensions.Collections
+Imports InovarServices
 
 Public Class DL54_JUserEducEspecialAlunos
 

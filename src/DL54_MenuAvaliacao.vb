@@ -1,19 +1,19 @@
 Imports System.ComponentModel
 Imports EnsinoBasico
 Imports EnsinoBasico.Extensions
-Imports GalmelioServices
+Imports InovarServices
 Imports System.Drawing
 Imports EnsinoBasico.Msg
 Imports Gizmox.WebGUI.Forms
 
-Imports GalmelioDal
-Imports GalmelioDal.ExtensionsDB
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Shared
-Imports GalmelioServices.EnsinoBasico
-Imports GalmelioServices.InstrumentosDeAvaliacao
-Imports GalmelioServices.Semestres
-Imports GalmelioServices.AcessoMenusAlunos
+Imports InovarDal
+Imports InovarDal.ExtensionsDB
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Shared
+Imports InovarServices.EnsinoBasico
+Imports InovarServices.InstrumentosDeAvaliacao
+Imports InovarServices.Semestres
+Imports InovarServices.AcessoMenusAlunos
 
 Public Class DL54_MenuAvaliacao
 

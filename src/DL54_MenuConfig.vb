@@ -54,7 +54,7 @@ Public Class DL54_MenuConfig
 
         Me._anoLetivo = s.AnoLectivo.Inteiro
         Me._user = s.User.Nome
-        Me._ip = MilaLia.Core.Web.Extensions.UI.General.GetCallerIP(Me)
+        Me._ip = InovarMais.Core.Web.Extensions.UI.General.GetCallerIP(Me)
 
         ' Defaults are loaded only when the year has no official measures, so later Populate
         ' calls, including the one after reapplying last year's settings, neither reload them nor

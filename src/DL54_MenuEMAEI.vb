@@ -3,7 +3,7 @@ Imports EnsinoBasico
 Imports DL54.DL54_EquipaEMAEIService
 
 Public Class DL54_MenuEMAEI
-    Inherits MilaLia.Core.Web.UserControlBase
+    Inherits InovarMais.Core.Web.UserControlBase
 
     Private dirtyWarningAssinaturas As New WarningOnDirty
 

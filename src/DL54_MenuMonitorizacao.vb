@@ -1,10 +1,10 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions
-Imports MilaLia.Core.Web
-Imports MilaLia.Core.Shared
-Imports TalroZo
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
+Imports InovarMais.Core.Shared
+Imports InovarServices
 Imports Gizmox.WebGUI.Common.Resources
 
 ''' <summary>

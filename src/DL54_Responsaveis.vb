@@ -1,7 +1,7 @@
 Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
-Imports GalmelioMais.Core.Shared
-Imports GalmelioServices.DALDTOs
+Imports InovarMais.Core.Shared
+Imports InovarServices.DALDTOs
 
 Public Class DL54_Responsaveis
 

@@ -5,7 +5,7 @@ Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
 
 Public Class DL54_UserEducEspecial
-    Inherits GalmelioMais.Core.Web.UserControlBase
+    Inherits InovarMais.Core.Web.UserControlBase
 
     Private _onDirtyChanged As Action
     Private _isReadOnly As Boolean = False
@@ -37,7 +37,7 @@ Public Class DL54_UserEducEspecial
         If cbmUserEducEspecial.SelectedValue Is Nothing Then
             Return Nothing
         End If
-        Dim utilService As GalmelioServices.GLOBAL_.UtilService = New GalmelioServices.GLOBAL_.UtilService()
+        Dim utilService As InovarServices.GLOBAL_.UtilService = New InovarServices.GLOBAL_.UtilService()
         Dim id As Integer = utilService.CInteger(cbmUserEducEspecial.SelectedValue.ToString())
         If id = 0 Then
             Return Nothing
