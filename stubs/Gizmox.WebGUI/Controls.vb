@@ -1,0 +1,557 @@
+' Stand-in for the web UI framework (Gizmox.WebGUI.Forms), built on System.Windows.Forms.
+' Each control inherits its System.Windows.Forms class and adds only what the module uses;
+' web-only properties (CustomTemplate, AllowDrag, borders) are plain stored values.
+Imports SWF = System.Windows.Forms
+
+Namespace Gizmox.WebGUI.Forms
+
+    ''' <summary>The framework's control base, as an interface every stand-in control implements.</summary>
+    Public Interface Control
+        Property Dock As SWF.DockStyle
+        Property Visible As Boolean
+    End Interface
+
+    ''' <summary>
+    ''' A window. ShowDialog does not block: it shows the form and returns at once, and a Dispose
+    ''' while the form is open waits until it is closed.
+    ''' </summary>
+    Public Class Form
+        Inherits SWF.Form
+        Implements Control
+
+        Private _closed As Boolean
+        Private _disposePending As Boolean
+
+        Public Property CustomTemplate As String
+        Public Property BorderColor As BorderColor
+        Public Property BorderWidth As BorderWidth
+        Public Property BorderStyle As BorderStyle
+
+        Public Shadows Event FormClosing As FormClosingEventHandler
+        Public Shadows Event FormClosed As FormClosedEventHandler
+
+        ''' <summary>Shows the form over the active form and returns without waiting for it to close.</summary>
+        Public Shadows Function ShowDialog() As SWF.DialogResult
+            Dim active = SWF.Form.ActiveForm
+            If Owner Is Nothing AndAlso active IsNot Nothing AndAlso active IsNot Me Then Owner = active
+            Show()
+            Return SWF.DialogResult.None
+        End Function
+
+        Protected Overrides Sub OnFormClosing(e As SWF.FormClosingEventArgs)
+            MyBase.OnFormClosing(e)
+            Dim args As New FormClosingEventArgs(e.CloseReason, e.Cancel)
+            RaiseEvent FormClosing(Me, args)
+            e.Cancel = args.Cancel
+        End Sub
+
+        Protected Overrides Sub OnFormClosed(e As SWF.FormClosedEventArgs)
+            _closed = True
+            MyBase.OnFormClosed(e)
+            RaiseEvent FormClosed(Me, New FormClosedEventArgs(e.CloseReason))
+            If _disposePending Then Dispose()
+        End Sub
+
+        ''' <summary>Disposing an open form (e.g. at End Using after ShowDialog) is put off until it closes.</summary>
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso Visible AndAlso Not _closed Then
+                _disposePending = True
+                Return
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A user control whose Load runs when it is added to a parent, not when its form is shown.</summary>
+    Public Class UserControl
+        Inherits SWF.UserControl
+        Implements Control
+
+        Private _loaded As Boolean
+
+        Public Shadows Property BorderStyle As BorderStyle
+            Get
+                Return CType(MyBase.BorderStyle, BorderStyle)
+            End Get
+            Set(value As BorderStyle)
+                MyBase.BorderStyle = CType(value, SWF.BorderStyle)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If Parent IsNot Nothing Then OnLoad(EventArgs.Empty)
+        End Sub
+
+        ''' <summary>Raises Load once: on the first parent, and not again when the handle is created.</summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If _loaded Then Return
+            _loaded = True
+            MyBase.OnLoad(e)
+        End Sub
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class Panel
+        Inherits SWF.Panel
+        Implements Control
+
+        Public Property CustomTemplate As String
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class FlowLayoutPanel
+        Inherits SWF.FlowLayoutPanel
+        Implements Control
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class GroupBox
+        Inherits SWF.GroupBox
+        Implements Control
+
+        Public Property CustomTemplate As String
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class Label
+        Inherits SWF.Label
+        Implements Control
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(text As String)
+            Me.Text = text
+        End Sub
+
+        Public Property CustomTemplate As String
+        Public Property BorderColor As BorderColor
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class Button
+        Inherits SWF.Button
+        Implements Control
+
+        Public Property CustomTemplate As String
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class CheckBox
+        Inherits SWF.CheckBox
+        Implements Control
+
+        Public Property CustomTemplate As String
+        Public Property BorderColor As BorderColor
+        Public Property Description As String
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RadioButton
+        Inherits SWF.RadioButton
+        Implements Control
+
+        Public Property CustomTemplate As String
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A combo box that binds its data source at once, before it is on a shown form.</summary>
+    Public Class ComboBox
+        Inherits SWF.ComboBox
+        Implements Control
+
+        Public Sub New()
+            BindingContext = New SWF.BindingContext()
+        End Sub
+
+        Public Property CustomTemplate As String
+        Public Property AllowDrag As Boolean
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class TextBox
+        Inherits SWF.TextBox
+        Implements Control
+
+        Public Property CustomTemplate As String
+        Public Property AllowDrag As Boolean
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class DateTimePicker
+        Inherits SWF.DateTimePicker
+        Implements Control
+
+        Public Property CustomTemplate As String
+        Public Property CalendarFirstDayOfWeek As Day
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class PictureBox
+        Inherits SWF.PictureBox
+        Implements Control
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A tab control that raises SelectedIndexChanging (cancellable) before a page is selected.</summary>
+    Public Class TabControl
+        Inherits SWF.TabControl
+        Implements Control, ISupportInitialize
+
+        Public Event SelectedIndexChanging As TabControlCancelEventHandler
+
+        Protected Overrides Sub OnSelecting(e As SWF.TabControlCancelEventArgs)
+            Dim args As New TabControlCancelEventArgs(TryCast(e.TabPage, TabPage), e.Cancel)
+            RaiseEvent SelectedIndexChanging(Me, args)
+            e.Cancel = args.Cancel
+            MyBase.OnSelecting(e)
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class TabPage
+        Inherits SWF.TabPage
+        Implements Control
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(text As String)
+            MyBase.New(text)
+        End Sub
+
+        Private Property ControlDock As SWF.DockStyle Implements Control.Dock
+            Get
+                Return Dock
+            End Get
+            Set(value As SWF.DockStyle)
+                Dock = value
+            End Set
+        End Property
+
+        Private Property ControlVisible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+    End Class
+
+    Public Class ToolTip
+        Inherits SWF.ToolTip
+    End Class
+
+    Public Class ContextMenu
+        Inherits SWF.ContextMenu
+    End Class
+
+    Public Class MenuItem
+        Inherits SWF.MenuItem
+    End Class
+
+    ''' <summary>The mouse cursors the module sets.</summary>
+    Public NotInheritable Class Cursors
+        Private Sub New()
+        End Sub
+
+        Public Shared ReadOnly Property [Default] As SWF.Cursor
+            Get
+                Return SWF.Cursors.Default
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Hand As SWF.Cursor
+            Get
+                Return SWF.Cursors.Hand
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property WaitCursor As SWF.Cursor
+            Get
+                Return SWF.Cursors.WaitCursor
+            End Get
+        End Property
+    End Class
+
+    Public Class FormClosingEventArgs
+        Inherits SWF.FormClosingEventArgs
+
+        Public Sub New(closeReason As SWF.CloseReason, cancel As Boolean)
+            MyBase.New(closeReason, cancel)
+        End Sub
+    End Class
+
+    Public Delegate Sub FormClosingEventHandler(sender As Object, e As FormClosingEventArgs)
+
+    Public Class FormClosedEventArgs
+        Inherits SWF.FormClosedEventArgs
+
+        Public Sub New(closeReason As SWF.CloseReason)
+            MyBase.New(closeReason)
+        End Sub
+    End Class
+
+    Public Delegate Sub FormClosedEventHandler(sender As Object, e As FormClosedEventArgs)
+
+    Public Class TabControlCancelEventArgs
+        Inherits CancelEventArgs
+
+        Public Sub New(tabPage As TabPage, cancel As Boolean)
+            MyBase.New(cancel)
+            Me.TabPage = tabPage
+        End Sub
+
+        Public ReadOnly Property TabPage As TabPage
+    End Class
+
+    Public Delegate Sub TabControlCancelEventHandler(sender As Object, e As TabControlCancelEventArgs)
+
+End Namespace
