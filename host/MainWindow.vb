@@ -1,27 +1,65 @@
 Imports Gizmox.WebGUI.Forms
+Imports InovarServices.DALDTOs
+Imports InovarServices.GLOBAL_
 
 ''' <summary>
 ''' The main window the larger application would show: a header with the user and the school year
-''' (and, for a teacher, the class and discipline context), a menu with one entry per top-level
-''' screen, and the area where the chosen screen is shown.
+''' and, for a teacher, the class and discipline context he has selected; a menu with one entry per
+''' top-level screen; and the area where the chosen screen is shown.
 ''' </summary>
 Public Class MainWindow
     Inherits Form
 
-    Public ReadOnly Header As New Panel With {.Dock = DockStyle.Top, .Height = 56}
+    Public ReadOnly Header As New Panel With {.Dock = DockStyle.Top, .Height = 40}
     Public ReadOnly Menu As New FlowLayoutPanel With {.Dock = DockStyle.Left, .Width = 230, .FlowDirection = System.Windows.Forms.FlowDirection.TopDown}
     Public ReadOnly Content As New Panel With {.Dock = DockStyle.Fill}
-    Private ReadOnly _lblUser As New Label With {.AutoSize = True, .Location = New Point(8, 8)}
+    Public ReadOnly LblUser As New Label With {.AutoSize = True, .Location = New Point(8, 12)}
+    Public ReadOnly CmbTurma As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(420, 8), .Width = 260, .Visible = False}
+    Public ReadOnly CmbDisciplina As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(690, 8), .Width = 260, .Visible = False}
+
+    Private ReadOnly _idProfessor As Integer
 
     Public Sub New()
         Text = "Gestão Escolar – DL 54"
         Size = New Size(1280, 800)
-        Header.Controls.Add(_lblUser)
+        Header.Controls.AddRange({LblUser, CmbTurma, CmbDisciplina})
         Controls.Add(Content)
         Controls.Add(Menu)
         Controls.Add(Header)
+
         Dim session = EnsinoBasico.SessionHelper.GetFromSession()
-        _lblUser.Text = session.User.Nome & "   |   Ano letivo " & session.AnoLectivo.Inteiro & "/" & (session.AnoLectivo.Inteiro + 1) Mod 100
+        Dim ano = InovarDal.Store.Dados.AnosEscolares.First(Function(a) a.Id = session.AnoLectivo.Inteiro)
+        LblUser.Text = session.User.Nome & "   |   Ano letivo " & ano.Designacao
+
+        _idProfessor = session.User.IDProfessorInicioSessao
+        If session.User.E_Professor() Then
+            CmbTurma.DisplayMember = "Nome"
+            CmbTurma.DataSource = TurmaService.GetTurmasProfessor(session.AnoLectivo.Inteiro, _idProfessor)
+            CmbDisciplina.DisplayMember = "Nome"
+            AddHandler CmbTurma.SelectedIndexChanged, Sub() FillDisciplinas()
+            FillDisciplinas()
+            CmbTurma.Visible = True
+            CmbDisciplina.Visible = True
+        End If
+    End Sub
+
+    ''' <summary>The class the teacher has selected in the header (Nothing for other users).</summary>
+    Public ReadOnly Property Turma As DTOTurmas
+        Get
+            Return TryCast(CmbTurma.SelectedItem, DTOTurmas)
+        End Get
+    End Property
+
+    ''' <summary>The discipline the teacher has selected in the header (Nothing for other users).</summary>
+    Public ReadOnly Property Disciplina As DTODisciplinaDoProfessor
+        Get
+            Return TryCast(CmbDisciplina.SelectedItem, DTODisciplinaDoProfessor)
+        End Get
+    End Property
+
+    Private Sub FillDisciplinas()
+        Dim t = Turma
+        CmbDisciplina.DataSource = If(t Is Nothing, New List(Of DTODisciplinaDoProfessor), TurmaService.GetDisciplinasProfessor(t.AppItem_, t.PK_Turma, _idProfessor))
     End Sub
 
     ''' <summary>Adds one menu entry; a click runs the given action.</summary>

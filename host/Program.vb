@@ -25,7 +25,6 @@ Public Module Program
         Dim window As MainWindow = Start(dataFile, login, downloads)
         If window Is Nothing Then
             Console.Error.WriteLine("Utilizador desconhecido: " & login)
-            System.Windows.Forms.MessageBox.Show("Utilizador desconhecido: " & login, "Iniciar sessão")
             Return 1
         End If
 
