@@ -446,7 +446,7 @@ Public Class DL54_MenuAvaliacao
             End Get
         End Property
 
-        Sub Configure(container As DL54_Menu) Implements IConfigureAccess.Configure
+        Sub Configure(container As DL54_Menu)
             Me.confp = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
         End Sub
 
@@ -454,7 +454,7 @@ Public Class DL54_MenuAvaliacao
         ''' <summary>
         ''' Returns Nothing until Configure has run.
         ''' </summary>
-        Public Function GetConfp() As ConfiguracaoDeAcesso Implements IConfigureAccess.GetConfp
+        Public Function GetConfp() As ConfiguracaoDeAcesso
             Return confp
         End Function
     End Class

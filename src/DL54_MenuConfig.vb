@@ -40,7 +40,7 @@ Public Class DL54_MenuConfig
             Me.confp = EnsinoBasico.AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
         End Sub
 
-        Public Function GetConfp() As AcessoMenusAlunos.ConfiguracaoDeAcesso Implements IConfigureAccess.GetConfp
+        Public Function GetConfp() As AcessoMenusAlunos.ConfiguracaoDeAcesso
             Return confp
         End Function
     End Class
