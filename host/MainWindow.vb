@@ -41,6 +41,12 @@ Public Class MainWindow
             CmbTurma.Visible = True
             CmbDisciplina.Visible = True
         End If
+
+        AddEntry("Configuração DL 54", Sub()
+                                           Dim ecra As New DL54.UI.DL54_MenuConfig
+                                           ShowScreen(ecra)
+                                           ecra.Populate()
+                                       End Sub)
     End Sub
 
     ''' <summary>The class the teacher has selected in the header (Nothing for other users).</summary>
