@@ -159,6 +159,9 @@ Namespace EnsinoBasico
         Friend Sub Preparar(titulo As String, mensagem As String)
             Text = titulo
             _lblMensagem.Text = mensagem
+            ' Long messages get a taller window, so that all their text shows.
+            Dim texto = SWF.TextRenderer.MeasureText(mensagem, _lblMensagem.Font, New Size(ClientSize.Width - 24, 0), SWF.TextFormatFlags.WordBreak)
+            ClientSize = New Size(ClientSize.Width, Math.Max(ClientSize.Height, texto.Height + 24 + _pnlBotoes.Height + 12))
         End Sub
 
         ''' <summary>Adds an answer; its action is read when the button is clicked.</summary>

@@ -252,11 +252,14 @@ Namespace Gizmox.WebGUI.Forms
         Inherits SWF.DataGridViewImageCell
         Implements DataGridViewCell
 
+        ''' <summary>Painted for an empty cell, where the base cell would paint its missing-image cross.</summary>
+        Private Shared ReadOnly _semImagem As New Bitmap(1, 1)
+
         Protected Overrides Function GetFormattedValue(value As Object, rowIndex As Integer, ByRef cellStyle As SWF.DataGridViewCellStyle,
                                                        valueTypeConverter As TypeConverter, formattedValueTypeConverter As TypeConverter,
                                                        context As SWF.DataGridViewDataErrorContexts) As Object
             If TypeOf value Is ResourceHandle Then Return DirectCast(value, ResourceHandle).ToImage()
-            If value Is Nothing OrElse TypeOf value Is DBNull Then Return Nothing
+            If value Is Nothing OrElse TypeOf value Is DBNull Then Return _semImagem
             Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
         End Function
 
