@@ -27,6 +27,12 @@ Public Class MainWindow
         Controls.Add(Menu)
         Controls.Add(Header)
 
+        AddEntry("DL 54", Sub()
+                              Dim ecra As New DL54.UI.DL54_Menu
+                              ShowScreen(ecra)
+                              ecra.Populate(AddressOf DadosHeaderSession)
+                          End Sub)
+
         Dim session = EnsinoBasico.SessionHelper.GetFromSession()
         Dim ano = InovarDal.Store.Dados.AnosEscolares.First(Function(a) a.Id = session.AnoLectivo.Inteiro)
         LblUser.Text = session.User.Nome & "   |   Ano letivo " & ano.Designacao
@@ -67,6 +73,21 @@ Public Class MainWindow
         Dim t = Turma
         CmbDisciplina.DataSource = If(t Is Nothing, New List(Of DTODisciplinaDoProfessor), TurmaService.GetDisciplinasProfessor(t.AppItem_, t.PK_Turma, _idProfessor))
     End Sub
+
+    ''' <summary>
+    ''' The header's context as the DL 54 list takes it: the user's teacher id, the selected class
+    ''' (application and id) and discipline (with its shift and the teacher's shifts); zeros and an
+    ''' empty list for what the user has not got.
+    ''' </summary>
+    Public Function DadosHeaderSession() As DL54.UI.DL54_Menu.DadosHeaderSession
+        Dim t = Turma, d = Disciplina
+        Return New DL54.UI.DL54_Menu.DadosHeaderSession(_idProfessor,
+                                                         If(t Is Nothing, CType(0, InovarMais.Core.Shared.AppItem), t.AppItem_),
+                                                         If(t Is Nothing, 0, t.PK_Turma),
+                                                         If(d Is Nothing, 0, d.IdDisciplina),
+                                                         If(d Is Nothing, 0, d.IdOfertaTurno),
+                                                         If(d Is Nothing, New List(Of Integer), d.IDsOfertaTurno.ToList))
+    End Function
 
     ''' <summary>Adds one menu entry; a click runs the given action.</summary>
     Public Function AddEntry(text As String, onClick As Action) As Button

@@ -43,10 +43,10 @@ Public Class DL54_Menu
         Public Sub New(idProf As Integer, programa As AppItem, idTurma As Integer, idDiscip As Integer, idOfertaTurno As Integer, idsOfertaTurnoProfessor As List(Of Integer))
             IDProfessor = idProf
             ProgramaEscolhido = programa
-            IDTurma = idTurma
+            Me.IDTurma = idTurma
             IDDisciplina = idDiscip
-            IDOfertaTurno = idOfertaTurno
-            IDsOfertaTurnoProfessor = idsOfertaTurnoProfessor
+            Me.IDOfertaTurno = idOfertaTurno
+            Me.IDsOfertaTurnoProfessor = idsOfertaTurnoProfessor
         End Sub
 
         Public Property IDProfessor As Integer

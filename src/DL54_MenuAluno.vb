@@ -260,7 +260,7 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
             btnDatasValidacao.Visible = Me._user.IsAdminOuEMAEIOuDT(Me._sinalizacao.DadosTurma)
 
             If loadRevisoes Then
-                LoadRevisoes()
+                Me.LoadRevisoes()
             End If
         End If
     End Sub

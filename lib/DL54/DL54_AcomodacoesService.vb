@@ -7,7 +7,7 @@ Namespace DL54
     ''' The sub-measures ("acomodações") of each measure and year (MedidaDL54 rows with a parent)
     ''' and their sections (SeccaoDL54; the section "" holds those without one).
     ''' </summary>
-    Public Class DL54_AcomodacoesService
+    Partial Public Class DL54_AcomodacoesService
 
         ''' <summary>The measure's sub-measures in the year; with ativas given, only those in that state.</summary>
         Public Shared Function Load(anoLetivo As Integer, ativas As Boolean?, idMedidaParent As Integer) As List(Of DL54_Medida)

@@ -4,7 +4,7 @@ Imports InovarDal.IdentOrmModel
 Namespace DL54
 
     ''' <summary>The EMAEI team: periods in which users are its coordinator or permanent members.</summary>
-    Public Class DL54_EquipaEMAEIService
+    Partial Public Class DL54_EquipaEMAEIService
 
         ''' <summary>Whether the user is a permanent member today.</summary>
         Public Shared Function IsEquipaEMAEI_Atual(idUtilizador As Integer) As Boolean

@@ -4,7 +4,7 @@ Imports InovarDal.IdentOrmModel
 Namespace DL54
 
     ''' <summary>The support measures of each school year (MedidaDL54 rows with no parent).</summary>
-    Public Class DL54_MedidasService
+    Partial Public Class DL54_MedidasService
 
         ''' <summary>The year's measures by category and order; only the active ones when apenasAtivas.</summary>
         Public Shared Function Load(anoLetivo As Integer, Optional apenasAtivas As Boolean = False) As List(Of DL54_Medida)

@@ -5,7 +5,7 @@ Namespace EnsinoBasico
 
     ''' <summary>
     ''' Tracks unsaved edits of a screen. The watched controls and everything inside them are
-    ''' hooked: a change of a text box, check box, radio button, combo box or date picker sets
+    ''' hooked: a change of a text box, check box, radio button, combo box, date picker or grid cell sets
     ''' <see cref="IsInEditMode"/> while warnings are enabled (changes made while they are off,
     ''' such as filling the screen, do not count). While in edit mode the warning control (the
     ''' save button) shows the warning template.
@@ -109,6 +109,8 @@ Namespace EnsinoBasico
                     AddHandler DirectCast(c, SWF.ComboBox).SelectedIndexChanged, AddressOf AoMudar
                 ElseIf TypeOf c Is SWF.DateTimePicker Then
                     AddHandler DirectCast(c, SWF.DateTimePicker).ValueChanged, AddressOf AoMudar
+                ElseIf TypeOf c Is SWF.DataGridView Then
+                    AddHandler DirectCast(c, SWF.DataGridView).CellValueChanged, AddressOf AoMudarCelula
                 Else
                     Continue For
                 End If
@@ -128,6 +130,8 @@ Namespace EnsinoBasico
                 RemoveHandler DirectCast(c, SWF.ComboBox).SelectedIndexChanged, AddressOf AoMudar
             ElseIf TypeOf c Is SWF.DateTimePicker Then
                 RemoveHandler DirectCast(c, SWF.DateTimePicker).ValueChanged, AddressOf AoMudar
+            ElseIf TypeOf c Is SWF.DataGridView Then
+                RemoveHandler DirectCast(c, SWF.DataGridView).CellValueChanged, AddressOf AoMudarCelula
             End If
         End Sub
 
@@ -141,6 +145,10 @@ Namespace EnsinoBasico
         End Function
 
         Private Sub AoMudar(sender As Object, e As EventArgs)
+            If _ativo Then IsInEditMode = True
+        End Sub
+
+        Private Sub AoMudarCelula(sender As Object, e As SWF.DataGridViewCellEventArgs)
             If _ativo Then IsInEditMode = True
         End Sub
 

@@ -1,3 +1,4 @@
+Imports System.ComponentModel
 Imports System.Xml.Serialization
 Imports InovarMais.Core.Shared
 
@@ -15,6 +16,8 @@ Namespace InovarDal.IdentOrmModel
         <XmlAttribute> Public Property Curso As String
         ''' <summary>Docente.Id of the class director.</summary>
         <XmlAttribute> Public Property IdDiretorTurma As Integer
+        ''' <summary>The class director acts for the EMAEI on the class's DL 54 records (as the school has set it).</summary>
+        <XmlAttribute, DefaultValue(True)> Public Property DL54EMAEI As Boolean = True
     End Class
 
     ''' <summary>A student's enrolment in a class.</summary>

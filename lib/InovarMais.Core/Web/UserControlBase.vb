@@ -25,6 +25,11 @@ Namespace InovarMais.Core.Web
             End Get
         End Property
 
+        ''' <summary>The address of the user (Extensions.UI.General.GetCallerIP), also as GetCallerIP(Me) inside a screen.</summary>
+        Public Function GetCallerIP(controlo As Gizmox.WebGUI.Forms.Control) As String
+            Return Extensions.UI.General.GetCallerIP(controlo)
+        End Function
+
         ''' <summary>Sends a file to the user: it is written to the downloads folder.</summary>
         Public Sub SendFile(data As Byte(), fileName As String, Optional contentType As DownloadContentType = DownloadContentType.Excel)
             FileDownloads.Save(data, fileName)

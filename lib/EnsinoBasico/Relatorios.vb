@@ -1,0 +1,194 @@
+Imports Gizmox.WebGUI.Forms
+Imports SWF = System.Windows.Forms
+
+Namespace EnsinoBasico
+
+    ''' <summary>A report of the print bar: a button named by the report's short name.</summary>
+    Public Interface IAmReportButton
+        ReadOnly Property NomeReduzidoRelatorio As String
+        ReadOnly Property NomeExtensoRelatorio As String
+    End Interface
+
+    ''' <summary>A report of a DL 54 process that can be printed for many processes at once.</summary>
+    Public Interface IDL54ProcessoReport
+        Sub PrintMany(idsProcesso As List(Of Integer))
+    End Interface
+
+    ''' <summary>The button of a report: clicking it prints the report.</summary>
+    Public MustInherit Class BotaoRelatorio
+        Inherits Button
+        Implements IAmReportButton
+
+        Protected Sub New(nomeReduzido As String, nomeExtenso As String)
+            NomeReduzidoRelatorio = nomeReduzido
+            NomeExtensoRelatorio = nomeExtenso
+            Text = nomeReduzido
+            Name = nomeReduzido
+            AutoSize = True
+        End Sub
+
+        Public ReadOnly Property NomeReduzidoRelatorio As String Implements IAmReportButton.NomeReduzidoRelatorio
+        Public ReadOnly Property NomeExtensoRelatorio As String Implements IAmReportButton.NomeExtensoRelatorio
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            MyBase.OnClick(e)
+            Imprimir()
+        End Sub
+
+        ''' <summary>Prints the report for the session's report context (SessionHelper's Report).</summary>
+        Protected MustOverride Sub Imprimir()
+
+    End Class
+
+    ''' <summary>The print bar of a screen.</summary>
+    Public Module BarraImpressoesHelper
+
+        ''' <summary>Fills the panel with the buttons of the reports, replacing the ones it had.</summary>
+        Public Sub BuildBarraImpressoes(container As Panel, reports As IEnumerable(Of IAmReportButton))
+            container.DisposeChildren()
+            Dim barra As New FlowLayoutPanel With {.Dock = SWF.DockStyle.Fill, .WrapContents = False}
+            For Each r In reports
+                barra.Controls.Add(DirectCast(r, SWF.Control))
+            Next
+            container.Controls.Add(barra)
+        End Sub
+
+    End Module
+
+    ''' <summary>The student's referral.</summary>
+    Public Class EB209a
+        Inherits BotaoRelatorio
+
+        Private ReadOnly _isEb1 As Boolean
+
+        Public Sub New(isEb1 As Boolean, emBranco As Boolean)
+            MyBase.New("EB209a", "Sinalização do aluno")
+            _isEb1 = isEb1
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+    ''' <summary>The measures of a process.</summary>
+    Public Class EB209e
+        Inherits BotaoRelatorio
+        Implements IDL54ProcessoReport
+
+        Private ReadOnly _idProcesso As Integer
+
+        Public Sub New()
+            Me.New(0)
+        End Sub
+
+        Public Sub New(idProcesso As Integer)
+            MyBase.New("EB209e", "Medidas de suporte à aprendizagem e à inclusão")
+            _idProcesso = idProcesso
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Throw New NotImplementedException()
+        End Sub
+
+        Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+    ''' <summary>The RTP of a process.</summary>
+    Public Class EB209f
+        Inherits Relatorios.Alunos.EB209_RTP_PEI_PIT
+
+        Public Sub New()
+            Me.New(0, Nothing)
+        End Sub
+
+        Public Sub New(idProcesso As Integer, canPrint As Func(Of Relatorios.Alunos.EB209_RTP_PEI_PIT.Relatorio, Boolean))
+            MyBase.New("EB209f", "Relatório técnico-pedagógico (RTP)", Relatorio.RTP, idProcesso, canPrint)
+        End Sub
+    End Class
+
+    ''' <summary>The PEI of a process.</summary>
+    Public Class EB209g
+        Inherits Relatorios.Alunos.EB209_RTP_PEI_PIT
+
+        Public Sub New()
+            Me.New(0, Nothing)
+        End Sub
+
+        Public Sub New(idProcesso As Integer, canPrint As Func(Of Relatorios.Alunos.EB209_RTP_PEI_PIT.Relatorio, Boolean))
+            MyBase.New("EB209g", "Programa educativo individual (PEI)", Relatorio.PEI, idProcesso, canPrint)
+        End Sub
+    End Class
+
+    ''' <summary>The PIT of a process.</summary>
+    Public Class EB209h
+        Inherits Relatorios.Alunos.EB209_RTP_PEI_PIT
+
+        Public Sub New()
+            Me.New(0, Nothing)
+        End Sub
+
+        Public Sub New(idProcesso As Integer, canPrint As Func(Of Relatorios.Alunos.EB209_RTP_PEI_PIT.Relatorio, Boolean))
+            MyBase.New("EB209h", "Plano individual de transição (PIT)", Relatorio.PIT, idProcesso, canPrint)
+        End Sub
+    End Class
+
+    ''' <summary>The whole process: referral, measures and documents.</summary>
+    Public Class EB209i
+        Inherits BotaoRelatorio
+        Implements IDL54ProcessoReport
+
+        Private ReadOnly _idProcesso As Integer
+
+        Public Sub New()
+            Me.New(0)
+        End Sub
+
+        Public Sub New(idProcesso As Integer)
+            MyBase.New("EB209i", "Processo do aluno")
+            _idProcesso = idProcesso
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Throw New NotImplementedException()
+        End Sub
+
+        Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+    ''' <summary>The list of the year's students with measures.</summary>
+    Public Class EB209j
+        Inherits BotaoRelatorio
+
+        Public Sub New()
+            MyBase.New("EB209j", "Lista de alunos com medidas")
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+    ''' <summary>The evaluation of the effectiveness of a student's measures.</summary>
+    Public Class EB209L
+        Inherits BotaoRelatorio
+
+        Private ReadOnly _isEb1 As Boolean
+        Private ReadOnly _turma As Boolean
+
+        Public Sub New(isEb1 As Boolean, turma As Boolean)
+            MyBase.New("EB209L", "Avaliação da eficácia das medidas")
+            _isEb1 = isEb1
+            _turma = turma
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,27 @@
+Imports InovarDal.QuestionariosCommonObjects
+
+Namespace InovarDal.IdentOrmModel
+
+    ''' <summary>A process's RTP, PEI or PIT as the record edits it: its date and answers.</summary>
+    Public Class DL54_QuestionarioRespostas
+        Public Property Tipo As DL54_TipoQuestionario
+        ''' <summary>The date the document was drawn up.</summary>
+        Public Property Data As Date?
+        Public Property Respostas As New List(Of DL54_Resposta)
+
+        ''' <summary>Takes the answers given on the questionnaire, stamped with who gave them.</summary>
+        Public Sub ApplyQuestionario(perguntas As List(Of QPergunta), user As QUtilizador)
+            Throw New NotImplementedException()
+        End Sub
+    End Class
+
+    ''' <summary>The answer to one question of a document.</summary>
+    Public Class DL54_Resposta
+        Public Property IdPergunta As Integer
+        Public Property Texto As String
+        Public Property IdUtilizador As Integer
+        Public Property Utilizador As String
+        Public Property Data As Date
+    End Class
+
+End Namespace
