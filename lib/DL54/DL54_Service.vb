@@ -132,7 +132,7 @@ Namespace DL54
             p.EstrategiasDificuldades = Texto(processo.EstrategiasDificuldades)
             p.IneficienciaMedidas = Texto(processo.IneficienciaMedidas)
 
-            Dim estado = VerificaEstadoProcessoMedidas(0, d.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = p.Id).Select(AddressOf ToDto).ToList)
+            Dim estado = VerificaEstadoProcessoMedidas(processo.Sinalizacao.AnoLetivo, d.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = p.Id).Select(AddressOf ToDto).ToList)
             For Each tipo In {DL54_TipoQuestionario.RTP, DL54_TipoQuestionario.PEI, DL54_TipoQuestionario.PIT}
                 Dim r = d.RelatoriosDL54.FirstOrDefault(Function(x) x.IdProcesso = p.Id AndAlso x.Tipo = tipo)
                 If r Is Nothing Then Continue For
@@ -194,7 +194,7 @@ Namespace DL54
         Friend Shared Function ToDL54Turma(t As TurmaEscolar) As DL54_Turma
             Dim ano = Store.Dados.AnosCurriculares.FirstOrDefault(Function(a) a.Id = t.IdAnoCurricular)
             Dim sigla = If(ano Is Nothing, "", ano.Sigla)
-            Return New DL54_Turma(t.App, t.IdAnoCurricular, sigla, t.Id, t.Nome, If(sigla = "", t.Nome, sigla & " " & t.Nome))
+            Return New DL54_Turma(t.App, t.IdAnoCurricular, sigla, t.Id, t.Nome, InovarServices.NomesTurmas.NomeTurma(t, True, " "))
         End Function
 
         ''' <summary>The referral with its student, class (never Nothing) and active process.</summary>

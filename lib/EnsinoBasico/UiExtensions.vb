@@ -316,16 +316,25 @@ Namespace EnsinoBasico
                 lbl.Image = If(TryCast(imagem, Image), CType(TryCast(imagem, ResourceHandle), Image))
                 lbl.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
             End If
+            ' The children shown are hidden behind the text (and shown again by RemoveNoData).
+            Dim escondidos = c.Controls.Cast(Of SWF.Control)().Where(Function(x) x.Visible).ToList()
+            For Each x In escondidos
+                x.Visible = False
+            Next
+            lbl.Tag = escondidos
             c.Controls.Add(lbl)
             lbl.BringToFront()
         End Sub
 
-        ''' <summary>Removes the "no data" text, if the control has one.</summary>
+        ''' <summary>Removes the "no data" text, if the control has one, and shows again the children it hid.</summary>
         <Extension>
         Public Sub RemoveNoData(controlo As Control)
             Dim c = DirectCast(controlo, SWF.Control)
             For Each lbl In c.Controls.Find(NomeSemDados, False)
                 c.Controls.Remove(lbl)
+                For Each x In If(TryCast(lbl.Tag, List(Of SWF.Control)), New List(Of SWF.Control))
+                    x.Visible = True
+                Next
                 lbl.Dispose()
             Next
         End Sub
