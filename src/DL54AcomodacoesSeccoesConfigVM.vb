@@ -98,7 +98,7 @@ Public Class DL54AcomodacoesSeccoesConfigVM
 
         ' For an existing section that is already in use, a new description must stay close to the
         ' old one.
-        If s.Id > 0 AndAlso DL54_AcomodacoesService.IsEmUso( s.Id) AndAlso Not ValidateEdicaoDescricao( s.Descricao, novaDescricao) Then
+        If s.Id > 0 AndAlso IsEmUso( s.Id) AndAlso Not ValidateEdicaoDescricao( s.Descricao, novaDescricao) Then
             Return ValidationResult.NotValidResult("Esta secção já está em uso e a sua descrição não pode ser alterada de forma a perder o seu significado.")
         End If
 

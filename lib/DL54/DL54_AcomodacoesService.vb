@@ -111,12 +111,9 @@ Namespace DL54
                      If(e.Ativa, "Ativada", "Desativada") & " a secção " & Texto(e) & If(cascata, " e as suas submedidas.", "."), user, ip)
         End Sub
 
-        ''' <summary>
-        ''' Whether a record refers to the sub-measure. No table of this data file refers to
-        ''' sub-measures yet, so none is in use.
-        ''' </summary>
+        ''' <summary>Whether a student's record refers to the sub-measure.</summary>
         Public Shared Function IsEmUso(id As Integer) As Boolean
-            Return False
+            Return Store.Dados.SubMedidasAlunoDL54.Any(Function(x) x.IdSubMedida = id)
         End Function
 
         ''' <summary>Whether one of the section's sub-measures is in use.</summary>

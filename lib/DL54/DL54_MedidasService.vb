@@ -46,12 +46,10 @@ Namespace DL54
                                            "Eliminada a medida " & Texto(e) & " e as suas submedidas.", user, ip)
         End Sub
 
-        ''' <summary>
-        ''' Whether a record refers to the measure or to one of its sub-measures. No table of this
-        ''' data file refers to measures yet, so none is in use.
-        ''' </summary>
+        ''' <summary>Whether a process refers to the measure or a student's record to one of its sub-measures.</summary>
         Public Shared Function IsEmUso(idMedida As Integer) As Boolean
-            Return False
+            Return Store.Dados.ProcessoMedidasDL54.Any(Function(x) x.IdMedida = idMedida) OrElse
+                   Store.Dados.MedidasDL54.Any(Function(x) x.IdMedidaParent = idMedida AndAlso DL54_AcomodacoesService.IsEmUso(x.Id))
         End Function
 
         Public Shared Sub AtivarDesativar(anoLetivo As Integer, idMedida As Integer, descricao As String, ativa As Boolean, user As String, ip As String)
