@@ -42,7 +42,7 @@ Public Class DL54_JImportarProcessos
         ' load only once, through the explicit OnFiltroChanged call below.
         _inicio = True
         cmbFiltro.SetDataSource(dt, "Key", "Value")
-        cmbFiltro.SelectedValue = ProcessoTipoFiltroEnum.AlunosRTP
+        cmbFiltro.SelectedValue = CInt(ProcessoTipoFiltroEnum.AlunosRTP)
         _inicio = False
         OnFiltroChanged(ProcessoTipoFiltroEnum.AlunosRTP)
     End Sub
