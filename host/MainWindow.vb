@@ -5,7 +5,9 @@ Imports InovarServices.GLOBAL_
 ''' <summary>
 ''' The main window the larger application would show: a header with the user and the school year
 ''' and, for a teacher, the class and discipline context he has selected; a menu with one entry per
-''' top-level screen; and the area where the chosen screen is shown.
+''' top-level screen; and the area where the chosen screen is shown. The header also has a student
+''' picker, for the entries other modules would offer on a student: the attachments of the student's
+''' DL 54 process and the student's global synthesis.
 ''' </summary>
 Public Class MainWindow
     Inherits Form
@@ -16,13 +18,18 @@ Public Class MainWindow
     Public ReadOnly LblUser As New Label With {.AutoSize = True, .Location = New Point(8, 12)}
     Public ReadOnly CmbTurma As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(420, 8), .Width = 260, .Visible = False}
     Public ReadOnly CmbDisciplina As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(690, 8), .Width = 260, .Visible = False}
+    Public ReadOnly CmbAluno As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(960, 8), .Width = 300}
 
     Private ReadOnly _idProfessor As Integer
+    Private ReadOnly _anoLetivo As Integer
+
+    ''' <summary>The table name the attachments of a DL 54 process are kept under.</summary>
+    Public Const TabelaAnexosProcesso As String = "DL54_Processo"
 
     Public Sub New()
         Text = "Gestão Escolar – DL 54"
         Size = New Size(1280, 800)
-        Header.Controls.AddRange({LblUser, CmbTurma, CmbDisciplina})
+        Header.Controls.AddRange({LblUser, CmbTurma, CmbDisciplina, CmbAluno})
         Controls.Add(Content)
         Controls.Add(Menu)
         Controls.Add(Header)
@@ -38,21 +45,38 @@ Public Class MainWindow
         LblUser.Text = session.User.Nome & "   |   Ano letivo " & ano.Designacao
 
         _idProfessor = session.User.IDProfessorInicioSessao
+        _anoLetivo = session.AnoLectivo.Inteiro
+        CmbAluno.DisplayMember = "NomeAluno"
         If session.User.E_Professor() Then
             CmbTurma.DisplayMember = "Nome"
             CmbTurma.DataSource = TurmaService.GetTurmasProfessor(session.AnoLectivo.Inteiro, _idProfessor)
             CmbDisciplina.DisplayMember = "Nome"
-            AddHandler CmbTurma.SelectedIndexChanged, Sub() FillDisciplinas()
+            AddHandler CmbTurma.SelectedIndexChanged, Sub()
+                                                          FillDisciplinas()
+                                                          FillAlunos()
+                                                      End Sub
             FillDisciplinas()
             CmbTurma.Visible = True
             CmbDisciplina.Visible = True
         End If
+        FillAlunos()
 
         AddEntry("Configuração DL 54", Sub()
                                            Dim ecra As New DL54.UI.DL54_MenuConfig
                                            ShowScreen(ecra)
                                            ecra.Populate()
                                        End Sub)
+
+        Dim entradaAnexos As Button = Nothing
+        entradaAnexos = AddEntry("Anexos", Sub() AbrirAnexos(entradaAnexos))
+        AddHandler CmbAluno.SelectedIndexChanged, Sub() entradaAnexos.Text = "Anexos"
+        AddEntry("Síntese global", Sub()
+                                       If Aluno Is Nothing Then
+                                           EnsinoBasico.MyMsg.W("Escolha um aluno no cabeçalho.")
+                                           Return
+                                       End If
+                                       ShowScreen(New SinteseGlobalPanel(Aluno, _anoLetivo, session.AnoLectivo.Periodo, session.User.Nome))
+                                   End Sub)
     End Sub
 
     ''' <summary>The class the teacher has selected in the header (Nothing for other users).</summary>
@@ -68,6 +92,44 @@ Public Class MainWindow
             Return TryCast(CmbDisciplina.SelectedItem, DTODisciplinaDoProfessor)
         End Get
     End Property
+
+    ''' <summary>The student picked in the header (Nothing when there is none).</summary>
+    Public ReadOnly Property Aluno As DTOAlunosDaDisciplinaDoProfessor
+        Get
+            Return TryCast(CmbAluno.SelectedItem, DTOAlunosDaDisciplinaDoProfessor)
+        End Get
+    End Property
+
+    ''' <summary>A teacher picks among the students of the class in the header; other users among every student of the year's classes.</summary>
+    Private Sub FillAlunos()
+        If _idProfessor > 0 Then
+            Dim t = Turma
+            CmbAluno.DataSource = If(t Is Nothing, New List(Of DTOAlunosDaDisciplinaDoProfessor), TurmaService.GetAlunosMatriculadosTurma(t.AppItem_, t.PK_Turma))
+        Else
+            CmbAluno.DataSource = InovarDal.Store.Dados.Turmas.Where(Function(x) x.AnoLetivo = _anoLetivo).
+                SelectMany(Function(x) TurmaService.GetAlunosMatriculadosTurma(x.App, x.Id)).ToList
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The attachments of the active DL 54 process of the picked student, as another module opens
+    ''' them; when the window is closed, the entry shows how many the process has.
+    ''' </summary>
+    Private Sub AbrirAnexos(entrada As Button)
+        Dim a = Aluno
+        Dim s = If(a Is Nothing, Nothing, DL54.DL54_Service.GetAlunosPropostos_V2(_anoLetivo, Nothing, False).FirstOrDefault(Function(x) x.IdAluno = a.FK_Aluno))
+        If s Is Nothing OrElse s.ProcessoAtivo Is Nothing Then
+            EnsinoBasico.MyMsg.W("O aluno escolhido não tem processo DL 54 neste ano letivo.")
+            Return
+        End If
+        Dim idProcesso = s.ProcessoAtivo.Id
+        Dim session = EnsinoBasico.SessionHelper.GetFromSession()
+        Dim f As New DL54.UI.DL54_Anexos
+        f.Populate(New InovarMais.Core.Web.GalmelioModule, TabelaAnexosProcesso, idProcesso,
+                   Sub(gravado, resultado) entrada.Text = "Anexos (" & DL54.DL54_AnexosService.GetListAnexos(TabelaAnexosProcesso, idProcesso).Count & ")",
+                   session.User.Nome, InovarMais.Core.Web.Extensions.UI.General.GetCallerIP(f))
+        f.ShowDialog()
+    End Sub
 
     Private Sub FillDisciplinas()
         Dim t = Turma

@@ -20,7 +20,7 @@ Public Class DL54_Anexos
     Private _Module As GalmelioModule
     Private _user As String
     Private _ip As String
-    Private _list As List(Of DL54_Anexos)
+    Private _list As List(Of DL54.DL54_Anexos)
     Private _onSave As Action(Of Boolean, Object)
     ''' <summary> GammaBL.TemporarioAnexos </summary>
     Private _tableName As String
@@ -35,7 +35,7 @@ Public Class DL54_Anexos
         _onSave = onSave
         LoadAttachData( _tableName, _id)
         UiExtensions.SetBtDeleteTemplate( colRemove, true)
-        chkAvailable.Visible = DL54_1.Session.CurrentUser.IsSysAdmin
+        chkAvailable.Visible = SessionHelper.GetFromSession().User.E_Administrador()
     End Sub
 
     Private Sub LoadAttachData(tableName As String, id As Integer)
@@ -80,13 +80,16 @@ Public Class DL54_Anexos
 
 #Region "Remove"
     Private Sub PerformDeleteRow(rIndex As Integer)
-        dim a = CType( dgAnexos.Rows(rIndex).Tag, DL54_Anexos)
+        dim a = CType( dgAnexos.Rows(rIndex).Tag, DL54.DL54_Anexos)
         ' The list and the grid change only when CanDelete returns True, and both change together
         ' so they stay in step.
         if DL54_AnexosService.CanDelete(a, _user, _ip) Then
             _list.Remove( a)
             dgAnexos.Rows.RemoveAt(rIndex)
         end if
+    End Sub
+    Private Sub dgAnexos_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgAnexos.CellClick
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = colRemove.Index Then PerformDeleteRow(e.RowIndex)
     End Sub
 #End Region
 

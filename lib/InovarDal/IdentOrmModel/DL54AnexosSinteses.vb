@@ -28,6 +28,8 @@ Namespace InovarDal.IdentOrmModel
         ''' <summary>The term (1, 2, 3) or semester.</summary>
         <XmlAttribute> Public Property Periodo As Integer
         <XmlAttribute, DefaultValue(False)> Public Property Intercalar As Boolean
+        ''' <summary>The interim moment's key, when professional courses have several in a term.</summary>
+        <XmlAttribute> Public Property MomentoIntercalar As String
         <XmlAttribute> Public Property Campo As String
         <XmlAttribute> Public Property Texto As String
     End Class
