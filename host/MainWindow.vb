@@ -53,6 +53,35 @@ Public Class MainWindow
                                            ShowScreen(ecra)
                                            ecra.Populate()
                                        End Sub)
+
+        AddEntry("Monitorização DL 54", Sub()
+                                            Dim ecra As New DL54.UI.DL54_MenuMonitorizacao
+                                            ShowScreen(ecra)
+                                            ecra.Populate()
+                                        End Sub)
+
+        AddEntry("Avaliação de medidas", AddressOf AbrirAvaliacaoMedidas)
+    End Sub
+
+    ''' <summary>
+    ''' The evaluation of measures of the header's class and discipline, for the teacher; every
+    ''' discipline of the class when he is its director (or an administrator). The class is also
+    ''' the report context of its print bar.
+    ''' </summary>
+    Private Sub AbrirAvaliacaoMedidas()
+        Dim t = Turma, d = Disciplina
+        If t Is Nothing Then
+            EnsinoBasico.MyMsg.W("Para avaliar as medidas, selecione uma turma no cabeçalho.")
+            Return
+        End If
+        Dim session = EnsinoBasico.SessionHelper.GetFromSession()
+        Dim turmasDT = If(t.AppItem_ = InovarMais.Core.Shared.AppItem.InovarProfi, session.User.IDsTurmaDirectorTurmaProfissional, session.User.IDsTurmaDirectorTurma)
+        Dim isDTOrAdmin = session.User.E_Administrador() OrElse turmasDT.Contains(t.PK_Turma)
+        session.Report.FK_Turma = t.PK_Turma
+        session.Report.AppItemTurma = t.AppItem_
+        Dim ecra As New DL54.UI.DL54_MenuAvaliacao
+        ShowScreen(ecra)
+        ecra.Populate(t.AppItem_, t.PK_Turma, t.FK_Ano, _idProfessor, False, If(d Is Nothing, 0, d.IdOfertaCurricular), isDTOrAdmin)
     End Sub
 
     ''' <summary>The class the teacher has selected in the header (Nothing for other users).</summary>

@@ -22,6 +22,11 @@ Namespace DL54
             Return id <> NaoAvaliado.Id
         End Function
 
+        ''' <summary>The rating of the Id; NaoAvaliado for an Id of none.</summary>
+        Public Shared Function FromId(id As Integer) As DL54_AvaliacaoMedidas
+            Return If({Eficazes, PoucoEficazes, NadaEficazes, NaoAplicavel}.FirstOrDefault(Function(x) x.Id = id), NaoAvaliado)
+        End Function
+
     End Class
 
     ''' <summary>A student as the evaluation of measures lists it.</summary>
@@ -41,6 +46,11 @@ Namespace DL54
         Public Property EficaciaMedidas As DL54_AvaliacaoMedidas
         ''' <summary>A suggestion from the grade proposals, not a saved rating.</summary>
         Public Property IsCalculada As Boolean
+        ''' <summary>
+        ''' The rating the grade proposals suggest (current against previous) while none is saved;
+        ''' Nothing when there is no suggestion. ToAvalMomento offers it as the rating to save.
+        ''' </summary>
+        Public Property Sugestao As DL54_AvaliacaoMedidas
         Public Property Obs As String
         Public Property IdProfessor As Integer
         Public Property PropostaAnterior As String
@@ -58,10 +68,17 @@ Namespace DL54
         Public Property IdOfertaCurricular As Integer
         Public Property Avaliacoes As New List(Of DL54_AvaliacaoMedidasMomento)
 
-        ''' <summary>The student's rating at the moment, to edit and save.</summary>
+        ''' <summary>
+        ''' The student's rating at the moment, to edit and save: a copy of the saved one or, when
+        ''' none is saved, the suggested rating (IsCalculada).
+        ''' </summary>
         Public Function ToAvalMomento(idMomento As Integer) As DL54_AvaliacaoAlunoDisciplinaMomento
-            Dim a = Avaliacoes.FirstOrDefault(Function(x) x.IdMomento = idMomento)
-            If a Is Nothing Then a = New DL54_AvaliacaoMedidasMomento With {.IdMomento = idMomento}
+            Dim m = Avaliacoes.FirstOrDefault(Function(x) x.IdMomento = idMomento)
+            If m Is Nothing Then m = New DL54_AvaliacaoMedidasMomento With {.IdMomento = idMomento}
+            Dim calculada = m.EficaciaMedidas Is Nothing AndAlso m.Sugestao IsNot Nothing
+            Dim a As New DL54_AvaliacaoMedidasMomento With {
+                .IdMomento = idMomento, .EficaciaMedidas = If(calculada, m.Sugestao, m.EficaciaMedidas), .IsCalculada = calculada,
+                .Obs = m.Obs, .IdProfessor = m.IdProfessor, .PropostaAnterior = m.PropostaAnterior, .PropostaAtual = m.PropostaAtual}
             Return New DL54_AvaliacaoAlunoDisciplinaMomento With {
                 .Aluno = Aluno, .IdTurma = IdTurma, .IdDisciplina = IdDisciplina, .IdOfertaCurricular = IdOfertaCurricular,
                 .IdMomento = idMomento, .Avaliacao = a, .PropostaAnterior = a.PropostaAnterior, .PropostaAtual = a.PropostaAtual}

@@ -169,7 +169,7 @@ Namespace EnsinoBasico
         End Sub
 
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            RelatoriosAvaliacaoDL54.ImprimirMonitorizacao()
         End Sub
     End Class
 
@@ -187,7 +187,7 @@ Namespace EnsinoBasico
         End Sub
 
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            RelatoriosAvaliacaoDL54.ImprimirAvaliacaoAlunos(_isEb1, _turma)
         End Sub
     End Class
 

@@ -35,6 +35,27 @@ Namespace ManageExcel
             folha.Columns().AdjustToContents(10.0, 60.0)
         End Sub
 
+        ''' <summary>
+        ''' Adds a sheet per table (see AddShet), named after the table (cut to Excel's 31
+        ''' characters, without the characters a sheet name cannot have, and numbered when repeated);
+        ''' an empty "Folha1" when there is no table, since a workbook needs a sheet.
+        ''' </summary>
+        Public Sub AddSheets(dts As IEnumerable(Of DataTable), alturaCabecalho As Integer, tamanhoLetra As Integer)
+            For Each dt In dts
+                Dim nome = New String(If(dt.TableName, "").Where(Function(c) Not ":\/?*[]".Contains(c)).ToArray).Trim
+                If nome = "" Then nome = "Folha" & (_livro.Worksheets.Count + 1)
+                nome = Left(nome, 31)
+                Dim n = 1
+                Dim unico = nome
+                While _livro.Worksheets.Contains(unico)
+                    n += 1
+                    unico = Left(nome, 31 - 1 - n.ToString.Length) & " " & n
+                End While
+                AddShet(dt, alturaCabecalho, tamanhoLetra, unico, False)
+            Next
+            If _livro.Worksheets.Count = 0 Then AddShet(New DataTable, alturaCabecalho, tamanhoLetra, "Folha1", False)
+        End Sub
+
         ''' <summary>The workbook as the bytes of an .xlsx file.</summary>
         Public Function AsByteArray() As Byte()
             Using ms As New MemoryStream()
