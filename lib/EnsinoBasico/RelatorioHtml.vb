@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text
 Imports InovarMais.Core.Web
 
@@ -63,7 +62,7 @@ Namespace EnsinoBasico
         End Function
 
         Private Shared Function Html(texto As String) As String
-            Return WebUtility.HtmlEncode(If(texto, ""))
+            Return If(texto, "").Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;")
         End Function
 
     End Class
