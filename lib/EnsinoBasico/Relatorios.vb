@@ -66,8 +66,15 @@ Namespace EnsinoBasico
             _isEb1 = isEb1
         End Sub
 
+        ''' <summary>The referral of the session's student (report context) in the session's year.</summary>
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            Dim sessao = SessionHelper.GetFromSession()
+            Dim p = Relatorios.Alunos.DL54Documentos.ProcessoDoAluno(sessao.Report.FK_Aluno, sessao.AnoLectivo.Inteiro)
+            If p Is Nothing Then
+                MyMsg.W("O aluno não está sinalizado.")
+                Return
+            End If
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {p}, True, Sub(doc, x) Relatorios.Alunos.DL54Documentos.Sinalizacao(doc, x, True))
         End Sub
     End Class
 
@@ -87,12 +94,14 @@ Namespace EnsinoBasico
             _idProcesso = idProcesso
         End Sub
 
+        ''' <summary>The document of the record's process.</summary>
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {Relatorios.Alunos.DL54Documentos.Processo(_idProcesso)}, True, AddressOf Relatorios.Alunos.DL54Documentos.Medidas)
         End Sub
 
+        ''' <summary>One document per process, in one file.</summary>
         Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            Throw New NotImplementedException()
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf Relatorios.Alunos.DL54Documentos.Processo), False, AddressOf Relatorios.Alunos.DL54Documentos.Medidas)
         End Sub
     End Class
 
@@ -151,12 +160,26 @@ Namespace EnsinoBasico
             _idProcesso = idProcesso
         End Sub
 
+        ''' <summary>The document of the record's process.</summary>
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {Relatorios.Alunos.DL54Documentos.Processo(_idProcesso)}, True, AddressOf Escrever)
         End Sub
 
+        ''' <summary>One document per process, in one file.</summary>
         Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            Throw New NotImplementedException()
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf Relatorios.Alunos.DL54Documentos.Processo), False, AddressOf Escrever)
+        End Sub
+
+        ''' <summary>The referral, the measures, the documents the process has and the decision.</summary>
+        Private Shared Sub Escrever(doc As RelatorioHtml, p As DL54.DL54_ProcessoCompleto)
+            Relatorios.Alunos.DL54Documentos.Sinalizacao(doc, p, False)
+            Relatorios.Alunos.DL54Documentos.Medidas(doc, p)
+            For Each tipo In {InovarDal.IdentOrmModel.DL54_TipoQuestionario.RTP, InovarDal.IdentOrmModel.DL54_TipoQuestionario.PEI, InovarDal.IdentOrmModel.DL54_TipoQuestionario.PIT}
+                If {p.RTP, p.PEI, p.PIT}(tipo) Is Nothing Then Continue For
+                doc.Seccao(tipo.ToString)
+                Relatorios.Alunos.DL54Documentos.Documento(doc, p, tipo)
+            Next
+            Relatorios.Alunos.DL54Documentos.Decisao(doc, p)
         End Sub
     End Class
 

@@ -1,4 +1,6 @@
+Imports DL54
 Imports EnsinoBasico
+Imports InovarDal.IdentOrmModel
 
 Namespace Relatorios.Alunos
 
@@ -24,13 +26,31 @@ Namespace Relatorios.Alunos
             Me.CanPrint = canPrint
         End Sub
 
+        ''' <summary>The document of the record's process, once canPrint accepts it; a process without it is refused.</summary>
         Protected Overrides Sub Imprimir()
-            Throw New NotImplementedException()
+            If CanPrint IsNot Nothing AndAlso Not CanPrint(Tipo) Then Return
+            Dim p = DL54Documentos.Processo(IdProcesso)
+            If p Is Nothing OrElse Respostas(p) Is Nothing Then
+                MyMsg.W(MyMsg.MyWarnings.DL54_Relatorio_NoRTP_PEI_PIT)
+                Return
+            End If
+            DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {p}, True, Sub(doc, x) DL54Documentos.Documento(doc, x, TipoQuestionario))
         End Sub
 
+        ''' <summary>One document per process (those without it are left out), in one file.</summary>
         Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            Throw New NotImplementedException()
+            DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf DL54Documentos.Processo).Where(Function(x) x IsNot Nothing AndAlso Respostas(x) IsNot Nothing), False, Sub(doc, x) DL54Documentos.Documento(doc, x, TipoQuestionario))
         End Sub
+
+        Private ReadOnly Property TipoQuestionario As DL54_TipoQuestionario
+            Get
+                Return If(Tipo = Relatorio.RTP, DL54_TipoQuestionario.RTP, If(Tipo = Relatorio.PEI, DL54_TipoQuestionario.PEI, DL54_TipoQuestionario.PIT))
+            End Get
+        End Property
+
+        Private Function Respostas(p As DL54_ProcessoCompleto) As DL54_QuestionarioRespostas
+            Return If(Tipo = Relatorio.RTP, p.RTP, If(Tipo = Relatorio.PEI, p.PEI, p.PIT))
+        End Function
 
     End Class
 

@@ -9,9 +9,23 @@ Namespace InovarDal.IdentOrmModel
         Public Property Data As Date?
         Public Property Respostas As New List(Of DL54_Resposta)
 
-        ''' <summary>Takes the answers given on the questionnaire, stamped with who gave them.</summary>
+        ''' <summary>Takes the answers given on the questionnaire; a changed answer is stamped with who gave it and when.</summary>
         Public Sub ApplyQuestionario(perguntas As List(Of QPergunta), user As QUtilizador)
-            Throw New NotImplementedException()
+            For Each p In perguntas
+                Dim texto = If(p.Resposta, "")
+                Dim r = Respostas.FirstOrDefault(Function(x) x.IdPergunta = p.Id)
+                If r Is Nothing Then
+                    If texto = "" Then Continue For
+                    r = New DL54_Resposta With {.IdPergunta = p.Id}
+                    Respostas.Add(r)
+                ElseIf If(r.Texto, "") = texto Then
+                    Continue For
+                End If
+                r.Texto = texto
+                r.IdUtilizador = user.IdUtilizador
+                r.Utilizador = user.Nome
+                r.Data = Now
+            Next
         End Sub
     End Class
 

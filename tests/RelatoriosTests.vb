@@ -1,0 +1,520 @@
+Imports System.Reflection
+Imports DL54
+Imports DL54.Host
+Imports DL54.UI
+Imports EnsinoBasico
+Imports InovarDal
+Imports InovarDal.IdentOrmModel
+Imports SWF = System.Windows.Forms
+
+''' <summary>
+''' The RTP, PEI and PIT of the student record, the guardian's opinion and homologation, revisions,
+''' history, validation dates and printing (jobs B6–B10, B12–B16, B18), from the start's "DL 54" entry.
+''' Afonso's decided measures need an RTP; Beatriz's an RTP, a PEI and a PIT.
+''' </summary>
+Public Class RelatoriosTests
+
+    Private Const Ano As Integer = 2026
+    Private Const Afonso As String = "Afonso Miguel Santos"
+    Private Const Beatriz As String = "Beatriz Lopes Martins"
+    Private Const Vazia As String = "__-__-____"
+
+#Region "Helpers"
+
+    ''' <summary>Signs in on the data copy (the first time: 2026 configured as 2025 and the two students flagged with decided measures) and opens "DL 54".</summary>
+    Private Shared Function Abrir(data As TestData, login As String) As DL54_Menu
+        Dim w = Program.Start(data.File, login, data.File & ".downloads")
+        If Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
+            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
+            Sinalizar(1001, "O apoio tutorial")
+            Sinalizar(1002, "O apoio tutorial", "As adaptações curriculares significativas", "O plano individual de transição")
+        End If
+        w.Show()
+        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = "DL 54").PerformClick()
+        Ui.Pump()
+        Return CType(w.Content.Controls(0), DL54_Menu)
+    End Function
+
+    ''' <summary>Flags the student with the universal measure and these, all decided by the EMAEI.</summary>
+    Private Shared Sub Sinalizar(idAluno As Integer, ParamArray medidas As String())
+        Dim p = DL54_Service.GetProcessoCompletoAtivo(DL54_Service.AddSinalizacaoEProcesso(Ano, idAluno, 13, 4, "Teste", ""))
+        For Each d In {"A diferenciação pedagógica"}.Concat(medidas)
+            Dim m = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = d)
+            p.Medidas.Add(New DL54_ProcessoMedidas With {.IdMedida = m.Id, .IdCategoria = m.IdCategoria, .Proposta = True, .Decidida = True})
+        Next
+        p.Fundamentacao = "Dificuldades na leitura."
+        p.IneficienciaMedidas = If(medidas.Length > 1, "As seletivas não bastaram.", "")
+        DL54_Service.SaveProcessoCompleto(p, "Teste", "", 1)
+    End Sub
+
+    ''' <summary>Opens the record of the student (by name) as the user and returns it.</summary>
+    Private Shared Function Registo(data As TestData, login As String, nome As String) As DL54_MenuAluno
+        Dim menu = Abrir(data, login)
+        Dim dg = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
+        Clicar(dg, 1, dg.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = nome).Index)
+        Return Ctl(Of DL54_MenuAluno)(menu, "menuAluno")
+    End Function
+
+    ''' <summary>Gives the student an RTP with the guardian's favourable opinion and the homologation (a closed process).</summary>
+    Private Shared Sub Encerrar(nome As String)
+        Dim p = Processo(nome)
+        DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.RTP, "Teste", "")
+        Dim c = DL54_Service.GetProcessoCompletoById(p.Id, DL54_Service.GetSinalizacao(p.IdSinalizacao))
+        c.RTPAprovadoPorEE = True
+        c.RTPAprovadoPorEEData = Today
+        c.Homologacao = Today
+        DL54_Service.SaveProcessoCompleto(c, "Teste", "", 1)
+    End Sub
+
+    Private Shared Function Processo(nome As String) As ProcessoDL54
+        Dim a = Store.Dados.Alunos.Single(Function(x) x.Nome = nome)
+        Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = a.Id AndAlso x.AnoLetivo = Ano)
+        Return Store.Dados.ProcessosDL54.Single(Function(x) x.IdSinalizacao = s.Id AndAlso x.Ativo)
+    End Function
+
+    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
+        Return Todos(dono).OfType(Of T).First(Function(c) nome Is Nothing OrElse c.Name = nome)
+    End Function
+
+    Private Shared Iterator Function Todos(c As SWF.Control) As IEnumerable(Of SWF.Control)
+        For Each f As SWF.Control In c.Controls
+            Yield f
+            For Each n In Todos(f)
+                Yield n
+            Next
+        Next
+    End Function
+
+    ''' <summary>Clicks the control (a button, a label).</summary>
+    Private Shared Sub Clicar(c As SWF.Control)
+        GetType(SWF.Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Ui.Pump()
+    End Sub
+
+    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
+        Clicar(Ctl(Of SWF.Control)(dono, nome))
+    End Sub
+
+    Private Shared Sub Clicar(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
+        GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
+        Ui.Pump()
+    End Sub
+
+    ''' <summary>Clicks an entry of a "+" menu (a field of the screen).</summary>
+    Private Shared Sub Opcao(dono As Object, item As String)
+        CType(dono.GetType.GetProperty(item, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dono), SWF.MenuItem).PerformClick()
+        Ui.Pump()
+    End Sub
+
+    ''' <summary>Answers the message on top, which must contain texto.</summary>
+    Private Shared Sub Responder(texto As String, resposta As String)
+        Dim f = Ui.Opened(Of MyMsgForm)()
+        Assert.NotNull(f)
+        Assert.Contains(texto, f.Mensagem)
+        f.Botao(resposta).PerformClick()
+        Ui.Pump()
+    End Sub
+
+    ''' <summary>Clicks the date label and picks today in the date window.</summary>
+    Private Shared Sub Datar(lbl As SWF.Control)
+        Clicar(lbl)
+        Ui.Opened(Of MyMsgDateForm)().Botao("OK").PerformClick()
+        Ui.Pump()
+    End Sub
+
+    ''' <summary>Shows the record's tab and returns what it holds.</summary>
+    Private Shared Function Separador(Of T As SWF.Control)(aluno As DL54_MenuAluno, titulo As String) As T
+        Dim tabs = Ctl(Of SWF.TabControl)(aluno, "tabControlMain")
+        tabs.SelectedTab = tabs.TabPages.Cast(Of SWF.TabPage).Single(Function(x) x.Text = titulo)
+        Ui.Pump()
+        Return CType(tabs.SelectedTab.Controls(0), T)
+    End Function
+
+    ''' <summary>The answer boxes of the questionnaire shown.</summary>
+    Private Shared Function Respostas(q As DL54_AlunoQuestionariosControl) As List(Of TextBoxWithPopup)
+        Return Todos(q.Viewer).OfType(Of TextBoxWithPopup).OrderBy(Function(x) x.Top).ToList
+    End Function
+
+    Private Shared Function DataElaboracao(q As DL54_AlunoQuestionariosControl) As SWF.Label
+        Return Todos(q.Viewer).OfType(Of SWF.Label).Single(Function(x) x.Parent.Parent Is q.Viewer AndAlso x.Parent.Controls.Count = 1)
+    End Function
+
+    Private Shared Function Linhas(dg As SWF.DataGridView, Optional coluna As Integer = 0) As List(Of String)
+        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(coluna).Value)).ToList
+    End Function
+
+    ''' <summary>Creates the tab's document with "Criar …".</summary>
+    Private Shared Function Criar(aluno As DL54_MenuAluno, tipo As String) As DL54_AlunoQuestionariosControl
+        Clicar(Separador(Of DL54_AlunoQuestionariosControl)(aluno, tipo), "btnAdd")
+        Responder("Criar " & tipo & " para as medidas sinalizadas?", "Sim")
+        Return Separador(Of DL54_AlunoQuestionariosControl)(aluno, tipo)
+    End Function
+
+    ''' <summary>Adds a person to the list of people responsible through its "+" menu.</summary>
+    Private Shared Sub Responsavel(resp As DL54_Responsaveis, livre As Boolean, nomeOuId As Object, funcao As String)
+        Opcao(resp, If(livre, "miAddResp_Livre", "miAddResp_Lista"))
+        Dim dlg = Ui.Opened(Of JOutroElementoAtas)()
+        If livre Then Ctl(Of SWF.TextBox)(dlg, "txtNome").Text = CStr(nomeOuId) Else Ctl(Of SWF.ComboBox)(dlg, "cmbUtilizador").SelectedValue = nomeOuId
+        Ctl(Of SWF.ComboBox)(dlg, "cmbFuncao").Text = funcao
+        Clicar(dlg, "btnSave")
+    End Sub
+
+#End Region
+
+    <Fact>
+    Public Sub B6_CreateRtpOnlyWhereTheMeasuresNeedIt()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Dim pei = Separador(Of DL54_AlunoQuestionariosControl)(aluno, "PEI")
+                       Assert.Equal("As medidas aplicadas não contemplam este item", Ctl(Of SWF.Label)(pei, "lblInfo").Text)
+                       Assert.False(Ctl(Of SWF.Button)(pei, "btnAdd").Visible)
+                       Dim rtp = Separador(Of DL54_AlunoQuestionariosControl)(aluno, "RTP")
+                       Assert.Equal("Criar RTP", Ctl(Of SWF.Button)(rtp, "btnAdd").Text)
+                       Criar(aluno, "RTP")
+                       Assert.Single(Store.Dados.RelatoriosDL54, Function(x) x.IdProcesso = Processo(Afonso).Id AndAlso x.Tipo = DL54_TipoQuestionario.RTP)
+                       Assert.True(Ctl(Of SWF.Panel)(rtp, "pnlQuestionario").Visible)
+                       Assert.Equal(7, Respostas(rtp).Count)
+                       Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Descricao = "Criado o RTP.")
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B7_RtpAnswersResponsiblesAndTeacherAreKept()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Dim rtp = Criar(aluno, "RTP")
+                       Respostas(rtp)(0).Caixa.Text = "Lê com dificuldade."
+                       Dim resp = Ctl(Of DL54_Responsaveis)(rtp)
+                       Responsavel(resp, True, "Ana Lima", "Psicóloga")
+                       Responsavel(resp, False, 6, "Docente de educação especial")
+                       Responsavel(resp, False, 6, "Docente de educação especial")
+                       Responder("Já existe um responsável com os mesmos dados", "OK")
+                       Ui.Opened(Of JOutroElementoAtas)().Close()
+                       Opcao(resp, "miAddResp_ProfsTurma")
+                       Ctl(Of SWF.ComboBox)(rtp, "cbmUserEducEspecial").SelectedValue = 6
+                       Datar(DataElaboracao(rtp))
+                       Clicar(aluno, "btnSave")
+                   End Sub)
+            Ui.Run(Sub()
+                       Dim rtp = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Afonso), "RTP")
+                       Assert.Equal("Lê com dificuldade.", Respostas(rtp)(0).Text)
+                       Assert.Equal({"Ana Lima", "Carla Sousa Pinto", "João Pedro Ferreira", "Marta Ribeiro Lopes", "Teresa Costa Nunes"},
+                                    Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis")))
+                       Assert.Equal({"Psicóloga", "Docente de educação especial", "Diretor de turma", "Docente", "Docente"},
+                                    Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis"), 1))
+                       Assert.Equal(6, CInt(Ctl(Of SWF.ComboBox)(rtp, "cbmUserEducEspecial").SelectedValue))
+                       Assert.Equal(Today.ToString("dd-MM-yyyy"), DataElaboracao(rtp).Text)
+                       Assert.Equal("Sofia Almeida Costa", Store.Dados.RelatoriosDL54.Single.Respostas.Single.Utilizador)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B8_PeiAnswersAndDateAreKept()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Beatriz)
+                       Dim pei = Criar(aluno, "PEI")
+                       Assert.Empty(Todos(pei).OfType(Of DL54_Responsaveis))
+                       Respostas(pei)(1).Caixa.Text = "Português e Matemática."
+                       Datar(DataElaboracao(pei))
+                       Clicar(aluno, "btnSave")
+                   End Sub)
+            Ui.Run(Sub()
+                       Dim pei = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Beatriz), "PEI")
+                       Assert.Equal("Português e Matemática.", Respostas(pei)(1).Text)
+                       Assert.Equal(Today, Store.Dados.RelatoriosDL54.Single(Function(x) x.Tipo = DL54_TipoQuestionario.PEI).Data.Value)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B9_PitWithWorkPlacementIsKept()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Beatriz)
+                       Dim pit = Criar(aluno, "PIT")
+                       Clicar(Ctl(Of DL54_Estagios)(pit), "btnAddElemento")
+                       Dim dlg = Ui.Opened(Of DL54_JAddEstagio)()
+                       Ctl(Of SWF.TextBox)(dlg, "txtLocal").Text = "Oficina Silva"
+                       Clicar(dlg, "btnSave")
+                       Responder("Os campos são todos de preenchimento obrigatório", "OK")
+                       For Each x In {"txtCalendarizacao:Às segundas-feiras", "txtAtividades:Reparações", "txtCompetencias:Autonomia", "txtResponsavel:José Silva"}
+                           Ctl(Of SWF.TextBox)(dlg, x.Split(":"c)(0)).Text = x.Split(":"c)(1)
+                       Next
+                       Clicar(dlg, "btnSave")
+                       Responsavel(Ctl(Of DL54_Responsaveis)(pit), True, "Rui Faria", "Técnico")
+                       Clicar(aluno, "btnSave")
+                   End Sub)
+            Ui.Run(Sub()
+                       Dim pit = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Beatriz), "PIT")
+                       Assert.Equal({"Oficina Silva", "Às segundas-feiras", "José Silva"}, Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Estagios)(pit), "dgResponsaveis").Rows(0).Cells.Cast(Of SWF.DataGridViewCell).Take(3).Select(Function(c) CStr(c.Value)))
+                       Assert.Equal({"Rui Faria"}, Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(pit), "dgResponsaveis")))
+                       Assert.Equal("Autonomia", Store.Dados.EstagiosDL54.Single.Competencias)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B10_HomologationNeedsFavourableOpinionAndClosesTheProcess()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       DL54_Service.AssociarReport(Processo(Afonso).Id, DL54_TipoQuestionario.RTP, "Teste", "")
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Dim decisao = Separador(Of DL54_AlunoDecisao)(aluno, "Parecer e decisão")
+                       Dim homologacao = Ctl(Of SWF.Label)(decisao, "lblDataHomologacao")
+                       Assert.False(homologacao.Enabled)
+                       Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Sim").Checked = True
+                       Datar(homologacao)
+                       Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Nao").Checked = True
+                       Responder("A data de homologação (" & Today.ToString("dd-MM-yyyy") & ") foi removida por não existir aprovação do encarregado de educação.", "OK")
+                       Assert.Equal(Vazia, homologacao.Text)
+                       homologacao.Text = Today.ToString("dd-MM-yyyy")
+                       Clicar(aluno, "btnSave")
+                       Responder("É necessário preencher a data do parecer do encarregado de educação." & Environment.NewLine &
+                                 "Enquanto não existir parecer favorável do encarregado de educação não pode preencher a data de homologação.", "OK")
+                       Assert.Null(Processo(Afonso).RTPAprovadoPorEE)
+
+                       Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Sim").Checked = True
+                       Datar(Ctl(Of SWF.Label)(decisao, "lblDataAprovacao"))
+                       Datar(homologacao)
+                       Ctl(Of SWF.CheckBox)(decisao, "chkPublicarRTP").Checked = True
+                       Clicar(aluno, "btnSave")
+                       Dim p = Processo(Afonso)
+                       Assert.Equal({"True", CStr(Today), CStr(Today), "True"}, {CStr(p.RTPAprovadoPorEE), CStr(p.RTPAprovadoPorEEData), CStr(p.Homologacao), CStr(p.RTP_Publicado)})
+                       Assert.True(Ctl(Of SWF.Button)(aluno, "btnAddRevisao").Visible)
+                       Assert.True(Separador(Of DL54_AlunoQuestionariosControl)(aluno, "RTP").IsReadOnly)
+                       Assert.True(Separador(Of DL54_AlunoMedidas)(aluno, "Medidas").IsReadOnly)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B12_RevisionIsAnEditableCopy()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Encerrar(Afonso)
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Clicar(aluno, "btnAddRevisao")
+                       Responder("Depois de criada a revisão, a mesma só poderá ser removida pelo administrador ou Coordenador da equipa EMAEI." & Environment.NewLine & Environment.NewLine & "Pretende prosseguir?", "Sim")
+                       Dim p = Processo(Afonso)
+                       Assert.Equal({1, 2}, {p.Revisao, Store.Dados.ProcessosDL54.Where(Function(x) x.IdSinalizacao = p.IdSinalizacao).Count})
+                       Assert.Null(p.Homologacao)
+                       Assert.Single(Store.Dados.RelatoriosDL54, Function(x) x.IdProcesso = p.Id)
+                       Assert.Equal(2, Ctl(Of SWF.ComboBox)(aluno, "cmbRevisoes").Items.Count)
+                       Assert.True(Ctl(Of SWF.Panel)(aluno, "pnlRevisoes").Visible)
+                       Assert.False(Ctl(Of SWF.Button)(aluno, "btnDeleteRevisao").Visible)
+                       Assert.False(Ctl(Of SWF.Button)(aluno, "btnAddRevisao").Visible)
+                       Assert.False(Separador(Of DL54_AlunoQuestionariosControl)(aluno, "RTP").IsReadOnly)
+                       Assert.False(Separador(Of DL54_AlunoMedidas)(aluno, "Medidas").IsReadOnly)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B13_OlderRevisionIsShownReadOnly()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Encerrar(Afonso)
+                       DL54_Service.AddRevisao(Processo(Afonso).IdSinalizacao, "Teste", "")
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Dim revisoes = Ctl(Of SWF.ComboBox)(aluno, "cmbRevisoes")
+                       Assert.StartsWith("Revisão 1", revisoes.Text)
+                       revisoes.SelectedIndex = 1
+                       Ui.Pump()
+                       Assert.StartsWith("Registo inicial", revisoes.Text)
+                       Assert.False(Ctl(Of SWF.Button)(aluno, "btnSave").Visible)
+                       Assert.Equal(Today.ToString("dd-MM-yyyy"), Ctl(Of SWF.Label)(Separador(Of DL54_AlunoDecisao)(aluno, "Parecer e decisão"), "lblDataHomologacao").Text)
+                       revisoes.SelectedIndex = 0
+                       Ui.Pump()
+                       Assert.True(Ctl(Of SWF.Button)(aluno, "btnSave").Visible)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B14_CoordinatorDeletesTheRevision()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Encerrar(Afonso)
+                       Dim inicial = Processo(Afonso).Id
+                       DL54_Service.AddRevisao(Processo(Afonso).IdSinalizacao, "Teste", "")
+                       Assert.False(Ctl(Of SWF.Button)(Registo(data, "emaei", Afonso), "btnDeleteRevisao").Visible)
+                       Dim aluno = Registo(data, "coord", Afonso)
+                       Clicar(aluno, "btnDeleteRevisao")
+                       Responder("Atenção: Esta operação é irreversível." & Environment.NewLine & "Tem a certeza que quer eliminar a revisão selecionada?", "Sim")
+                       Assert.Equal(inicial, Processo(Afonso).Id)
+                       Assert.Single(Store.Dados.ProcessosDL54, Function(x) x.IdSinalizacao = Processo(Afonso).IdSinalizacao)
+                       Assert.False(Ctl(Of SWF.Panel)(aluno, "pnlRevisoes").Visible)
+                       Assert.True(Ctl(Of SWF.Button)(aluno, "btnAddRevisao").Visible)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B15_HistoryOfTheCurrentRevisionOrOfAll()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Clicar(aluno, "btnLogs")
+                       Dim dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
+                       Assert.Equal("Aluno sinalizado para medidas de suporte à aprendizagem e à inclusão.", Linhas(dg, dg.Columns("colDescr").Index).Last)
+                       Ui.Opened(Of DL54_JLogViewer)().Close()
+
+                       Encerrar(Afonso)
+                       DL54_Service.AddRevisao(Processo(Afonso).IdSinalizacao, "Teste", "")
+                       aluno = Registo(data, "emaei", Afonso)
+                       Clicar(aluno, "btnLogs")
+                       Responder("Pretende consultar alterações:", "da revisão atual")
+                       dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
+                       Assert.Equal({"Criada a revisão 1, cópia de ""Registo inicial - " & Today.ToString("dd-MM-yyyy") & """."}, Linhas(dg, dg.Columns("colDescr").Index))
+                       Ui.Opened(Of DL54_JLogViewer)().Close()
+                       Clicar(aluno, "btnLogs")
+                       Responder("Pretende consultar alterações:", "todas")
+                       dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
+                       Assert.Equal(Store.Dados.RegistosProcessoDL54.Where(Function(x) x.IdAluno = 1001).Count, dg.Rows.Count)
+                       Assert.Contains("Homologação: " & Today.ToString("dd-MM-yyyy") & ".", Linhas(dg, dg.Columns("colDescr").Index))
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B16_ValidationDateIsChanged()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Clicar(aluno, "btnDatasValidacao")
+                       Dim dlg = Ui.Opened(Of DL54_JMedidasDataValidacao)()
+                       Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
+                       Assert.Equal({"A diferenciação pedagógica", "O apoio tutorial"}, Linhas(dg, 1))
+                       Clicar(dg, 2, 1)
+                       Dim f = Ui.Opened(Of MyMsgDateForm)()
+                       f.Seletor.Value = New Date(2026, 10, 5)
+                       f.Botao("OK").PerformClick()
+                       Clicar(dlg, "btnSave")
+                       Responder("Dados gravados com sucesso", "OK")
+                       Assert.True(dlg.IsDisposed)
+                       Dim m = Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = Processo(Afonso).Id).OrderBy(Function(x) x.IdCategoria).ToList
+                       Assert.Equal({Today, New Date(2026, 10, 5)}, m.Select(Function(x) x.DataValidacao.Value))
+                       Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Descricao = "Data de validação pela EMAEI da medida ""O apoio tutorial"" (seletiva): 05-10-2026.")
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub B18_PrintButtonsWriteTheStudentsDocuments()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Encerrar(Afonso)
+                       Dim aluno = Registo(data, "emaei", Afonso)
+                       Dim barra = Ctl(Of SWF.Panel)(aluno, "pnlImpressao")
+                       For Each x In {"EB209a:Medidas propostas", "EB209e:O apoio tutorial", "EB209f:Responsáveis pela implementação das medidas", "EB209i:Homologação:</b> " & Today.ToString("dd-MM-yyyy")}
+                           Clicar(barra, x.Split(":"c)(0))
+                           Dim html = Net.WebUtility.HtmlDecode(File.ReadAllText(InovarMais.Core.Web.FileDownloads.LastPath))
+                           Assert.EndsWith(x.Split(":"c)(0) & "_4101.html", InovarMais.Core.Web.FileDownloads.LastPath)
+                           Assert.Contains(Afonso, html)
+                           Assert.Contains(x.Substring(7), html)
+                       Next
+                       Dim ultimo = InovarMais.Core.Web.FileDownloads.LastPath
+                       Clicar(barra, "EB209g")
+                       Responder(MyMsg.Texto(MyMsg.MyWarnings.DL54_Relatorio_NoRTP_PEI_PIT), "OK")
+                       Assert.Equal(ultimo, InovarMais.Core.Web.FileDownloads.LastPath)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_RevisionsCopyTheProcessAndDeletingRestoresThePrevious()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Dim p = Processo(Beatriz)
+                       DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
+                       DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
+                       Assert.Single(Store.Dados.RelatoriosDL54)
+                       Store.Dados.EstagiosDL54.Add(New EstagioDL54 With {.Id = 1, .IdProcesso = p.Id, .Local = "Oficina"})
+                       Store.Dados.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = 1, .IdProcesso = p.Id, .Lista = "PIT", .Nome = "Rui"})
+                       p.RTP_Publicado = True
+                       DL54_Service.AddRevisao(p.IdSinalizacao, "Teste", "")
+                       Dim r = Processo(Beatriz)
+                       Assert.False(p.Ativo)
+                       Assert.Equal({4, 1, 1, 1}, {Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = r.Id).Count, Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = r.Id).Count,
+                                                   Store.Dados.EstagiosDL54.Where(Function(x) x.IdProcesso = r.Id).Count, Store.Dados.ResponsaveisDL54.Where(Function(x) x.IdProcesso = r.Id).Count})
+                       Assert.False(r.RTP_Publicado)
+                       Assert.Equal({r.Id, p.Id}, DL54_Service.GetListaRevisoesDaSinalizacao(p.IdSinalizacao).Select(Function(x) x.Id))
+
+                       DL54_Service.DeleteRevisao(p.IdSinalizacao, r.Id, "Teste", "")
+                       Assert.True(p.Ativo)
+                       Assert.Empty(Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = r.Id))
+                       DL54_Service.DeleteRevisao(p.IdSinalizacao, p.Id, "Teste", "")
+                       Assert.Same(p, Processo(Beatriz))
+                       Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.IdProcesso = p.Id AndAlso x.Grupo = "Revisões" AndAlso x.Tipo = "Remoção")
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_DocumentsNoLongerRequiredAreDeletedAndAnswersStamped()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       Dim p = Processo(Beatriz)
+                       For Each t In {DL54_TipoQuestionario.RTP, DL54_TipoQuestionario.PIT}
+                           DL54_Service.AssociarReport(p.Id, t, "Teste", "")
+                       Next
+                       Dim c = DL54_Service.GetProcessoCompletoById(p.Id, DL54_Service.GetSinalizacao(p.IdSinalizacao))
+                       c.RTP.ApplyQuestionario({New InovarDal.QuestionariosCommonObjects.QPergunta With {.Id = 101, .Resposta = "A"},
+                                                New InovarDal.QuestionariosCommonObjects.QPergunta With {.Id = 102, .Resposta = ""}}.ToList,
+                                               New InovarDal.QuestionariosCommonObjects.QUtilizador(3, "Sofia"))
+                       Assert.Equal({"101:A:Sofia"}, c.RTP.Respostas.Select(Function(x) x.IdPergunta & ":" & x.Texto & ":" & x.Utilizador))
+                       c.PIT.ApplyQuestionario({New InovarDal.QuestionariosCommonObjects.QPergunta With {.Id = 301, .Resposta = "B"}}.ToList, New InovarDal.QuestionariosCommonObjects.QUtilizador(3, "Sofia"))
+                       c.Estagios.Add(New DL54_Estagio With {.Local = "Oficina", .Atividades = "a", .Competencias = "c", .Calendarizacao = "s", .Responsavel = "r"})
+                       DL54_Service.SaveProcessoCompleto(c, "Teste", "", 3)
+                       Assert.Equal({"A", "B"}, Store.Dados.RelatoriosDL54.Select(Function(x) x.Respostas.Single.Texto))
+
+                       c.Medidas.RemoveAll(Function(x) Store.Dados.MedidasDL54.Single(Function(m) m.Id = x.IdMedida).CodigoOficial = "A_PLANO_INDIVIDUAL_TRANSICAO")
+                       DL54_Service.SaveProcessoCompleto(c, "Teste", "", 3)
+                       Assert.Equal("RTP", String.Join(",", Store.Dados.RelatoriosDL54.Select(Function(x) x.Tipo)))
+                       Assert.Empty(Store.Dados.EstagiosDL54)
+                       Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Descricao = "Eliminado o PIT, que as medidas deixaram de exigir.")
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_ReportsPrintOnlyProcessesWithTheDocument()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Abrir(data, "emaei")
+                       DL54_Service.AssociarReport(Processo(Afonso).Id, DL54_TipoQuestionario.RTP, "Teste", "")
+                       Dim ids = {Processo(Afonso).Id, Processo(Beatriz).Id}.ToList
+                       Dim texto = Function() Net.WebUtility.HtmlDecode(File.ReadAllText(InovarMais.Core.Web.FileDownloads.LastPath))
+                       Call New EB209f().PrintMany(ids)
+                       Assert.Contains(Afonso, texto())
+                       Assert.DoesNotContain(Beatriz, texto())
+                       Call New EB209i().PrintMany(ids)
+                       Assert.Contains(Afonso, texto())
+                       Assert.Contains(Beatriz, texto())
+
+                       Dim pedidos As New List(Of Relatorios.Alunos.EB209_RTP_PEI_PIT.Relatorio)
+                       Dim recusa As New EB209f(ids(0), Function(t)
+                                                             pedidos.Add(t)
+                                                             Return False
+                                                         End Function)
+                       Dim antes = InovarMais.Core.Web.FileDownloads.LastPath
+                       Clicar(recusa)
+                       Assert.Equal("RTP", String.Join(",", pedidos))
+                       Assert.Equal(antes, InovarMais.Core.Web.FileDownloads.LastPath)
+                   End Sub)
+        End Using
+    End Sub
+
+End Class
