@@ -48,7 +48,6 @@ Public Class AvaliacaoTests
         Registo(Ano, 1005, True, Diferenciacao)
         Registo(Ano, 1006, False)
         Registo(Ano, 1010, False, Diferenciacao)
-        Registo(Ano - 1, 1007, False)
         w.Show()
         Return w
     End Function
@@ -201,8 +200,8 @@ Public Class AvaliacaoTests
                        Assert.Equal(7, dg.Rows.Count)
 
                        Escolher(Ctl(Of SWF.ComboBox)(ecra, "cmbAnoLetivo"), "2025/26")
-                       Assert.Equal({Goncalo}, Coluna(dg, "colNome"))
-                       Assert.Equal("7.º", Coluna(dg, "colAno").Single)
+                       Assert.Contains(Goncalo, Coluna(dg, "colNome"))
+                       Assert.Equal("7.º", Coluna(dg, "colAno")(Coluna(dg, "colNome").IndexOf(Goncalo)))
                    End Sub)
         End Using
     End Sub

@@ -140,7 +140,7 @@ Public Class OutrasAcoesTests
     End Sub
 
     <Fact>
-    Public Sub A7_MassPrintingWritesOneDocumentPerProcess()
+    Public Sub A7_MassPrintingWritesTheDocumentOfEachChosenProcess()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "emaei", Afonso, Goncalo, Guilherme)
@@ -156,7 +156,8 @@ Public Class OutrasAcoesTests
                        Ctl(Of SWF.CheckBox)(dlg, "chkAll").Checked = True
                        Clicar(dlg, "btnSave")
                        Responder("Pretende imprimir para os 2 alunos selecionados?", "Sim")
-                       Assert.Equal(2, Directory.GetFiles(data.File & ".downloads", "*.htm*").Length)
+                       Dim html = File.ReadAllText(Directory.GetFiles(data.File & ".downloads", "EB209f_*.htm*").Single)
+                       Assert.True(html.Contains(Afonso) AndAlso html.Contains(Guilherme) AndAlso Not html.Contains(Goncalo))
                    End Sub)
         End Using
     End Sub

@@ -66,6 +66,11 @@ Public Class RelatoriosTests
         DL54_Service.SaveProcessoCompleto(c, "Teste", "", 1)
     End Sub
 
+    ''' <summary>Whether the process is of a 2026 referral (the seed has 2025 ones).</summary>
+    Private Shared Function DoAno(idProcesso As Integer) As Boolean
+        Return Store.Dados.ProcessosDL54.Any(Function(p) p.Id = idProcesso AndAlso Store.Dados.SinalizacoesDL54.Any(Function(s) s.Id = p.IdSinalizacao AndAlso s.AnoLetivo = Ano))
+    End Function
+
     Private Shared Function Processo(nome As String) As ProcessoDL54
         Dim a = Store.Dados.Alunos.Single(Function(x) x.Nome = nome)
         Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = a.Id AndAlso x.AnoLetivo = Ano)
@@ -207,7 +212,7 @@ Public Class RelatoriosTests
                                     Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis"), 1))
                        Assert.Equal(6, CInt(Ctl(Of SWF.ComboBox)(rtp, "cbmUserEducEspecial").SelectedValue))
                        Assert.Equal(Today.ToString("dd-MM-yyyy"), DataElaboracao(rtp).Text)
-                       Assert.Equal("Sofia Almeida Costa", Store.Dados.RelatoriosDL54.Single.Respostas.Single.Utilizador)
+                       Assert.Equal("Sofia Almeida Costa", Store.Dados.RelatoriosDL54.Single(Function(x) DoAno(x.IdProcesso)).Respostas.Single.Utilizador)
                    End Sub)
         End Using
     End Sub
@@ -226,7 +231,7 @@ Public Class RelatoriosTests
             Ui.Run(Sub()
                        Dim pei = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Beatriz), "PEI")
                        Assert.Equal("Português e Matemática.", Respostas(pei)(1).Text)
-                       Assert.Equal(Today, Store.Dados.RelatoriosDL54.Single(Function(x) x.Tipo = DL54_TipoQuestionario.PEI).Data.Value)
+                       Assert.Equal(Today, Store.Dados.RelatoriosDL54.Single(Function(x) x.Tipo = DL54_TipoQuestionario.PEI AndAlso DoAno(x.IdProcesso)).Data.Value)
                    End Sub)
         End Using
     End Sub
@@ -253,7 +258,7 @@ Public Class RelatoriosTests
                        Dim pit = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Beatriz), "PIT")
                        Assert.Equal({"Oficina Silva", "Às segundas-feiras", "José Silva"}, Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Estagios)(pit), "dgResponsaveis").Rows(0).Cells.Cast(Of SWF.DataGridViewCell).Take(3).Select(Function(c) CStr(c.Value)))
                        Assert.Equal({"Rui Faria"}, Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(pit), "dgResponsaveis")))
-                       Assert.Equal("Autonomia", Store.Dados.EstagiosDL54.Single.Competencias)
+                       Assert.Equal("Autonomia", Store.Dados.EstagiosDL54.Single(Function(x) DoAno(x.IdProcesso)).Competencias)
                    End Sub)
         End Using
     End Sub
@@ -379,7 +384,7 @@ Public Class RelatoriosTests
                        Clicar(aluno, "btnLogs")
                        Responder("Pretende consultar alterações:", "todas")
                        dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
-                       Assert.Equal(Store.Dados.RegistosProcessoDL54.Where(Function(x) x.IdAluno = 1001).Count, dg.Rows.Count)
+                       Assert.Equal(Store.Dados.RegistosProcessoDL54.Where(Function(x) x.IdAluno = 1001 AndAlso x.AnoLetivo = Ano).Count, dg.Rows.Count)
                        Assert.Contains("Homologação: " & Today.ToString("dd-MM-yyyy") & ".", Linhas(dg, dg.Columns("colDescr").Index))
                    End Sub)
         End Using
@@ -439,7 +444,7 @@ Public Class RelatoriosTests
                        Dim p = Processo(Beatriz)
                        DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
                        DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
-                       Assert.Single(Store.Dados.RelatoriosDL54)
+                       Assert.Single(Store.Dados.RelatoriosDL54, Function(x) DoAno(x.IdProcesso))
                        Store.Dados.EstagiosDL54.Add(New EstagioDL54 With {.Id = 1, .IdProcesso = p.Id, .Local = "Oficina"})
                        Store.Dados.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = 1, .IdProcesso = p.Id, .Lista = "PIT", .Nome = "Rui"})
                        p.RTP_Publicado = True
@@ -478,12 +483,12 @@ Public Class RelatoriosTests
                        c.PIT.ApplyQuestionario({New InovarDal.QuestionariosCommonObjects.QPergunta With {.Id = 301, .Resposta = "B"}}.ToList, New InovarDal.QuestionariosCommonObjects.QUtilizador(3, "Sofia"))
                        c.Estagios.Add(New DL54_Estagio With {.Local = "Oficina", .Atividades = "a", .Competencias = "c", .Calendarizacao = "s", .Responsavel = "r"})
                        DL54_Service.SaveProcessoCompleto(c, "Teste", "", 3)
-                       Assert.Equal({"A", "B"}, Store.Dados.RelatoriosDL54.Select(Function(x) x.Respostas.Single.Texto))
+                       Assert.Equal({"A", "B"}, Store.Dados.RelatoriosDL54.Where(Function(x) DoAno(x.IdProcesso)).Select(Function(x) x.Respostas.Single.Texto))
 
                        c.Medidas.RemoveAll(Function(x) Store.Dados.MedidasDL54.Single(Function(m) m.Id = x.IdMedida).CodigoOficial = "A_PLANO_INDIVIDUAL_TRANSICAO")
                        DL54_Service.SaveProcessoCompleto(c, "Teste", "", 3)
-                       Assert.Equal("RTP", String.Join(",", Store.Dados.RelatoriosDL54.Select(Function(x) x.Tipo)))
-                       Assert.Empty(Store.Dados.EstagiosDL54)
+                       Assert.Equal("RTP", String.Join(",", Store.Dados.RelatoriosDL54.Where(Function(x) DoAno(x.IdProcesso)).Select(Function(x) x.Tipo)))
+                       Assert.Empty(Store.Dados.EstagiosDL54.Where(Function(x) DoAno(x.IdProcesso)))
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Descricao = "Eliminado o PIT, que as medidas deixaram de exigir.")
                    End Sub)
         End Using
