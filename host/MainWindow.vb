@@ -53,6 +53,8 @@ Public Class MainWindow
                                            ShowScreen(ecra)
                                            ecra.Populate()
                                        End Sub)
+
+        AddEntry("Submedidas do aluno", Sub() SubMedidasAluno.Mostrar(Me))
     End Sub
 
     ''' <summary>The class the teacher has selected in the header (Nothing for other users).</summary>

@@ -45,6 +45,13 @@ Namespace Gizmox.WebGUI.Forms
             e.Cancel = args.Cancel
         End Sub
 
+        ''' <summary>A pop-up is shown whole: once shown, the form grows until the children docked at its top and bottom fit.</summary>
+        Protected Overrides Sub OnShown(e As EventArgs)
+            MyBase.OnShown(e)
+            Dim altura = Controls.Cast(Of SWF.Control).Where(Function(c) c.Visible AndAlso (c.Dock = SWF.DockStyle.Top OrElse c.Dock = SWF.DockStyle.Bottom)).Sum(Function(c) c.Height)
+            If altura > ClientSize.Height Then ClientSize = New Drawing.Size(ClientSize.Width, altura)
+        End Sub
+
         Protected Overrides Sub OnFormClosed(e As SWF.FormClosedEventArgs)
             _closed = True
             MyBase.OnFormClosed(e)
@@ -132,6 +139,11 @@ Namespace Gizmox.WebGUI.Forms
         Implements Control
 
         Public Property CustomTemplate As String
+
+        ''' <summary>The framework lays a shown panel out again when it renders it, so resuming lays out what was added meanwhile.</summary>
+        Public Shadows Sub ResumeLayout(performLayout As Boolean)
+            MyBase.ResumeLayout(performLayout OrElse IsHandleCreated)
+        End Sub
 
         Private Property ControlDock As SWF.DockStyle Implements Control.Dock
             Get

@@ -1,0 +1,323 @@
+Imports System.Reflection
+Imports DL54
+Imports DL54.Host
+Imports DL54.UI
+Imports EnsinoBasico
+Imports InovarDal
+Imports InovarDal.IdentOrmModel
+Imports InovarMais.Core.Shared
+Imports SWF = System.Windows.Forms
+
+''' <summary>
+''' The student's sub-measures per discipline: from the record's "Submedidas" (B17) and from the
+''' start's "Submedidas do aluno" entry (F1–F3); then the rules they rest on.
+''' </summary>
+Public Class SubMedidasTests
+
+    Private Const Ano As Integer = 2026
+    Private Const Afonso As String = "Afonso Miguel Santos"
+    Private Const Tempo As String = "Tempo suplementar para a realização da prova"
+    Private Const Materiais As String = "Adaptação de materiais e recursos educativos"
+    Private Const Acomodacoes As String = "As acomodações curriculares"
+
+#Region "Helpers"
+
+    ''' <summary>Signs in on the data copy (2026 configured as 2025 was) and shows the main window.</summary>
+    Private Shared Function Entrar(data As TestData, login As String) As MainWindow
+        Dim w = Program.Start(data.File, login, data.File & ".downloads")
+        If Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
+            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
+        End If
+        w.Show()
+        Return w
+    End Function
+
+    Private Shared Function Entrada(w As MainWindow, texto As String) As SWF.Control
+        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = texto).PerformClick()
+        Ui.Pump()
+        Return If(w.Content.Controls.Count = 0, Nothing, w.Content.Controls(0))
+    End Function
+
+    ''' <summary>"Submedidas do aluno" with the student picked.</summary>
+    Private Shared Function SubMedidas(w As MainWindow, aluno As String) As DL54_AcomodacoesAlunoMatricula
+        Dim ecra = CType(Entrada(w, "Submedidas do aluno"), SubMedidasAluno)
+        ecra.CmbAluno.SelectedItem = ecra.CmbAluno.Items.Cast(Of Object).First(Function(x) x.ToString.Contains(aluno))
+        Ui.Pump()
+        Return Ctl(Of DL54_AcomodacoesAlunoMatricula)(ecra)
+    End Function
+
+    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
+        Return Todos(dono).OfType(Of T).First(Function(c) nome Is Nothing OrElse c.Name = nome)
+    End Function
+
+    Private Shared Iterator Function Todos(c As SWF.Control) As IEnumerable(Of SWF.Control)
+        For Each f As SWF.Control In c.Controls
+            Yield f
+            For Each n In Todos(f)
+                Yield n
+            Next
+        Next
+    End Function
+
+    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
+        Ctl(Of SWF.Button)(dono, nome).PerformClick()
+        Ui.Pump()
+    End Sub
+
+    Private Shared Sub ClicarCelula(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
+        GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
+        Ui.Pump()
+    End Sub
+
+    ''' <summary>Clicks the sub-measure's box: the last column of a teacher's grid, or the discipline's column of the EMAEI's.</summary>
+    Private Shared Sub Marcar(dono As SWF.Control, subMedida As String, Optional sigla As String = Nothing)
+        For Each dg In Todos(dono).OfType(Of MyDataGridViewNoFocus)
+            For Each r As SWF.DataGridViewRow In dg.Rows
+                If r.Cells.Cast(Of SWF.DataGridViewCell).Any(Function(c) Equals(c.Value, subMedida)) Then
+                    ClicarCelula(dg, If(sigla Is Nothing, 2, dg.Columns.Cast(Of SWF.DataGridViewColumn).First(Function(c) c.HeaderText = sigla).Index), r.Index)
+                    Return
+                End If
+            Next
+        Next
+        Throw New InvalidOperationException(subMedida)
+    End Sub
+
+    ''' <summary>Answers the message on top, which must contain texto.</summary>
+    Private Shared Sub Responder(texto As String, Optional resposta As String = "OK")
+        Dim f = Ui.Opened(Of MyMsgForm)()
+        Assert.NotNull(f)
+        Assert.Contains(texto, f.Mensagem)
+        f.Botao(resposta).PerformClick()
+        Ui.Pump()
+    End Sub
+
+    Private Shared Function Linhas(dg As SWF.DataGridView, Optional coluna As Integer = 0) As List(Of String)
+        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Where(Function(r) r.Visible).Select(Function(r) CStr(r.Cells(coluna).Value)).ToList
+    End Function
+
+    Private Shared Function Alunos(menu As DL54_Menu) As List(Of String)
+        Return Linhas(Ctl(Of SWF.DataGridView)(menu, "dgAlunos"), 1)
+    End Function
+
+    ''' <summary>Afonso (enrolment 2601 of 8.º A) in the discipline.</summary>
+    Private Shared Function DadosAfonso(idDisciplina As Integer) As DadosAlunoDisciplina
+        Dim c = Store.Dados.Disciplinas.Single(Function(x) x.Id = idDisciplina)
+        Return New DadosAlunoDisciplina(1001, Ano, 4, AppItem.EMAEI, 2601, New DL54_Disciplina With {.Id = c.Id, .IdGrupo = c.IdGrupo, .IdTipo = c.IdTipo})
+    End Function
+
+    Private Shared Function Nova(subMedida As String, idProfessor As Integer) As DL54_AlunoAcomodacoes
+        Return New DL54_AlunoAcomodacoes With {.IdProfessor = idProfessor, .Data = Now,
+            .Acomodacao = DL54_AcomodacoesService.LoadAtivas(Ano, Nothing, Nothing).Single(Function(x) x.Descricao = subMedida)}
+    End Function
+
+    ''' <summary>A teacher's save of the discipline through the service, as the editor sends it.</summary>
+    Private Shared Function Gravar(idDisciplina As Integer, idProfessor As Integer, ParamArray linhas As DL54_AlunoAcomodacoes()) As DL54_TipoResultadoGravacaoAcomodacoes
+        Return DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndCheckEstadoProcesso(idProfessor, 0, DadosAfonso(idDisciplina), linhas.ToList, "Razões", "", "Teste", "", 0).TipoResultado
+    End Function
+
+    Private Shared Function Guardada(idDisciplina As Integer) As DL54_AlunoAcomodacoes
+        Return DL54_AcomodacoesAlunoService.GetAcomodacoesAlunoDisciplina(DadosAfonso(idDisciplina), False).Single
+    End Function
+
+    ''' <summary>The measure "As acomodações curriculares" in Afonso's active process, or Nothing.</summary>
+    Private Shared Function MedidaAcomodacoes() As ProcessoMedidaDL54
+        Dim idProcesso = DL54_Service.GetIdProcessoAtivo(1001, Ano)
+        Dim idMedida = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = Acomodacoes).Id
+        Return Store.Dados.ProcessoMedidasDL54.SingleOrDefault(Function(x) x.IdProcesso = idProcesso AndAlso x.IdMedida = idMedida)
+    End Function
+
+#End Region
+
+    <Fact>
+    Public Sub B17_EmaeiTicksSubMeasuresPerDisciplineAndTheMeasuresFollow()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "emaei")
+                       DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
+                       Dim aluno = Ctl(Of DL54_MenuAluno)(Entrada(w, "DL 54"), "menuAluno")
+                       Clicar(aluno, "btnSubMedidas")
+                       Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
+                       Assert.Equal({"Medida", "PT", "MAT", "ING", "CN", " "}, Ctl(Of MyDataGridViewNoFocus)(Ctl(Of SWF.Panel)(j, "pnlHeaders")).Columns.Cast(Of SWF.DataGridViewColumn).Select(Function(c) c.HeaderText))
+                       Assert.Contains(Todos(j).OfType(Of SWF.Label), Function(l) l.Text = "Universal: " & Acomodacoes & " » Adaptações ao processo de avaliação")
+                       Marcar(j, Tempo, "MAT")
+                       Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Precisa de mais tempo."
+                       Clicar(j, "btnSave")
+                       Assert.Equal({True, True}, {MedidaAcomodacoes().Proposta, MedidaAcomodacoes().Decidida})
+                       Assert.Equal("Matemática", Store.Dados.Disciplinas.Single(Function(x) x.Id = Store.Dados.SubMedidasAlunoDL54.Single.IdDisciplina).Nome)
+
+                       Clicar(aluno, "btnSubMedidas")
+                       j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
+                       Marcar(j, Tempo, "MAT")
+                       Clicar(j, "btnSave")
+                       Assert.Null(MedidaAcomodacoes())
+                       Assert.Empty(Store.Dados.SubMedidasAlunoDL54)
+                       Assert.Equal({"Retirada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"").", "Assinalada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"")."},
+                                    DL54_AcomodacoesAlunoLogService.GetLogs(AppItem.EMAEI, 2601).Select(Function(x) x.Descricao))
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F1_ListsTheDisciplinesWithSubMeasures()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "prof")
+                       Gravar(1, 13, Nova(Tempo, 13))
+                       Dim ecra = SubMedidas(w, Afonso)
+                       Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
+                       Assert.Equal({"Português", Today.ToString("dd/MM/yyyy"), Today.ToString("dd/MM/yyyy"), "João Pedro Ferreira", "Consultar"},
+                                    {Linhas(dg, 0).Single, Linhas(dg, 1).Single, Linhas(dg, 2).Single, Linhas(dg, 3).Single, dg.Rows(0).Cells(4).ToolTipText})
+                       Assert.True(Ctl(Of SWF.Button)(ecra, "btnAdd").Visible)
+                       Gravar(3, 14, Nova(Tempo, 14))
+                       ecra = SubMedidas(w, Afonso)
+                       dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
+                       Assert.Equal({"Consultar", "Editar"}, dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) r.Cells(4).ToolTipText))
+                       Assert.False(Ctl(Of SWF.Button)(ecra, "btnAdd").Visible)
+                   End Sub)
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "admin")
+                       Entrada(w, "Submedidas do aluno")
+                       Responder("escolha no cabeçalho uma turma e uma disciplina")
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F2_TeacherMarksSubMeasuresAndTheRecordIsCreatedAndRemoved()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim lista = Entrar(data, "prof")
+                       Dim menu = CType(Entrada(lista, "DL 54"), DL54_Menu)
+                       Dim w As New MainWindow()
+                       w.Show()
+                       Dim ecra = SubMedidas(w, Afonso)
+                       Clicar(ecra, "btnAdd")
+                       Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()
+                       Assert.Equal("Medidas (DL 54) - Inglês -  (4101 - Afonso Miguel Santos)", j.Text)
+                       Marcar(j, Tempo)
+                       Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Não termina as fichas."
+                       Ctl(Of SWF.TextBox)(j, "txtEstrategias").Text = "Fichas mais curtas."
+                       Clicar(j, "btnSave")
+                       Responder("Foi criado um registo para este aluno em 'Área Docente » DL 54'.")
+                       Assert.Equal({Afonso}, Alunos(menu))
+                       Assert.Equal({True, False}, {MedidaAcomodacoes().Proposta, MedidaAcomodacoes().Decidida})
+                       Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
+                       Assert.Equal({"Inglês"}, Linhas(dg))
+
+                       ClicarCelula(dg, 4, 0)
+                       j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()
+                       Marcar(j, Tempo)
+                       Clicar(j, "btnSave")
+                       Responder("Para preencher a secção 'Razões que levaram à necessidade de medidas de suporte à aprendizagem e à inclusão' ou 'Estratégias utilizadas para ultrapassar as dificuldades apresentadas', precisa de ter alguma medida assinalada.")
+                       Assert.Single(Store.Dados.SubMedidasAlunoDL54)
+                       Ctl(Of SWF.TextBox)(j, "txtEstrategias").Text = ""
+                       Clicar(j, "btnSave")
+                       Responder("Foi eliminado o registo deste aluno em 'Área Docente » DL 54'.")
+                       Assert.Empty(Alunos(menu))
+                       Assert.False(DL54_Service.ExisteSinalizacao(1001, Ano))
+                       Assert.Empty(Linhas(dg))
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F3_HistoryListsTheChangesPerDiscipline()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "prof")
+                       Gravar(1, 13, Nova(Tempo, 13))
+                       Gravar(3, 14, Nova(Materiais, 14))
+                       Clicar(SubMedidas(w, Afonso), "btnLogs")
+                       Dim j = Ui.Opened(Of DL54_JLogAcomodacoesAlunoViewer)()
+                       Assert.Equal({"Inglês"}, Ctl(Of SWF.ComboBox)(j, "cmbDisciplina").Items.Cast(Of Object).Select(Function(x) CStr(x.GetType.GetProperty("Item1").GetValue(x))))
+                       Assert.Equal({"Assinalada a submedida ""Adaptação de materiais e recursos educativos"" (medida ""As acomodações curriculares"")."}, Linhas(Ctl(Of SWF.DataGridView)(j, "dg"), 2))
+                   End Sub)
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "dt")
+                       Clicar(SubMedidas(w, Afonso), "btnLogs")
+                       Dim j = Ui.Opened(Of DL54_JLogAcomodacoesAlunoViewer)()
+                       Dim cmb = Ctl(Of SWF.ComboBox)(j, "cmbDisciplina")
+                       Assert.Equal({"Todas", "Inglês", "Português"}, cmb.Items.Cast(Of Object).Select(Function(x) CStr(x.GetType.GetProperty("Item1").GetValue(x))))
+                       Assert.Equal(2, Linhas(Ctl(Of SWF.DataGridView)(j, "dg")).Count)
+                       cmb.SelectedIndex = 2
+                       Ui.Pump()
+                       Assert.Equal({"Português"}, Linhas(Ctl(Of SWF.DataGridView)(j, "dg")))
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_TeacherSavesFlagProposeAndKeepTouchedRecords()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Entrar(data, "prof")
+                       Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.SENT_TO_DOCENT, Gravar(1, 13, Nova(Tempo, 13)))
+                       Dim s = Store.Dados.SinalizacoesDL54.Single
+                       Assert.Equal({13, 1001}, {s.IdProfessorProposta, s.IdAluno})
+                       Assert.Equal("Razões", Store.Dados.ProcessosDL54.Single.Fundamentacao)
+                       Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Grupo = "Sinalização" AndAlso x.Descricao.Contains("Português"))
+                       Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.NONE, Gravar(3, 14, Nova(Materiais, 14)))
+                       Dim pt = Guardada(1)
+                       pt.Deleted = True
+                       Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.NONE, Gravar(1, 13, pt))
+                       Assert.True(MedidaAcomodacoes().Proposta)
+
+                       MedidaAcomodacoes().Decidida = True
+                       Dim ing = Guardada(3)
+                       ing.Deleted = True
+                       Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.NONE, Gravar(3, 14, ing))
+                       Assert.True(DL54_Service.ExisteSinalizacao(1001, Ano))
+                       Assert.True(MedidaAcomodacoes().Decidida)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_ImportedSubMeasuresAreTakenOverOnSave()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Dim w = Entrar(data, "prof")
+                       DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
+                       Dim idTempo = Nova(Tempo, 0).Acomodacao.Id
+                       Store.Dados.SubMedidasAlunoDL54.Add(New SubMedidaAlunoDL54 With {.Id = 1, .AnoLetivo = Ano, .IdAluno = 1001, .App = AppItem.EMAEI, .IdMatricula = 2601,
+                           .IdTurma = 4, .IdDisciplina = 3, .IdGrupo = 1, .IdTipo = 1, .IdSubMedida = idTempo, .IdProfessor = -1, .Data = Today})
+                       Dim ecra = SubMedidas(w, Afonso)
+                       ClicarCelula(Ctl(Of SWF.DataGridView)(ecra, "dg"), 4, 0)
+                       Responder(DL54_AcomodacoesAlunoService.GetMessageSubmedidasImportadas())
+                       Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()
+                       Assert.True(Ctl(Of DL54_AcomodacoesAlunoDisciplina)(j).CheckIsDirty)
+                       Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Vem do ano anterior."
+                       Clicar(j, "btnSave")
+                       Assert.Equal(14, Store.Dados.SubMedidasAlunoDL54.Single.IdProfessor)
+                       Assert.Contains(DL54_AcomodacoesAlunoLogService.GetLogs(CInt(AppItem.EMAEI), 2601, 3, 1, 1), Function(x) x.Descricao.StartsWith("Confirmada a submedida importada"))
+                       Assert.True(MedidaAcomodacoes().Proposta)
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Rules_ValidatorsOfSubMeasures()
+        Using data As New TestData()
+            Ui.Run(Sub()
+                       Entrar(data, "prof")
+                       Dim marcada = Nova(Tempo, 14)
+                       Assert.Equal("É necessário preencher ""R"".", DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(0, Ano, {marcada}.ToList, " ", "R").Message)
+                       Assert.True(DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(0, Ano, {marcada}.ToList, "x", "R").IsValid)
+                       DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
+                       Dim p = Store.Dados.ProcessosDL54.Single
+                       p.Homologacao = Today
+                       Assert.Contains("encerrado", DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(p.Id, Ano, {marcada}.ToList, "x", "R").Message)
+                       p.Homologacao = Nothing
+
+                       Dim linha = Function(idLinha As Integer, deleted As Boolean) New DL54_SubMedidasAlunoDisciplina(marcada.Acomodacao,
+                           {New DL54_Sub_MedidaAlunoDisciplina(idLinha, marcada.Acomodacao.Id, 12, Now, DadosAfonso(2), deleted, Nothing, "")}.ToList)
+                       Assert.Equal("É necessário preencher ""F"".", DL54_ValidadorProcessoMedidas.ValidateSubMedidasEMAEI(p.Id, Ano, {linha(0, False)}.ToList, "", "F", "", "I").Message)
+                       DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI({linha(0, False)}.ToList, "Teste", "", 3)
+                       Assert.True(MedidaAcomodacoes().Decidida)
+                       Dim id = Store.Dados.SubMedidasAlunoDL54.Single.Id
+                       Assert.True(DL54_ValidadorProcessoMedidas.ValidateSubMedidasEMAEI(p.Id, Ano, {linha(id, True)}.ToList, "", "F", "", "I").IsValid)
+                   End Sub)
+        End Using
+    End Sub
+
+End Class
