@@ -67,6 +67,8 @@ Public Class MainWindow
                                            ecra.Populate()
                                        End Sub)
 
+        AddEntry("Submedidas do aluno", Sub() SubMedidasAluno.Mostrar(Me))
+
         Dim entradaAnexos As Button = Nothing
         entradaAnexos = AddEntry("Anexos", Sub() AbrirAnexos(entradaAnexos))
         AddHandler CmbAluno.SelectedIndexChanged, Sub() entradaAnexos.Text = "Anexos"
