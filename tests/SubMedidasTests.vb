@@ -40,10 +40,8 @@ Public Class SubMedidasTests
 
     ''' <summary>"Submedidas do aluno" with the student picked.</summary>
     Private Shared Function SubMedidas(w As MainWindow, aluno As String) As DL54_AcomodacoesAlunoMatricula
-        Dim ecra = CType(Entrada(w, "Submedidas do aluno"), SubMedidasAluno)
-        ecra.CmbAluno.SelectedItem = ecra.CmbAluno.Items.Cast(Of Object).First(Function(x) x.ToString.Contains(aluno))
-        Ui.Pump()
-        Return Ctl(Of DL54_AcomodacoesAlunoMatricula)(ecra)
+        w.CmbAluno.SelectedItem = w.CmbAluno.Items.Cast(Of InovarServices.DALDTOs.DTOAlunosDaDisciplinaDoProfessor).First(Function(x) x.NomeAluno.Contains(aluno))
+        Return CType(Entrada(w, "Submedidas do aluno"), DL54_AcomodacoesAlunoMatricula)
     End Function
 
     Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
@@ -177,7 +175,7 @@ Public Class SubMedidasTests
             Ui.Run(Sub()
                        Dim w = Entrar(data, "admin")
                        Entrada(w, "Submedidas do aluno")
-                       Responder("escolha no cabeçalho uma turma e uma disciplina")
+                       Responder("escolha no cabeçalho uma turma, uma disciplina")
                    End Sub)
         End Using
     End Sub
