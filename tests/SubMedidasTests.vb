@@ -117,6 +117,11 @@ Public Class SubMedidasTests
         Return DL54_AcomodacoesAlunoService.GetAcomodacoesAlunoDisciplina(DadosAfonso(idDisciplina), False).Single
     End Function
 
+    ''' <summary>The students' sub-measures of the year (the seed has last year's too).</summary>
+    Private Shared Function DoAno() As List(Of SubMedidaAlunoDL54)
+        Return Store.Dados.SubMedidasAlunoDL54.Where(Function(x) x.AnoLetivo = Ano).ToList
+    End Function
+
     ''' <summary>The measure "As acomodações curriculares" in Afonso's active process, or Nothing.</summary>
     Private Shared Function MedidaAcomodacoes() As ProcessoMedidaDL54
         Dim idProcesso = DL54_Service.GetIdProcessoAtivo(1001, Ano)
@@ -141,14 +146,14 @@ Public Class SubMedidasTests
                        Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Precisa de mais tempo."
                        Clicar(j, "btnSave")
                        Assert.Equal({True, True}, {MedidaAcomodacoes().Proposta, MedidaAcomodacoes().Decidida})
-                       Assert.Equal("Matemática", Store.Dados.Disciplinas.Single(Function(x) x.Id = Store.Dados.SubMedidasAlunoDL54.Single.IdDisciplina).Nome)
+                       Assert.Equal("Matemática", Store.Dados.Disciplinas.Single(Function(x) x.Id = DoAno.Single.IdDisciplina).Nome)
 
                        Clicar(aluno, "btnSubMedidas")
                        j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
                        Marcar(j, Tempo, "MAT")
                        Clicar(j, "btnSave")
                        Assert.Null(MedidaAcomodacoes())
-                       Assert.Empty(Store.Dados.SubMedidasAlunoDL54)
+                       Assert.Empty(DoAno)
                        Assert.Equal({"Retirada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"").", "Assinalada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"")."},
                                     DL54_AcomodacoesAlunoLogService.GetLogs(AppItem.EMAEI, 2601).Select(Function(x) x.Descricao))
                    End Sub)
@@ -207,7 +212,7 @@ Public Class SubMedidasTests
                        Marcar(j, Tempo)
                        Clicar(j, "btnSave")
                        Responder("Para preencher a secção 'Razões que levaram à necessidade de medidas de suporte à aprendizagem e à inclusão' ou 'Estratégias utilizadas para ultrapassar as dificuldades apresentadas', precisa de ter alguma medida assinalada.")
-                       Assert.Single(Store.Dados.SubMedidasAlunoDL54)
+                       Assert.Single(DoAno)
                        Ctl(Of SWF.TextBox)(j, "txtEstrategias").Text = ""
                        Clicar(j, "btnSave")
                        Responder("Foi eliminado o registo deste aluno em 'Área Docente » DL 54'.")
@@ -250,9 +255,9 @@ Public Class SubMedidasTests
             Ui.Run(Sub()
                        Entrar(data, "prof")
                        Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.SENT_TO_DOCENT, Gravar(1, 13, Nova(Tempo, 13)))
-                       Dim s = Store.Dados.SinalizacoesDL54.Single
+                       Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.AnoLetivo = Ano)
                        Assert.Equal({13, 1001}, {s.IdProfessorProposta, s.IdAluno})
-                       Assert.Equal("Razões", Store.Dados.ProcessosDL54.Single.Fundamentacao)
+                       Assert.Equal("Razões", Store.Dados.ProcessosDL54.Single(Function(x) x.IdSinalizacao = s.Id).Fundamentacao)
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Grupo = "Sinalização" AndAlso x.Descricao.Contains("Português"))
                        Assert.Equal(DL54_TipoResultadoGravacaoAcomodacoes.NONE, Gravar(3, 14, Nova(Materiais, 14)))
                        Dim pt = Guardada(1)
@@ -277,7 +282,7 @@ Public Class SubMedidasTests
                        Dim w = Entrar(data, "prof")
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
                        Dim idTempo = Nova(Tempo, 0).Acomodacao.Id
-                       Store.Dados.SubMedidasAlunoDL54.Add(New SubMedidaAlunoDL54 With {.Id = 1, .AnoLetivo = Ano, .IdAluno = 1001, .App = AppItem.EMAEI, .IdMatricula = 2601,
+                       Store.Dados.SubMedidasAlunoDL54.Add(New SubMedidaAlunoDL54 With {.Id = Store.NextId(Store.Dados.SubMedidasAlunoDL54, Function(x) x.Id), .AnoLetivo = Ano, .IdAluno = 1001, .App = AppItem.EMAEI, .IdMatricula = 2601,
                            .IdTurma = 4, .IdDisciplina = 3, .IdGrupo = 1, .IdTipo = 1, .IdSubMedida = idTempo, .IdProfessor = -1, .Data = Today})
                        Dim ecra = SubMedidas(w, Afonso)
                        ClicarCelula(Ctl(Of SWF.DataGridView)(ecra, "dg"), 4, 0)
@@ -286,7 +291,7 @@ Public Class SubMedidasTests
                        Assert.True(Ctl(Of DL54_AcomodacoesAlunoDisciplina)(j).CheckIsDirty)
                        Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Vem do ano anterior."
                        Clicar(j, "btnSave")
-                       Assert.Equal(14, Store.Dados.SubMedidasAlunoDL54.Single.IdProfessor)
+                       Assert.Equal(14, DoAno.Single.IdProfessor)
                        Assert.Contains(DL54_AcomodacoesAlunoLogService.GetLogs(CInt(AppItem.EMAEI), 2601, 3, 1, 1), Function(x) x.Descricao.StartsWith("Confirmada a submedida importada"))
                        Assert.True(MedidaAcomodacoes().Proposta)
                    End Sub)
@@ -302,7 +307,7 @@ Public Class SubMedidasTests
                        Assert.Equal("É necessário preencher ""R"".", DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(0, Ano, {marcada}.ToList, " ", "R").Message)
                        Assert.True(DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(0, Ano, {marcada}.ToList, "x", "R").IsValid)
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
-                       Dim p = Store.Dados.ProcessosDL54.Single
+                       Dim p = Store.Dados.ProcessosDL54.Single(Function(x) x.Id = DL54_Service.GetIdProcessoAtivo(1001, Ano))
                        p.Homologacao = Today
                        Assert.Contains("encerrado", DL54_ValidadorProcessoMedidas.ValidateSubMedidasPropostas(p.Id, Ano, {marcada}.ToList, "x", "R").Message)
                        p.Homologacao = Nothing
@@ -312,7 +317,7 @@ Public Class SubMedidasTests
                        Assert.Equal("É necessário preencher ""F"".", DL54_ValidadorProcessoMedidas.ValidateSubMedidasEMAEI(p.Id, Ano, {linha(0, False)}.ToList, "", "F", "", "I").Message)
                        DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI({linha(0, False)}.ToList, "Teste", "", 3)
                        Assert.True(MedidaAcomodacoes().Decidida)
-                       Dim id = Store.Dados.SubMedidasAlunoDL54.Single.Id
+                       Dim id = DoAno.Single.Id
                        Assert.True(DL54_ValidadorProcessoMedidas.ValidateSubMedidasEMAEI(p.Id, Ano, {linha(id, True)}.ToList, "", "F", "", "I").IsValid)
                    End Sub)
         End Using
