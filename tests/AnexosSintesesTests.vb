@@ -1,11 +1,5 @@
-Imports System.Reflection
 Imports System.Xml.Serialization
-Imports DL54
-Imports DL54.Host
-Imports EnsinoBasico
-Imports InovarDal
 Imports InovarMais.Core.Web
-Imports InovarServices.DALDTOs
 Imports SWF = System.Windows.Forms
 
 ''' <summary>
@@ -15,14 +9,7 @@ Imports SWF = System.Windows.Forms
 Public Class AnexosSintesesTests
     Implements IDisposable
 
-    Private Const Ano As Integer = 2026
     Private Const Ip As String = "127.0.0.1"
-    Private Const Afonso As String = "Afonso Miguel Santos"
-    Private Const Beatriz As String = "Beatriz Lopes Martins"
-    Private Const Diogo As String = "Diogo Filipe Carvalho"
-    Private Const Guilherme As String = "Guilherme Castro Vieira"
-    Private Const Diferenciacao As String = "A diferenciação pedagógica"
-    Private Const ApoioTutorial As String = "O apoio tutorial"
     Private Const NaoSignificativas As String = "As adaptações curriculares não significativas"
     Private Const LinhaDiferenciacao As String = "- A diferenciação pedagógica (universal)"
     Private Const LinhaApoioTutorial As String = "- O apoio tutorial (seletiva)"
@@ -48,42 +35,9 @@ Public Class AnexosSintesesTests
 
 #Region "Helpers"
 
-    ''' <summary>Signs in on the data copy with 2026 configured as 2025 was, and shows the main window.</summary>
-    Private Function Abrir(login As String) As MainWindow
-        Dim w = Program.Start(_data.File, login)
-        Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", Ip).IsValid)
-        w.Show()
-        Ui.Pump()
-        Return w
-    End Function
-
-    ''' <summary>Flags the student with a process whose measures are decided (and proposed) or only proposed; returns the process id.</summary>
-    Private Shared Function CriarProcesso(idAluno As Integer, decididas As String(), Optional soPropostas As String() = Nothing) As Integer
-        Dim s = DL54_Service.AddSinalizacaoEProcesso(Ano, idAluno, 0, 1, "Teste", Ip)
-        Dim p = DL54_Service.GetProcessoCompletoAtivo(s)
-        Dim medidas = DL54_MedidasService.Load(Ano)
-        Dim medida = Function(nome As String, decidida As Boolean)
-                         Dim m = medidas.Single(Function(x) x.Descricao = nome)
-                         Return New DL54_ProcessoMedidas With {.IdMedida = m.Id, .IdCategoria = m.Categoria.Id, .Proposta = True, .Decidida = decidida}
-                     End Function
-        p.Medidas = decididas.Select(Function(n) medida(n, True)).Concat(If(soPropostas, {}).Select(Function(n) medida(n, False))).ToList
-        DL54_Service.SaveProcessoCompleto(p, "Teste", Ip, 1)
-        Return p.Id
-    End Function
-
-    Private Shared Sub EscolherAluno(w As MainWindow, nome As String)
-        w.CmbAluno.SelectedItem = CType(w.CmbAluno.DataSource, List(Of DTOAlunosDaDisciplinaDoProfessor)).Single(Function(a) a.NomeAluno = nome)
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub Entrada(w As MainWindow, texto As String)
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text.StartsWith(texto)).PerformClick()
-        Ui.Pump()
-    End Sub
-
     ''' <summary>Picks the student in the header and opens "Anexos".</summary>
     Private Shared Function AbrirAnexos(w As MainWindow, nome As String) As DL54.UI.DL54_Anexos
-        EscolherAluno(w, nome)
+        Escolher(w.CmbAluno, nome)
         Entrada(w, "Anexos")
         Return Ui.Opened(Of DL54.UI.DL54_Anexos)()
     End Function
@@ -108,18 +62,12 @@ Public Class AnexosSintesesTests
     ''' <summary>"Adicionar Anexo" with a new file of that name chosen in the dialog.</summary>
     Private Sub Adicionar(dlg As DL54.UI.DL54_Anexos, nome As String)
         Ficheiro(nome)
-        Ctl(Of SWF.Button)(dlg, "btnAdicionarAnexo").PerformClick()
-        Ui.Pump()
+        Clicar(dlg, "btnAdicionarAnexo")
     End Sub
 
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, nome As String) As T
-        Return dono.Controls.Find(nome, True).OfType(Of T).First
-    End Function
-
-    ''' <summary>The visible rows of the attachments grid: name and date.</summary>
-    Private Shared Function Linhas(dlg As DL54.UI.DL54_Anexos) As List(Of String())
-        Return Ctl(Of SWF.DataGridView)(dlg, "dgAnexos").Rows.Cast(Of SWF.DataGridViewRow).Where(Function(r) r.Visible).
-            Select(Function(r) {CStr(r.Cells(0).Value), CStr(r.Cells(1).Value)}).ToList
+    ''' <summary>The names in the attachments grid.</summary>
+    Private Shared Function Nomes(dlg As DL54.UI.DL54_Anexos) As List(Of String)
+        Return Coluna(Ctl(Of SWF.DataGridView)(dlg, "dgAnexos"))
     End Function
 
     ''' <summary>The tables as the data file holds them now.</summary>
@@ -137,14 +85,13 @@ Public Class AnexosSintesesTests
 
     ''' <summary>Picks the student, opens "Síntese global" and clicks "Importar"; returns the panel and the open choice.</summary>
     Private Shared Function Importar(w As MainWindow, nome As String) As Tuple(Of SinteseGlobalPanel, JEscolheUmaDeDuasOpcoes)
-        EscolherAluno(w, nome)
-        Entrada(w, "Síntese global")
-        Dim painel = CType(w.Content.Controls(0), SinteseGlobalPanel)
+        Escolher(w.CmbAluno, nome)
+        Dim painel = CType(Entrada(w, "Síntese global"), SinteseGlobalPanel)
         painel.BtnImportar.PerformClick()
         Return Tuple.Create(painel, Ui.Opened(Of JEscolheUmaDeDuasOpcoes)())
     End Function
 
-    Private Shared Sub Responder(escolha As JEscolheUmaDeDuasOpcoes, resposta As String)
+    Private Shared Sub Optar(escolha As JEscolheUmaDeDuasOpcoes, resposta As String)
         escolha.Botao(resposta).PerformClick()
         Ui.Pump()
     End Sub
@@ -156,9 +103,9 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub G1_AnexosListsTheAttachmentsOfThePickedStudentsProcess()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
-                   Dim idAfonso = CriarProcesso(1001, {Diferenciacao})
-                   Dim idBeatriz = CriarProcesso(1002, {Diferenciacao})
+                   Dim w = Entrar(_data, "admin")
+                   Dim idAfonso = CriarProcesso(1001, {Diferenciacao}).Id
+                   Dim idBeatriz = CriarProcesso(1002, {Diferenciacao}).Id
                    Ficheiro("relatorio.pdf")
                    UploadAnexo.ShowForm(New GalmelioModule, MainWindow.TabelaAnexosProcesso, idAfonso, "Teste", Ip, Nothing)
                    Ficheiro("avaliacao.docx")
@@ -167,26 +114,25 @@ Public Class AnexosSintesesTests
                    UploadAnexo.ShowForm(New GalmelioModule, MainWindow.TabelaAnexosProcesso, idBeatriz, "Teste", Ip, Nothing)
 
                    Dim dlg = AbrirAnexos(w, Afonso)
-                   Assert.Equal({"avaliacao.docx", "relatorio.pdf"}, Linhas(dlg).Select(Function(l) l(0)))
+                   Assert.Equal({"avaliacao.docx", "relatorio.pdf"}, Nomes(dlg))
                    dlg.Close()
 
                    AbrirAnexos(w, Diogo)
-                   Assert.Contains("não tem processo DL 54", Ui.Opened(Of MyMsgForm)().Mensagem)
+                   Responder("não tem processo DL 54")
                End Sub)
     End Sub
 
     <Fact>
     Public Sub G2_AdicionarAnexoCopiesTheChosenFileAndListsItWithItsDate()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
-                   Dim id = CriarProcesso(1001, {Diferenciacao})
+                   Dim w = Entrar(_data, "admin")
+                   Dim id = CriarProcesso(1001, {Diferenciacao}).Id
                    Dim dlg = AbrirAnexos(w, Afonso)
-                   Assert.Empty(Linhas(dlg))
+                   Assert.Empty(Nomes(dlg))
 
                    Adicionar(dlg, "relatorio medico.pdf")
-                   Dim linha = Linhas(dlg).Single()
-                   Assert.Equal("relatorio medico.pdf", linha(0))
-                   Assert.StartsWith(Date.Today.ToString("d/M/yyyy", Globalization.CultureInfo.InvariantCulture) & " ", linha(1))
+                   Assert.Equal("relatorio medico.pdf", Nomes(dlg).Single)
+                   Assert.StartsWith(Date.Today.ToString("d/M/yyyy", Globalization.CultureInfo.InvariantCulture) & " ", Coluna(Ctl(Of SWF.DataGridView)(dlg, "dgAnexos"), 1).Single)
                    Dim a = Lido().AnexosDL54.Single()
                    Assert.Equal(MainWindow.TabelaAnexosProcesso, a.Tabela)
                    Assert.Equal(id, a.IdRegisto)
@@ -198,7 +144,7 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub G3_RemoveDeletesTheAttachmentAndItsFile()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
                    Dim dlg = AbrirAnexos(w, Afonso)
                    Adicionar(dlg, "relatorio.pdf")
@@ -206,11 +152,9 @@ Public Class AnexosSintesesTests
                    Dim copia = Path.Combine(Path.GetDirectoryName(_data.File), Lido().AnexosDL54.Single(Function(x) x.Filename = "relatorio.pdf").Caminho)
 
                    Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dgAnexos")
-                   Dim m = GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-                   m.Invoke(dg, {New SWF.DataGridViewCellEventArgs(dg.Columns("colRemove").Index, 1)})
-                   Ui.Pump()
+                   ClicarCelula(dg, "colRemove", 1)
 
-                   Assert.Equal({"avaliacao.docx"}, Linhas(dlg).Select(Function(l) l(0)))
+                   Assert.Equal({"avaliacao.docx"}, Nomes(dlg))
                    Assert.Equal({"avaliacao.docx"}, Lido().AnexosDL54.Select(Function(x) x.Filename))
                    Assert.False(File.Exists(copia))
                End Sub)
@@ -219,14 +163,13 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub G3_FecharClosesAndTheCallerIsToldWhenClosed()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
                    Dim dlg = AbrirAnexos(w, Afonso)
                    Adicionar(dlg, "relatorio.pdf")
                    Assert.Contains(w.Menu.Controls.OfType(Of SWF.Button), Function(b) b.Text = "Anexos")
 
-                   Ctl(Of SWF.Button)(dlg, "btCancel").PerformClick()
-                   Ui.Pump()
+                   Clicar(dlg, "btCancel")
                    Assert.Null(Ui.Opened(Of DL54.UI.DL54_Anexos)())
                    Assert.Contains(w.Menu.Controls.OfType(Of SWF.Button), Function(b) b.Text = "Anexos (1)")
                End Sub)
@@ -235,13 +178,13 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub H1_EsteAlunoAppendsTheStudentsApprovedMeasuresAndSavesThem()
         Ui.Run(Sub()
-                   Dim w = Abrir("dt")
+                   Dim w = Entrar(_data, "dt")
                    CriarProcesso(1001, {Diferenciacao, ApoioTutorial}, {NaoSignificativas})
                    Dim r = Importar(w, Afonso)
                    Assert.Equal("", r.Item1.TxtSintese.Text)
                    Assert.Contains("no campo 'Medidas de Apoio'", r.Item2.Mensagem)
 
-                   Responder(r.Item2, "Este aluno")
+                   Optar(r.Item2, "Este aluno")
                    Dim esperado = DL54_SintesesGlobaisService.TituloMedidas & vbCrLf & LinhaDiferenciacao & vbCrLf & LinhaApoioTutorial
                    Assert.Equal(esperado, r.Item1.TxtSintese.Text)
                    Assert.Equal(esperado, Sintese(2601))
@@ -251,7 +194,7 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub H1_TodosOsAlunosAlsoWritesTheOtherStudentsTextsOfTheClass()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
                    CriarProcesso(1002, {ApoioTutorial})
                    CriarProcesso(1003, {}, {Diferenciacao})
@@ -259,7 +202,7 @@ Public Class AnexosSintesesTests
                    InovarServices.GLOBAL_.SinteseGlobalService.SetTexto(2602, 1, False, "", "Medidas de Apoio", "Apoio em Matemática.")
 
                    Dim r = Importar(w, Afonso)
-                   Responder(r.Item2, "Todos os alunos")
+                   Optar(r.Item2, "Todos os alunos")
 
                    Assert.Equal(DL54_SintesesGlobaisService.TituloMedidas & vbCrLf & LinhaDiferenciacao, Sintese(2601))
                    Assert.Equal(Sintese(2601), r.Item1.TxtSintese.Text)
@@ -272,14 +215,14 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub H2_ProfessionalClassImportsIntoObservacoes()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1011, {ApoioTutorial})
                    CriarProcesso(1012, {Diferenciacao})
                    Dim r = Importar(w, Guilherme)
                    Assert.Equal("Importar", r.Item2.Text)
                    Assert.Contains("no campo 'Observações'", r.Item2.Mensagem)
 
-                   Responder(r.Item2, "Todos os alunos")
+                   Optar(r.Item2, "Todos os alunos")
                    Assert.EndsWith(LinhaApoioTutorial, r.Item1.TxtSintese.Text)
                    Assert.Equal(r.Item1.TxtSintese.Text, Sintese(2611, "Observações"))
                    Assert.EndsWith(LinhaDiferenciacao, Sintese(2612, "Observações"))
@@ -294,32 +237,26 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub ImportingAgainAddsNothingAndKeepsWhatWasWritten()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao, ApoioTutorial})
                    Dim r = Importar(w, Afonso)
                    r.Item1.TxtSintese.Text = "Empenhado." & vbCrLf & LinhaApoioTutorial
-                   Responder(r.Item2, "Este aluno")
+                   Optar(r.Item2, "Este aluno")
                    Dim uma = r.Item1.TxtSintese.Text
                    Assert.Equal("Empenhado." & vbCrLf & LinhaApoioTutorial & vbCrLf & DL54_SintesesGlobaisService.TituloMedidas & vbCrLf & LinhaDiferenciacao, uma)
 
                    r.Item1.BtnImportar.PerformClick()
-                   Responder(Ui.Opened(Of JEscolheUmaDeDuasOpcoes)(), "Todos os alunos")
+                   Optar(Ui.Opened(Of JEscolheUmaDeDuasOpcoes)(), "Todos os alunos")
                    Assert.Equal(uma, r.Item1.TxtSintese.Text)
                    Assert.Equal(uma, Sintese(2601))
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub StudentWithoutDecidedMeasuresGetsNothing()
+    Public Sub StudentWithoutProcessGetsNothing()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
-                   CriarProcesso(1002, {}, {Diferenciacao})
-                   Dim r = Importar(w, Beatriz)
-                   Responder(r.Item2, "Este aluno")
-                   Assert.Equal("", r.Item1.TxtSintese.Text)
-
-                   r = Importar(w, Diogo)
-                   Responder(r.Item2, "Este aluno")
+                   Dim r = Importar(Entrar(_data, "admin"), Diogo)
+                   Optar(r.Item2, "Este aluno")
                    Assert.Equal("", r.Item1.TxtSintese.Text)
                End Sub)
     End Sub
@@ -327,7 +264,7 @@ Public Class AnexosSintesesTests
     <Fact>
     Public Sub OnlyAnAdministratorSeesNoSiteWhichShowsTheAttachmentsOnTheSite()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
+                   Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
                    Dim dlg = AbrirAnexos(w, Afonso)
                    Adicionar(dlg, "relatorio.pdf")
@@ -339,24 +276,23 @@ Public Class AnexosSintesesTests
                    dlg = AbrirAnexos(w, Afonso)
                    Dim noSite = Ctl(Of SWF.CheckBox)(dlg, "chkAvailable")
                    Assert.True(noSite.Visible)
-                   Assert.Equal({"relatorio.pdf"}, Linhas(dlg).Select(Function(l) l(0)))
+                   Assert.Equal({"relatorio.pdf"}, Nomes(dlg))
                    noSite.Checked = True
-                   Assert.Equal({"publicado.pdf"}, Linhas(dlg).Select(Function(l) l(0)))
+                   Assert.Equal({"publicado.pdf"}, Nomes(dlg))
                End Sub)
         Ui.Run(Sub()
-                   Dim w = Program.Start(_data.File, "dt")
-                   w.Show()
+                   Dim w = Entrar(_data, "dt")
                    Dim dlg = AbrirAnexos(w, Afonso)
                    Assert.False(Ctl(Of SWF.CheckBox)(dlg, "chkAvailable").Visible)
-                   Assert.Equal({"relatorio.pdf"}, Linhas(dlg).Select(Function(l) l(0)))
+                   Assert.Equal({"relatorio.pdf"}, Nomes(dlg))
                End Sub)
     End Sub
 
     <Fact>
     Public Sub AnAttachmentAlreadyDeletedCannotBeDeletedAgain()
         Ui.Run(Sub()
-                   Dim w = Abrir("admin")
-                   Dim id = CriarProcesso(1001, {Diferenciacao})
+                   Dim w = Entrar(_data, "admin")
+                   Dim id = CriarProcesso(1001, {Diferenciacao}).Id
                    Dim dlg = AbrirAnexos(w, Afonso)
                    Adicionar(dlg, "relatorio.pdf")
                    Dim a = DL54_AnexosService.GetListAnexos(MainWindow.TabelaAnexosProcesso, id).Single()

@@ -1,11 +1,5 @@
-Imports System.Reflection
 Imports ClosedXML.Excel
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
 Imports EnsinoBasico.Msg
-Imports InovarDal
 Imports InovarMais.Core.Bus
 Imports InovarMais.Core.Shared
 Imports InovarMais.Core.Web
@@ -18,17 +12,9 @@ Imports SWF = System.Windows.Forms
 ''' </summary>
 Public Class AvaliacaoTests
 
-    Private Const Ano As Integer = 2026
-    Private Const Afonso As String = "Afonso Miguel Santos"
-    Private Const Beatriz As String = "Beatriz Lopes Martins"
-    Private Const Diogo As String = "Diogo Filipe Carvalho"
     Private Const Ines As String = "Inês Sofia Rodrigues"
     Private Const Tiago As String = "Tiago André Moreira"
-    Private Const Carolina As String = "Carolina Neves Batista"
     Private Const Rita As String = "Rita Alexandra Mendes"
-    Private Const Goncalo As String = "Gonçalo Pires Teixeira"
-    Private Const Diferenciacao As String = "A diferenciação pedagógica"
-    Private Const ApoioTutorial As String = "O apoio tutorial"
 
 #Region "Setup and helpers"
 
@@ -39,80 +25,15 @@ Public Class AvaliacaoTests
     ''' longer attending); in 2025 Gonçalo (flagged).
     ''' </summary>
     Private Shared Function Iniciar(data As TestData, login As String) As MainWindow
-        Dim w = Program.Start(data.File, login, data.File & ".downloads")
-        Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
-        Registo(Ano, 1001, True, Diferenciacao, ApoioTutorial)
-        Registo(Ano, 1002, True, Diferenciacao)
-        Registo(Ano, 1003, True, Diferenciacao)
-        Registo(Ano, 1004, False, Diferenciacao)
-        Registo(Ano, 1005, True, Diferenciacao)
-        Registo(Ano, 1006, False)
-        Registo(Ano, 1010, False, Diferenciacao)
-        w.Show()
+        Dim w = Entrar(data, login)
+        CriarProcesso(1001, {Diferenciacao, ApoioTutorial})
+        CriarProcesso(1002, {Diferenciacao})
+        CriarProcesso(1003, {Diferenciacao})
+        CriarProcesso(1004, {}, {Diferenciacao})
+        CriarProcesso(1005, {Diferenciacao})
+        CriarProcesso(1006, {})
+        CriarProcesso(1010, {}, {Diferenciacao})
         Return w
-    End Function
-
-    ''' <summary>Flags the student and saves his process with the measures, proposed and (when decidir) validated by the EMAEI.</summary>
-    Private Shared Function Registo(ano As Integer, idAluno As Integer, decidir As Boolean, ParamArray medidas As String()) As DL54_ProcessoCompleto
-        Dim s = DL54_Service.AddSinalizacaoEProcesso(ano, idAluno, 0, 1, "Teste", "127.0.0.1")
-        Dim p = DL54_Service.GetProcessoCompletoAtivo(s)
-        For Each m In medidas
-            Dim md = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = m)
-            p.Medidas.Add(New DL54_ProcessoMedidas With {.IdMedida = md.Id, .IdCategoria = md.IdCategoria, .Proposta = True, .Decidida = decidir})
-        Next
-        p.Fundamentacao = "Dificuldades na leitura."
-        DL54_Service.SaveProcessoCompleto(p, "Teste", "127.0.0.1", 1)
-        Return p
-    End Function
-
-    Private Shared Function Entrada(w As MainWindow, texto As String) As SWF.Control
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = texto).PerformClick()
-        Ui.Pump()
-        Return If(w.Content.Controls.Count = 0, Nothing, w.Content.Controls(0))
-    End Function
-
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, nome As String) As T
-        Return dono.Controls.Find(nome, True).OfType(Of T).First
-    End Function
-
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Ctl(Of SWF.Button)(dono, nome).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub ClicarCelula(dg As SWF.DataGridView, coluna As String, linha As Integer, Optional duplo As Boolean = False)
-        Dim m = GetType(SWF.DataGridView).GetMethod(If(duplo, "OnCellDoubleClick", "OnCellClick"), BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(dg, {New SWF.DataGridViewCellEventArgs(dg.Columns(coluna).Index, linha)})
-        Ui.Pump()
-    End Sub
-
-    Private Shared Function Coluna(dg As SWF.DataGridView, nome As String) As List(Of String)
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells(nome).Value)).ToList
-    End Function
-
-    Private Shared Function Linha(dg As SWF.DataGridView, nome As String) As Integer
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells("colNome").Value) = nome).Index
-    End Function
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, resposta As String)
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub Escolher(cmb As SWF.ComboBox, texto As String)
-        cmb.SelectedIndex = cmb.Items.Cast(Of Object).ToList.FindIndex(Function(i) cmb.GetItemText(i) = texto)
-        Ui.Pump()
-    End Sub
-
-    Private Shared Function Relatorio(dono As SWF.Control, nome As String) As String
-        Ctl(Of BotaoRelatorio)(dono, nome).PerformClick()
-        Ui.Pump()
-        Assert.EndsWith(".html", FileDownloads.LastPath)
-        Return Net.WebUtility.HtmlDecode(File.ReadAllText(FileDownloads.LastPath))
     End Function
 
     ''' <summary>The evaluation of measures of the header's class (8.º A unless told), opened as the user is signed in.</summary>
@@ -124,7 +45,7 @@ Public Class AvaliacaoTests
     ''' <summary>Double-clicks the student in the class grid and returns the "AVALIAR MEDIDAS" dialog.</summary>
     Private Shared Function Avaliar(ecra As DL54_MenuAvaliacao, nome As String) As DL54_JAvaliarMedidasDisciplina
         Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
-        ClicarCelula(dg, "colNome", Linha(dg, nome), duplo:=True)
+        ClicarCelula(dg, "colNome", Linha(dg, "colNome", nome), duplo:=True)
         Return Ui.Opened(Of DL54_JAvaliarMedidasDisciplina)()
     End Function
 
@@ -267,8 +188,7 @@ Public Class AvaliacaoTests
                        Assert.Equal("Não existem registos do DL54 para a turma selecionada", Ctl(Of SWF.Label)(ecra, "lblSemDados").Text)
                    End Sub)
             Ui.Run(Sub()
-                       Dim w = Program.Start(data.File, "prof", data.File & ".downloads")
-                       w.Show()
+                       Dim w = Entrar(data, "prof")
                        Escolher(w.CmbTurma, "8.º A")
                        Escolher(w.CmbDisciplina, "Inglês")
                        Dim ecra = Entrada(w, "Avaliação de medidas")
@@ -276,10 +196,9 @@ Public Class AvaliacaoTests
                        Assert.Equal({Afonso, Beatriz, Diogo}, Coluna(Ctl(Of SWF.DataGridView)(ecra, "dg"), "colNome"))
                    End Sub)
             Ui.Run(Sub()
-                       Dim w = Program.Start(data.File, "admin", data.File & ".downloads")
-                       w.Show()
+                       Dim w = Entrar(data, "admin")
                        Assert.Null(Entrada(w, "Avaliação de medidas"))
-                       Responder("selecione uma turma no cabeçalho", "OK")
+                       Responder("selecione uma turma no cabeçalho")
                    End Sub)
         End Using
     End Sub
@@ -365,9 +284,8 @@ Public Class AvaliacaoTests
                        Assert.Contains(ApoioTutorial, html)
                        Assert.Contains("<td>Português</td><td>Eficazes</td><td>Lê melhor.</td>", html)
 
-                       Dim menu = Entrada(w, "DL 54")
-                       Dim alunos = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-                       ClicarCelula(alunos, "dgColAluno", alunos.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells("dgColAluno").Value) = Afonso).Index)
+                       Dim menu = CType(Entrada(w, "DL 54"), DL54_Menu)
+                       Selecionar(menu, Afonso)
                        html = Relatorio(menu, "EB209L")
                        Assert.Equal("EB209L_4101.html", Path.GetFileName(FileDownloads.LastPath))
                        Assert.Equal(2, html.Split({"<h2>"}, StringSplitOptions.None).Length)
@@ -384,7 +302,7 @@ Public Class AvaliacaoTests
                        Dim ouvinte As New OuvinteAluno
                        ecra.Bus.Register(ouvinte)
                        Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
-                       ClicarCelula(dg, "colNome", Linha(dg, Diogo))
+                       ClicarCelula(dg, "colNome", Linha(dg, "colNome", Diogo))
                        Dim report = SessionHelper.GetFromSession().Report
                        Assert.Equal({2603, 1003, 4}, {report.FK_Matricula, report.FK_Aluno, report.FK_Turma})
                        Assert.Equal(1003, ouvinte.IdAluno)

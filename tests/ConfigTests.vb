@@ -1,61 +1,31 @@
-Imports System.Reflection
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
-Imports InovarDal
 Imports SWF = System.Windows.Forms
 
 ''' <summary>The yearly configuration (jobs C1 to C8), driven from the start's "Configuração DL 54" entry as admin.</summary>
 Public Class ConfigTests
 
     ''' <summary>Signs in as admin on the data copy, opens "Configuração DL 54" and answers the first-open message if asked.</summary>
-    Private Shared Function Abrir(data As TestData, Optional primeiraMensagem As String = Nothing) As DL54_MenuConfig
-        Dim w = Program.Start(data.File, "admin", data.File & ".downloads")
-        w.Show()
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = "Configuração DL 54").PerformClick()
-        If primeiraMensagem IsNot Nothing OrElse Ui.Opened(Of MyMsgForm)() IsNot Nothing Then Responder(If(primeiraMensagem, "não ativas"), "OK")
-        Return CType(w.Content.Controls(0), DL54_MenuConfig)
+    Private Shared Function Configuracao(data As TestData, Optional primeiraMensagem As String = Nothing) As DL54_MenuConfig
+        Dim ecra = CType(Entrada(Entrar(data, "admin", configurar:=False), "Configuração DL 54"), DL54_MenuConfig)
+        If primeiraMensagem IsNot Nothing OrElse Ui.Opened(Of MyMsgForm)() IsNot Nothing Then Responder(If(primeiraMensagem, "não ativas"))
+        Return ecra
     End Function
 
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, nome As String) As T
-        Return dono.Controls.Find(nome, True).OfType(Of T).First
+    Private Shared Function GrelhaMedidas(ecra As DL54_MenuConfig) As SWF.DataGridView
+        Return Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg")
     End Function
 
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Ctl(Of SWF.Button)(dono, nome).PerformClick()
-    End Sub
-
-    ''' <summary>Clicks the cell of the column in the row whose column colTexto shows texto.</summary>
-    Private Shared Sub ClicarCelula(dg As SWF.DataGridView, coluna As String, colTexto As String, texto As String)
-        Dim r = Linha(dg, colTexto, texto)
-        Dim m = GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(dg, {New SWF.DataGridViewCellEventArgs(dg.Columns(coluna).Index, r.Index)})
-    End Sub
-
-    Private Shared Function Linha(dg As SWF.DataGridView, coluna As String, texto As String) As SWF.DataGridViewRow
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells(coluna).Value) = texto)
-    End Function
-
-    Private Shared Function Coluna(dg As SWF.DataGridView, nome As String) As List(Of String)
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells(nome).Value)).ToList
-    End Function
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, resposta As String)
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
-        Ui.Pump()
+    ''' <summary>Activates the measure "As acomodações curriculares" and shows the tab of its sub-measures.</summary>
+    Private Shared Sub AtivarAcomodacoes(ecra As DL54_MenuConfig)
+        ClicarCelula(GrelhaMedidas(ecra), "dgColAtiva", Linha(GrelhaMedidas(ecra), "dgColDescr", "As acomodações curriculares"))
+        Ctl(Of SWF.TabControl)(ecra, "tabControl").SelectedIndex = 1
     End Sub
 
     <Fact>
     Public Sub C1_FirstOpenOfTheYearSeedsTheOfficialMeasuresInactive()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data, "As medidas oficiais e as acomodações curriculares foram disponibilizadas com o estado de não ativas.")
-                       Dim dg = Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg")
+                       Dim ecra = Configuracao(data, "As medidas oficiais e as acomodações curriculares foram disponibilizadas com o estado de não ativas.")
+                       Dim dg = GrelhaMedidas(ecra)
                        Assert.Equal(15, dg.Rows.Count)
                        Assert.Equal({"Universal", "Seletiva", "Adicional"}, Coluna(dg, "dgColCateg").Distinct)
                        Assert.All(Coluna(dg, "dgColAtiva"), Sub(v) Assert.Equal("False", v))
@@ -71,9 +41,9 @@ Public Class ConfigTests
     Public Sub C2_MeasuresAreActivatedAddedEditedMovedAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim gestor = Ctl(Of DL54_GestorMedidas)(Abrir(data), "menuMedidas")
+                       Dim gestor = Ctl(Of DL54_GestorMedidas)(Configuracao(data), "menuMedidas")
                        Dim dg = Ctl(Of SWF.DataGridView)(gestor, "dg")
-                       ClicarCelula(dg, "dgColAtiva", "dgColDescr", "O apoio tutorial")
+                       ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "O apoio tutorial"))
                        Assert.True(Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = 2026 AndAlso x.Descricao = "O apoio tutorial").Ativa)
 
                        Clicar(gestor, "btnAdd")
@@ -81,17 +51,17 @@ Public Class ConfigTests
                        Assert.Equal("Adicionar medida", dlg.Text)
                        Ctl(Of SWF.ComboBox)(dlg, "cmbCategorias").SelectedIndex = -1
                        Clicar(dlg, "btnSave")
-                       Responder("Tem de escolher uma categoria." & Environment.NewLine & "Tem de definir a descrição da medida.", "OK")
+                       Responder("Tem de escolher uma categoria." & Environment.NewLine & "Tem de definir a descrição da medida.")
                        Ctl(Of SWF.ComboBox)(dlg, "cmbCategorias").SelectedValue = DL54_Categoria.Seletivas.Id
                        Ctl(Of SWF.TextBox)(dlg, "txtDescricao").Text = "O apoio tutorial "
                        Clicar(dlg, "btnSave")
-                       Responder("Não é possível criar a medida por já existir outra com a mesma descrição.", "OK")
+                       Responder("Não é possível criar a medida por já existir outra com a mesma descrição.")
                        Ctl(Of SWF.TextBox)(dlg, "txtDescricao").Text = "Tutoria entre pares"
                        Clicar(dlg, "btnSave")
                        Assert.True(dlg.IsDisposed)
-                       Assert.Equal("Seletiva", CStr(Linha(dg, "dgColDescr", "Tutoria entre pares").Cells("dgColCateg").Value))
+                       Assert.Equal("Seletiva", CStr(dg.Rows(Linha(dg, "dgColDescr", "Tutoria entre pares")).Cells("dgColCateg").Value))
 
-                       ClicarCelula(dg, "dgColEdit", "dgColDescr", "Tutoria entre pares")
+                       ClicarCelula(dg, "dgColEdit", Linha(dg, "dgColDescr", "Tutoria entre pares"))
                        dlg = Ui.Opened(Of DL54_JAddMedidaOuAcomodacao)()
                        Assert.Equal("Editar medida", dlg.Text)
                        Ctl(Of SWF.TextBox)(dlg, "txtDescricao").Text = "Tutoria entre pares na turma"
@@ -99,12 +69,12 @@ Public Class ConfigTests
                        Dim seletivas = Function() Coluna(dg, "dgColDescr").Skip(5).Take(6).ToList
                        Assert.Equal("Tutoria entre pares na turma", seletivas().Last)
 
-                       ClicarCelula(dg, "dgColUp", "dgColDescr", "Tutoria entre pares na turma")
+                       ClicarCelula(dg, "dgColUp", Linha(dg, "dgColDescr", "Tutoria entre pares na turma"))
                        Assert.Equal("Tutoria entre pares na turma", seletivas()(4))
-                       ClicarCelula(dg, "dgColDown", "dgColDescr", "Tutoria entre pares na turma")
+                       ClicarCelula(dg, "dgColDown", Linha(dg, "dgColDescr", "Tutoria entre pares na turma"))
                        Assert.Equal("Tutoria entre pares na turma", seletivas()(5))
 
-                       ClicarCelula(dg, "dgColDelete", "dgColDescr", "Tutoria entre pares na turma")
+                       ClicarCelula(dg, "dgColDelete", Linha(dg, "dgColDescr", "Tutoria entre pares na turma"))
                        Responder("Tem a certeza que pretende eliminar a medida selecionada e submedidas associadas?", "Sim")
                        Assert.DoesNotContain("Tutoria entre pares na turma", Coluna(dg, "dgColDescr"))
                        Assert.Equal(15, DL54_MedidasService.Load(2026).Count)
@@ -116,9 +86,8 @@ Public Class ConfigTests
     Public Sub C3_SubMeasureIsAddedInANewSectionAndToggled()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
-                       ClicarCelula(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg"), "dgColAtiva", "dgColDescr", "As acomodações curriculares")
-                       Ctl(Of SWF.TabControl)(ecra, "tabControl").SelectedIndex = 1
+                       Dim ecra = Configuracao(data)
+                       AtivarAcomodacoes(ecra)
                        Dim gestor = Ctl(Of DL54_GestorAcomodacoes)(ecra, "menuAcomodacoes")
                        Assert.Equal("Universal - As acomodações curriculares", Ctl(Of SWF.ComboBox)(gestor, "cmbMedidas").Text)
 
@@ -141,10 +110,10 @@ Public Class ConfigTests
                        Clicar(dlg, "btnSave")
 
                        Dim dg = Ctl(Of SWF.DataGridView)(gestor, "dg")
-                       Dim r = Linha(dg, "dgColDescr", "Tutoria entre pares")
+                       Dim r = dg.Rows(Linha(dg, "dgColDescr", "Tutoria entre pares"))
                        Assert.Equal({"Apoios em sala de aula", "Tutoria entre pares", "True", "True"}, {0, 1, 2, 3}.Select(Function(i) CStr(r.Cells(i).Value)))
-                       ClicarCelula(dg, "colEMAEI", "dgColDescr", "Tutoria entre pares")
-                       ClicarCelula(dg, "dgColAtiva", "dgColDescr", "Tutoria entre pares")
+                       ClicarCelula(dg, "colEMAEI", Linha(dg, "dgColDescr", "Tutoria entre pares"))
+                       ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "Tutoria entre pares"))
                        Dim e = Store.Dados.MedidasDL54.Single(Function(x) x.Descricao = "Tutoria entre pares")
                        Assert.False(e.DisponivelDocentes OrElse e.Ativa)
                        Assert.Equal("Apoios em sala de aula", Store.Dados.SeccoesDL54.Single(Function(x) x.Id = e.IdCategoria).Descricao)
@@ -157,9 +126,8 @@ Public Class ConfigTests
     Public Sub C4_SectionsAreAddedToggledMovedEditedAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
-                       ClicarCelula(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg"), "dgColAtiva", "dgColDescr", "As acomodações curriculares")
-                       Ctl(Of SWF.TabControl)(ecra, "tabControl").SelectedIndex = 1
+                       Dim ecra = Configuracao(data)
+                       AtivarAcomodacoes(ecra)
                        Clicar(Ctl(Of DL54_GestorAcomodacoes)(ecra, "menuAcomodacoes"), "btnConfigSeccoes")
                        Dim seccoes = Ui.Opened(Of DL54_JAcomodacoesSeccoesConfig)()
                        Dim dg = Ctl(Of SWF.DataGridView)(seccoes, "dg")
@@ -170,22 +138,22 @@ Public Class ConfigTests
                                            Clicar(f, "btnSave")
                                        End Sub
                        adicionar(" ")
-                       Responder("Tem de definir a descrição.", "OK")
+                       Responder("Tem de definir a descrição.")
                        adicionar("Acomodações curriculares")
-                       Responder("Já existe uma secção com a mesma descrição.", "OK")
+                       Responder("Já existe uma secção com a mesma descrição.")
                        adicionar("Apoios em sala de aula")
                        Assert.Equal({"Acomodações curriculares", "Adaptações ao processo de avaliação", "Apoios em sala de aula"}, Coluna(dg, "dgColDescr"))
 
-                       ClicarCelula(dg, "dgColAtiva", "dgColDescr", "Adaptações ao processo de avaliação")
+                       ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "Adaptações ao processo de avaliação"))
                        Assert.Equal(10, Store.Dados.MedidasDL54.Where(Function(x) x.AnoLetivo = 2026 AndAlso x.Ativa AndAlso If(x.CodigoOficial, "").StartsWith("SEC_ADAPTACOES_AVALIACAO")).Count)
-                       ClicarCelula(dg, "dgColUp", "dgColDescr", "Apoios em sala de aula")
+                       ClicarCelula(dg, "dgColUp", Linha(dg, "dgColDescr", "Apoios em sala de aula"))
                        Assert.Equal("Apoios em sala de aula", Coluna(dg, "dgColDescr")(1))
-                       ClicarCelula(dg, "dgColEdit", "dgColDescr", "Apoios em sala de aula")
+                       ClicarCelula(dg, "dgColEdit", Linha(dg, "dgColDescr", "Apoios em sala de aula"))
                        Dim editar = Ui.Opened(Of DL54_JAcomodacoesSeccoesAddEdit)()
                        Assert.Equal("Editar secção", editar.Text)
                        Ctl(Of SWF.TextBox)(editar, "txtDescricao").Text = "Apoios na sala de aula"
                        Clicar(editar, "btnSave")
-                       ClicarCelula(dg, "dgColDelete", "dgColDescr", "Apoios na sala de aula")
+                       ClicarCelula(dg, "dgColDelete", Linha(dg, "dgColDescr", "Apoios na sala de aula"))
                        Responder("Tem a certeza que pretende eliminar a secção selecionada e as respetivas submedidas?", "Sim")
                        Assert.Equal({"Acomodações curriculares", "Adaptações ao processo de avaliação"}, Coluna(dg, "dgColDescr"))
                        Assert.DoesNotContain(Store.Dados.SeccoesDL54, Function(x) x.Descricao = "Apoios na sala de aula")
@@ -197,7 +165,7 @@ Public Class ConfigTests
     Public Sub C5_EmaeiCoordinatorAndMemberAreAddedWithoutOverlapAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
+                       Dim ecra = Configuracao(data)
                        Ctl(Of SWF.TabControl)(ecra, "tabControl").SelectedIndex = 2
                        Dim coord = Ctl(Of DL54_ControlEquipaEMAEI)(ecra, "ctrCoordEMAEI"), membros = Ctl(Of DL54_ControlEquipaEMAEI)(ecra, "ctrEMAEI")
                        Assert.Equal("Coordenador da EMAEI, em 2026/27", Ctl(Of SWF.GroupBox)(coord, "grpEMAEI").Text)
@@ -211,17 +179,18 @@ Public Class ConfigTests
                                        End Sub
                        adicionar(coord, 2, #2026-09-01#, #2027-02-28#)
                        adicionar(coord, 3, #2027-01-01#, #2027-08-31#)
-                       Responder("As datas selecionadas estão em conflito com datas de elementos já atribuídos", "OK")
+                       Responder("As datas selecionadas estão em conflito com datas de elementos já atribuídos")
                        Ui.Opened(Of DL54_JEquipaEMAEI)().Close()
                        adicionar(coord, 3, #2027-03-01#, #2027-08-31#)
                        adicionar(membros, 3, #2026-09-01#, #2027-08-31#)
                        Assert.Equal({"Sofia Almeida Costa", "Rui Manuel Tavares"}, Coluna(Ctl(Of SWF.DataGridView)(coord, "dg"), "colNome"))
                        Assert.Equal({"Sofia Almeida Costa"}, Coluna(Ctl(Of SWF.DataGridView)(membros, "dg"), "colNome"))
-                       Assert.Equal("01/09/2026", CStr(Linha(Ctl(Of SWF.DataGridView)(membros, "dg"), "colNome", "Sofia Almeida Costa").Cells("colInicio").Value))
+                       Assert.Equal("01/09/2026", Coluna(Ctl(Of SWF.DataGridView)(membros, "dg"), "colInicio").Single)
 
-                       ClicarCelula(Ctl(Of SWF.DataGridView)(coord, "dg"), "colDelete", "colNome", "Sofia Almeida Costa")
+                       Dim dgCoord = Ctl(Of SWF.DataGridView)(coord, "dg")
+                       ClicarCelula(dgCoord, "colDelete", Linha(dgCoord, "colNome", "Sofia Almeida Costa"))
                        Responder("Deseja remover o registo?", "Sim")
-                       Assert.Equal({"Rui Manuel Tavares"}, Coluna(Ctl(Of SWF.DataGridView)(coord, "dg"), "colNome"))
+                       Assert.Equal({"Rui Manuel Tavares"}, Coluna(dgCoord, "colNome"))
                        Assert.Equal({"2:True", "3:False"}, Store.Dados.EquipaEMAEI.Where(Function(x) x.AnoLetivo = 2026).Select(Function(x) x.IdUtilizador & ":" & x.Coordenador))
                    End Sub)
         End Using
@@ -231,16 +200,16 @@ Public Class ConfigTests
     Public Sub C6_SignatureNeedsRoleAndNameAndIsSaved()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
+                       Dim ecra = Configuracao(data)
                        Ctl(Of SWF.TabControl)(ecra, "tabControl").SelectedIndex = 2
                        Dim cargo = Ctl(Of SWF.ComboBox)(ecra, "cmbAssinaturasCargo"), nome = Ctl(Of SWF.TextBox)(ecra, "txtAssinaturasNome")
                        Assert.Equal("", cargo.Text)
                        nome.Text = "Ana Paula Moura"
                        Clicar(ecra, "btnSaveAssinaturas")
-                       Responder("Não selecionou o cargo", "OK")
+                       Responder("Não selecionou o cargo")
                        cargo.SelectedValue = "O Diretor Pedagógico"
                        Clicar(ecra, "btnSaveAssinaturas")
-                       Responder("Assinaturas gravadas com sucessso", "OK")
+                       Responder("Assinaturas gravadas com sucessso")
                        Dim a = DL54_ConfigService.AssinaturasGet(2026)
                        Assert.Equal({"O Diretor Pedagógico", "Ana Paula Moura"}, {a.Cargo, a.Nome})
 
@@ -254,21 +223,21 @@ Public Class ConfigTests
     Public Sub C7_LastYearsConfigurationIsAppliedAndTheScreenReloads()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
+                       Dim ecra = Configuracao(data)
                        Clicar(ecra, "btnRecuperar")
                        Dim dlg = Ui.Opened(Of DL54_JRecuperarConfig)()
                        Clicar(dlg, "btnConfirm")
-                       Responder("Tem de escolher pelo menos uma das configurações a aplicar.", "OK")
+                       Responder("Tem de escolher pelo menos uma das configurações a aplicar.")
                        Assert.False(dlg.IsDisposed)
                        Ctl(Of SWF.CheckBox)(dlg, "chkAcomodacoes").Checked = True
                        Assert.True(Ctl(Of SWF.CheckBox)(dlg, "chkMedidas").Checked)
                        Ctl(Of SWF.CheckBox)(dlg, "chkEMAEI").Checked = True
                        Clicar(dlg, "btnConfirm")
-                       Responder("Foram aplicadas as configurações do ano letivo 2025/26 (medidas, submedidas, equipa EMAEI).", "OK")
+                       Responder("Foram aplicadas as configurações do ano letivo 2025/26 (medidas, submedidas, equipa EMAEI).")
                        Assert.True(dlg.IsDisposed)
                        Assert.Null(Ui.Opened(Of MyMsgForm)())
 
-                       Dim medidas = Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg")
+                       Dim medidas = GrelhaMedidas(ecra)
                        Assert.Equal(16, medidas.Rows.Count)
                        Assert.All(Coluna(medidas, "dgColAtiva"), Sub(v) Assert.Equal("True", v))
                        Assert.Equal("Apoio ao estudo em sala de estudo", Coluna(medidas, "dgColDescr")(5))
@@ -287,8 +256,9 @@ Public Class ConfigTests
     Public Sub C8_ChangeLogListsTheChangesAndExportsThemToExcel()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Abrir(data)
-                       ClicarCelula(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_GestorMedidas)(ecra, "menuMedidas"), "dg"), "dgColAtiva", "dgColDescr", "O apoio tutorial")
+                       Dim ecra = Configuracao(data)
+                       Dim medidas = GrelhaMedidas(ecra)
+                       ClicarCelula(medidas, "dgColAtiva", Linha(medidas, "dgColDescr", "O apoio tutorial"))
                        Clicar(ecra, "btnLogs")
                        Dim viewer = Ui.Opened(Of DL54_JLogViewer)()
                        Dim dg = Ctl(Of SWF.DataGridView)(viewer, "dg")
@@ -309,15 +279,10 @@ Public Class ConfigTests
         End Using
     End Sub
 
-    Private Shared Sub AbrirDados(data As TestData)
-        Store.Open(data.File)
-        SessionHelper.IniciarSessao("admin")
-    End Sub
-
     <Fact>
     Public Sub DefaultsGiveTheYearTheOfficialRowsOnceInactiveAsSeededFor2025()
         Using data As New TestData()
-            AbrirDados(data)
+            AbrirDados(data, "admin")
             DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(2026, False, "Helena", "::1")
             DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(2026, False, "Helena", "::1")
             Dim forma = Function(ano As Integer) Store.Dados.MedidasDL54.Where(Function(x) x.AnoLetivo = ano AndAlso x.Oficial).
@@ -334,7 +299,7 @@ Public Class ConfigTests
     <Fact>
     Public Sub RecuperarDeAnoCopiesOnceMovesTheTeamDatesAndRefusesAnEmptyYear()
         Using data As New TestData()
-            AbrirDados(data)
+            AbrirDados(data, "admin")
             Dim r = DL54_ConfigService.RecuperarDeAno(False, 2024, 2025, True, True, False, "Helena", "::1")
             Assert.Equal("O ano letivo 2024/25 não tem medidas configuradas.", r.Message)
             Assert.False(r.IsValid)
@@ -354,7 +319,7 @@ Public Class ConfigTests
     <Fact>
     Public Sub EmaeiRightsFollowTodaysTeamAndSavedEntriesGetTheirId()
         Using data As New TestData()
-            AbrirDados(data)
+            AbrirDados(data, "admin")
             Dim membro As New DL54_EquipaEMAEI(0, 3, Today.AddDays(-1), Today.AddDays(1), False)
             DL54_EquipaEMAEIService.SaveEquipaEMAEI(membro, 2026, "Helena", "::1")
             DL54_EquipaEMAEIService.SaveEquipaEMAEI(New DL54_EquipaEMAEI(0, 2, Today, Today, True), 2026, "Helena", "::1")
@@ -370,7 +335,7 @@ Public Class ConfigTests
     <Fact>
     Public Sub DeletingAMeasureTakesItsSectionsAndSubMeasuresAndDuplicatesIgnoreCaseAndSpaces()
         Using data As New TestData()
-            AbrirDados(data)
+            AbrirDados(data, "admin")
             Assert.True(DL54_MedidasService.ExisteMedida(2025, DL54_Categoria.Universais.Id, " apoio ao estudo em sala de estudo "))
             Assert.False(DL54_MedidasService.ExisteMedida(2025, DL54_Categoria.Seletivas.Id, "Apoio ao estudo em sala de estudo"))
             Assert.True(DL54_AcomodacoesService.ExisteSubMedida(2025, 2, 2, "pausas vigiadas"))

@@ -1,88 +1,16 @@
-Imports System.Reflection
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
-Imports InovarDal
-Imports InovarDal.IdentOrmModel
 Imports SWF = System.Windows.Forms
 
 ''' <summary>The list of flagged students and the student's measures (jobs A1–A5, A11, B1–B5, B11), from the start's "DL 54" entry.</summary>
 Public Class MenuTests
 
-    Private Const Ano As Integer = 2026
-
 #Region "Helpers"
-
-    ''' <summary>Signs in on the data copy (configuring 2026 as 2025 was, unless told not to) and opens "DL 54".</summary>
-    Private Shared Function Abrir(data As TestData, login As String, Optional configurar As Boolean = True) As DL54_Menu
-        Dim w = Program.Start(data.File, login, data.File & ".downloads")
-        If configurar AndAlso Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
-        End If
-        w.Show()
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = "DL 54").PerformClick()
-        Ui.Pump()
-        Return CType(w.Content.Controls(0), DL54_Menu)
-    End Function
-
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
-        If nome IsNot Nothing Then Return dono.Controls.Find(nome, True).OfType(Of T).First
-        Return Todos(dono).OfType(Of T).First
-    End Function
-
-    Private Shared Iterator Function Todos(c As SWF.Control) As IEnumerable(Of SWF.Control)
-        For Each f As SWF.Control In c.Controls
-            Yield f
-            For Each n In Todos(f)
-                Yield n
-            Next
-        Next
-    End Function
-
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Ctl(Of SWF.Button)(dono, nome).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub ClicarCelula(dg As SWF.DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
-        Dim m = GetType(SWF.DataGridView).GetMethod(If(duplo, "OnCellDoubleClick", "OnCellClick"), BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
-        Ui.Pump()
-    End Sub
-
-    ''' <summary>The index of the first row whose cell in the column contains texto.</summary>
-    Private Shared Function Linha(dg As SWF.DataGridView, texto As String, Optional coluna As Integer = 0) As Integer
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells(coluna).Value).Contains(texto)).Index
-    End Function
-
-    Private Shared Function Alunos(menu As DL54_Menu) As List(Of String)
-        Return Ctl(Of SWF.DataGridView)(menu, "dgAlunos").Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList
-    End Function
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, resposta As String)
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
-        Ui.Pump()
-    End Sub
 
     ''' <summary>Flags the students (by name) through "Sinalizar aluno" and the class's list.</summary>
     Private Shared Sub Sinalizar(menu As DL54_Menu, ParamArray nomes As String())
         Clicar(menu, "btnSinalizar")
         Dim dlg = Ui.Opened(Of JSelecionaAlunos)()
-        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "DGSeleccaoAluno")
-        For Each n In nomes
-            dg.Rows(Linha(dg, n, 2)).Cells(0).Value = True
-        Next
+        Marcar(Ctl(Of SWF.DataGridView)(dlg, "DGSeleccaoAluno"), 2, nomes)
         Clicar(dlg, "btnConfirm")
-    End Sub
-
-    Private Shared Sub Selecionar(menu As DL54_Menu, nome As String)
-        Dim dg = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-        ClicarCelula(dg, 1, Linha(dg, nome, 1))
     End Sub
 
     Private Shared Function Medidas(menu As DL54_Menu) As DL54_AlunoMedidas
@@ -90,31 +18,16 @@ Public Class MenuTests
     End Function
 
     ''' <summary>Ticks (or unticks) the measure's proposal (coluna 1) or EMAEI decision (coluna 2) in its category's grid.</summary>
-    Private Shared Sub Marcar(menu As DL54_Menu, grid As String, medida As String, coluna As Integer)
+    Private Shared Sub Assinalar(menu As DL54_Menu, grid As String, medida As String, coluna As Integer)
         Dim dg = Ctl(Of SWF.DataGridView)(Medidas(menu), grid)
-        ClicarCelula(dg, coluna, Linha(dg, medida))
+        ClicarCelula(dg, coluna, Linha(dg, 0, medida))
     End Sub
-
-    Private Shared Function Processo(nomeAluno As String) As ProcessoDL54
-        Dim a = Store.Dados.Alunos.Single(Function(x) x.Nome = nomeAluno)
-        Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = a.Id AndAlso x.AnoLetivo = Ano)
-        Return Store.Dados.ProcessosDL54.Single(Function(x) x.IdSinalizacao = s.Id AndAlso x.Ativo)
-    End Function
 
     Private Shared Function MedidasGuardadas(nomeAluno As String) As List(Of ProcessoMedidaDL54)
         Dim id = Processo(nomeAluno).Id
         Return Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = id).ToList
     End Function
 
-    Private Shared Function IdMedida(descricao As String) As Integer
-        Return Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = descricao).Id
-    End Function
-
-    Private Const Afonso As String = "Afonso Miguel Santos"
-    Private Const Beatriz As String = "Beatriz Lopes Martins"
-    Private Const Diogo As String = "Diogo Filipe Carvalho"
-    Private Const Diferenciacao As String = "A diferenciação pedagógica"
-    Private Const ApoioTutorial As String = "O apoio tutorial"
     Private Const Significativas As String = "As adaptações curriculares significativas"
 
     ''' <summary>As dt, flags Afonso and Beatriz and proposes a universal and a selective measure for Afonso, with reasons.</summary>
@@ -122,8 +35,8 @@ Public Class MenuTests
         Dim menu = Abrir(data, "dt")
         Sinalizar(menu, Afonso, Beatriz)
         Selecionar(menu, Afonso)
-        Marcar(menu, "dgUniversais", Diferenciacao, 1)
-        Marcar(menu, "dgSeletivas", ApoioTutorial, 1)
+        Assinalar(menu, "dgUniversais", Diferenciacao, 1)
+        Assinalar(menu, "dgSeletivas", ApoioTutorial, 1)
         Ctl(Of SWF.TextBox)(Medidas(menu), "txtFundamentacao").Text = "Dificuldades na leitura."
         Clicar(menu, "btnSave")
         Return menu
@@ -147,7 +60,7 @@ Public Class MenuTests
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1006, 0, 1, "Teste", "")
                        Clicar(menu, "btnRefresh")
-                       Assert.Equal({Afonso, "Carolina Neves Batista"}, Alunos(menu))
+                       Assert.Equal({Afonso, Carolina}, Alunos(menu))
                        Assert.Equal("Alunos: 2", Ctl(Of SWF.Label)(menu, "lblTotal").Text)
                    End Sub)
         End Using
@@ -162,12 +75,12 @@ Public Class MenuTests
                        Dim dlg = Ui.Opened(Of JSelecionaAlunos)()
                        Assert.Equal(5, Ctl(Of SWF.DataGridView)(dlg, "DGSeleccaoAluno").Rows.Count)
                        Clicar(dlg, "btnConfirm")
-                       Responder("Não selecionou nenhum aluno.", "OK")
+                       Responder("Não selecionou nenhum aluno.")
                        dlg.Close()
 
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1003, 12, 3, "Outro utilizador", "")
                        Sinalizar(menu, Afonso, Beatriz, Diogo)
-                       Responder("Os alunos seguintes já estão sinalizados:" & Environment.NewLine & Diogo, "OK")
+                       Responder("Os alunos seguintes já estão sinalizados:" & Environment.NewLine & Diogo)
                        Assert.Equal({Beatriz, Afonso}, Alunos(menu))
                        Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = 1001 AndAlso x.AnoLetivo = Ano)
                        Assert.Equal({13, 4}, {s.IdProfessorProposta, s.IdUtilizadorProposta})
@@ -200,7 +113,7 @@ Public Class MenuTests
                        Ctl(Of SWF.TextBox)(pesquisa).Text = ""
 
                        Dim chkRTP = Ctl(Of SWF.CheckBox)(menu, "chkRTP")
-                       GetType(SWF.Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(chkRTP, {EventArgs.Empty})
+                       Clicar(chkRTP)
                        Assert.True(chkRTP.Checked)
                        Assert.Equal({Afonso}, Alunos(menu))
                        Dim filtro = Ctl(Of SWF.ComboBox)(menu, "cmbFiltroRTP")
@@ -234,7 +147,7 @@ Public Class MenuTests
             Ui.Run(Sub()
                        Dim menu = SinalizarEPropor(data)
                        Dim dg = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-                       ClicarCelula(dg, 3, Linha(dg, Beatriz, 1))
+                       ClicarCelula(dg, 3, Linha(dg, 1, Beatriz))
                        Responder("Eliminar o registo relativo a medidas de suporte à aprendizagem e à inclusão, do aluno " & Beatriz & "?", "Sim")
                        Assert.Equal({Afonso}, Alunos(menu))
                        Assert.False(DL54_Service.ExisteSinalizacao(1002, Ano))
@@ -242,7 +155,7 @@ Public Class MenuTests
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "admin")
                        Dim dg = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-                       ClicarCelula(dg, 3, Linha(dg, Afonso, 1))
+                       ClicarCelula(dg, 3, Linha(dg, 1, Afonso))
                        Responder("Deseja eliminar todos os registos relativos a medidas de suporte à aprendizagem e à inclusão, do aluno " & Afonso & "?", "Sim")
                        Assert.Empty(Alunos(menu))
                        Assert.Empty(Store.Dados.SinalizacoesDL54.Where(Function(x) x.AnoLetivo = Ano))
@@ -311,11 +224,11 @@ Public Class MenuTests
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "emaei")
                        Selecionar(menu, Afonso)
-                       Marcar(menu, "dgUniversais", Diferenciacao, 2)
-                       Marcar(menu, "dgSeletivas", ApoioTutorial, 2)
-                       Marcar(menu, "dgAdicionais", Significativas, 2)
+                       Assinalar(menu, "dgUniversais", Diferenciacao, 2)
+                       Assinalar(menu, "dgSeletivas", ApoioTutorial, 2)
+                       Assinalar(menu, "dgAdicionais", Significativas, 2)
                        Clicar(menu, "btnSave")
-                       Responder("É necessário preencher ""Razões que determinaram a insuficiência das medidas universais e seletivas"".", "OK")
+                       Responder("É necessário preencher ""Razões que determinaram a insuficiência das medidas universais e seletivas"".")
                        Assert.False(MedidasGuardadas(Afonso).Any(Function(x) x.Decidida))
                        Ctl(Of SWF.TextBox)(Medidas(menu), "txtInsuficienciaMedidas").Text = "As medidas seletivas não bastaram."
                        Clicar(menu, "btnSave")
@@ -325,7 +238,7 @@ Public Class MenuTests
                        Dim menu = Abrir(data, "emaei")
                        Selecionar(menu, Afonso)
                        Dim dg = Ctl(Of SWF.DataGridView)(Medidas(menu), "dgAdicionais")
-                       Assert.Equal(True, dg.Rows(Linha(dg, Significativas)).Cells(2).Value)
+                       Assert.Equal(True, dg.Rows(Linha(dg, 0, Significativas)).Cells(2).Value)
                        Assert.Equal(3, MedidasGuardadas(Afonso).Where(Function(x) x.Decidida AndAlso x.DataValidacao = Today).Count)
                        Assert.Equal("As medidas seletivas não bastaram.", Processo(Afonso).IneficienciaMedidas)
                    End Sub)
@@ -337,7 +250,7 @@ Public Class MenuTests
         Using data As New TestData()
             Ui.Run(Sub()
                        SinalizarEPropor(data)
-                       MedidasGuardadas(Afonso).Single(Function(x) x.IdMedida = IdMedida(Diferenciacao)).Decidida = True
+                       MedidasGuardadas(Afonso).Single(Function(x) x.IdMedida = Medida(Diferenciacao).Id).Decidida = True
                        Store.Dados.RelatoriosDL54.Add(New RelatorioDL54 With {.Id = 1, .IdProcesso = Processo(Afonso).Id, .Tipo = DL54_TipoQuestionario.RTP})
                        Store.Save()
                    End Sub)
@@ -349,7 +262,7 @@ Public Class MenuTests
                        Clicar(Medidas(menu), "btnUnblock")
                        Responder("Prosseguir com a edição?", "Sim")
                        Assert.False(Medidas(menu).IsReadOnly)
-                       Marcar(menu, "dgUniversais", "O enriquecimento curricular", 2)
+                       Assinalar(menu, "dgUniversais", "O enriquecimento curricular", 2)
                        Clicar(menu, "btnSave")
                        Responder("A alteração das medidas vai resultar na perda permanente dos seguintes relatórios: RTP.", "Sim")
                        Assert.Empty(Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = Processo(Afonso).Id))
@@ -378,7 +291,7 @@ Public Class MenuTests
                        Clicar(fund, "btnPropostasFundamentacao")
                        Dim dlg = Ui.Opened(Of DL54_JPropostasFundamentacao)()
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
-                       Assert.Equal({"Português", "Matemática"}, dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                       Assert.Equal({"Português", "Matemática"}, Coluna(dg, 1))
                        ClicarCelula(dg, 0, 1)
                        Clicar(dlg, "btnSelecionar")
                        Assert.Equal("Não resolve problemas.", Ctl(Of SWF.TextBox)(fund, "txtFundamentacao").Text)
@@ -393,13 +306,13 @@ Public Class MenuTests
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
                        Sinalizar(menu, Afonso)
-                       Dim acomodacoes = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = "As acomodações curriculares")
+                       Dim acomodacoes = Medida("As acomodações curriculares")
                        Dim subMedida = Store.Dados.MedidasDL54.First(Function(x) x.IdMedidaParent = acomodacoes.Id)
                        Store.Dados.SubMedidasAlunoDL54.Add(New SubMedidaAlunoDL54 With {.Id = 1, .AnoLetivo = Ano, .IdAluno = 1001, .App = InovarMais.Core.Shared.AppItem.EMAEI,
                            .IdMatricula = 2601, .IdTurma = 4, .IdDisciplina = 1, .IdSubMedida = subMedida.Id, .IdProfessor = 13, .Data = Today})
                        Selecionar(menu, Afonso)
                        Dim dg = Ctl(Of SWF.DataGridView)(Medidas(menu), "dgUniversais")
-                       Dim r = Linha(dg, "As acomodações curriculares *")
+                       Dim r = Linha(dg, 0, "As acomodações curriculares *")
                        Assert.True(dg.Rows(r).Cells(1).ReadOnly)
                        ClicarCelula(dg, 0, r, duplo:=True)
                        Dim f = Ui.Opened(Of MyMsgForm)()
@@ -413,13 +326,13 @@ Public Class MenuTests
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = SinalizarEPropor(data)
-                       Marcar(menu, "dgSeletivas", "O apoio psicopedagógico", 2)
+                       Assinalar(menu, "dgSeletivas", "O apoio psicopedagógico", 2)
                        Clicar(menu, "btnSave")
                        Responder("ATENÇÃO: " & Environment.NewLine & "Este aluno não tem medidas de nível inferior (universais) assinaladas.", "Não")
                        Assert.Equal(2, MedidasGuardadas(Afonso).Count)
                        Clicar(menu, "btnSave")
                        Responder("Prosseguir?", "Sim")
-                       Assert.True(MedidasGuardadas(Afonso).Single(Function(x) x.IdMedida = IdMedida("O apoio psicopedagógico")).Decidida)
+                       Assert.True(MedidasGuardadas(Afonso).Single(Function(x) x.IdMedida = Medida("O apoio psicopedagógico").Id).Decidida)
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.Descricao = "Medida ""O apoio psicopedagógico"" (seletiva): validada pela EMAEI.")
                    End Sub)
         End Using
@@ -432,8 +345,7 @@ Public Class MenuTests
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "prof")
                        Assert.Empty(Alunos(menu))
-                       Sinalizar(menu, Afonso, Diogo)
-                       Responder("Os alunos seguintes já estão sinalizados:" & Environment.NewLine & Afonso, "OK")
+                       Sinalizar(menu, Diogo)
                        Assert.Equal({Diogo}, Alunos(menu))
                    End Sub)
             Ui.Run(Sub() Assert.Equal({Diogo}, Alunos(Abrir(data, "prof"))))
@@ -460,16 +372,16 @@ Public Class MenuTests
         Using data As New TestData()
             Ui.Run(Sub()
                        SinalizarEPropor(data)
-                       Dim medida = Function(descricao As String, decidida As Boolean) New DL54_ProcessoMedidas With {
-                           .IdMedida = IdMedida(descricao), .IdCategoria = Store.Dados.MedidasDL54.Single(Function(x) x.Id = IdMedida(descricao)).IdCategoria, .Decidida = decidida}
+                       Dim m = Function(descricao As String, decidida As Boolean) New DL54_ProcessoMedidas With {
+                           .IdMedida = Medida(descricao).Id, .IdCategoria = Medida(descricao).IdCategoria, .Decidida = decidida}
                        Dim estado = Function(l As DL54_ProcessoMedidas())
                                         Dim e = DL54_Service.VerificaEstadoProcessoMedidas(Ano, l.ToList)
                                         Return e.RTP & "," & e.PEI & "," & e.PIT
                                     End Function
-                       Assert.Equal("False,False,False", estado({medida(Diferenciacao, True), medida(ApoioTutorial, False)}))
-                       Assert.Equal("True,False,False", estado({medida(ApoioTutorial, True)}))
-                       Assert.Equal("True,True,False", estado({medida(Significativas, True)}))
-                       Assert.Equal("True,False,True", estado({medida("O plano individual de transição", True)}))
+                       Assert.Equal("False,False,False", estado({m(Diferenciacao, True), m(ApoioTutorial, False)}))
+                       Assert.Equal("True,False,False", estado({m(ApoioTutorial, True)}))
+                       Assert.Equal("True,True,False", estado({m(Significativas, True)}))
+                       Assert.Equal("True,False,True", estado({m("O plano individual de transição", True)}))
 
                        Dim idSinal = Processo(Afonso).IdSinalizacao
                        Assert.True(DL54_Service.CanDeleteSinalizacao(idSinal, False).IsValid)

@@ -1,35 +1,16 @@
 Imports System.Threading
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
-Imports InovarDal
-Imports InovarDal.IdentOrmModel
 Imports SWF = System.Windows.Forms
 
 ''' <summary>The list's "Outras ações" (jobs A6–A10): import of last year's records, mass printing, special-education teacher, publishing, change log.</summary>
 Public Class OutrasAcoesTests
 
-    Private Const Ano As Integer = 2026
-    Private Const Afonso As String = "Afonso Miguel Santos"
-    Private Const Diogo As String = "Diogo Filipe Carvalho"
-    Private Const Carolina As String = "Carolina Neves Batista"
-    Private Const Goncalo As String = "Gonçalo Pires Teixeira"
-    Private Const Guilherme As String = "Guilherme Castro Vieira"
-
 #Region "Helpers"
 
-    ''' <summary>Signs in on the data copy with 2026 configured as 2025 was, imports last year's records of the students given and opens "DL 54".</summary>
-    Private Shared Function Abrir(data As TestData, login As String, ParamArray aImportar As String()) As DL54_Menu
-        Dim w = Program.Start(data.File, login, data.File & ".downloads")
-        If Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
-        End If
-        If aImportar.Any Then Importar(aImportar)
-        w.Show()
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = "DL 54").PerformClick()
-        Ui.Pump()
-        Return CType(w.Content.Controls(0), DL54_Menu)
+    ''' <summary>Signs in on the data copy, imports last year's records of the students given and opens "DL 54".</summary>
+    Private Shared Function AbrirComImportados(data As TestData, login As String, ParamArray nomes As String()) As DL54_Menu
+        Dim w = Entrar(data, login)
+        Importar(nomes)
+        Return CType(Entrada(w, "DL 54"), DL54_Menu)
     End Function
 
     ''' <summary>Imports (everything of) the 2025 records of the students given.</summary>
@@ -41,20 +22,6 @@ Public Class OutrasAcoesTests
         Next
         Return DL54_ImportService.Importar(Ano - 1, Ano, regs, 12, 3, "Teste", "127.0.0.1")
     End Function
-
-    Private Shared Sub AbrirDados(data As TestData)
-        Store.Open(data.File)
-        SessionHelper.IniciarSessao("emaei")
-    End Sub
-
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, nome As String) As T
-        Return dono.Controls.Find(nome, True).OfType(Of T).First
-    End Function
-
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Ctl(Of SWF.Button)(dono, nome).PerformClick()
-        Ui.Pump()
-    End Sub
 
     ''' <summary>Chooses the action in the "Outras ações" combo and returns the dialog it opens.</summary>
     Private Shared Function Acao(Of T As SWF.Form)(menu As DL54_Menu, texto As String) As T
@@ -72,35 +39,6 @@ Public Class OutrasAcoesTests
         End While
         Assert.True(condicao())
     End Sub
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, resposta As String)
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Function Coluna(dg As SWF.DataGridView, indice As Integer) As List(Of String)
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(indice).Value)).ToList
-    End Function
-
-    Private Shared Sub Marcar(dg As SWF.DataGridView, colunaNome As Integer, ParamArray nomes As String())
-        For Each r As SWF.DataGridViewRow In dg.Rows
-            If nomes.Contains(CStr(r.Cells(colunaNome).Value)) Then r.Cells(0).Value = True
-        Next
-    End Sub
-
-    Private Shared Function Alunos(menu As DL54_Menu) As List(Of String)
-        Return Coluna(Ctl(Of SWF.DataGridView)(menu, "dgAlunos"), 1)
-    End Function
-
-    Private Shared Function Processo(nomeAluno As String) As ProcessoDL54
-        Dim a = Store.Dados.Alunos.Single(Function(x) x.Nome = nomeAluno)
-        Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = a.Id AndAlso x.AnoLetivo = Ano)
-        Return Store.Dados.ProcessosDL54.Single(Function(x) x.IdSinalizacao = s.Id AndAlso x.Ativo)
-    End Function
 
 #End Region
 
@@ -126,12 +64,12 @@ Public Class OutrasAcoesTests
                        Esperar(Function() dg.Rows.Count = 4)
 
                        Clicar(dlg, "btnSave")
-                       Responder("Não selecionou qualquer registo.", "OK")
+                       Responder("Não selecionou qualquer registo.")
                        Marcar(dg, 2, Afonso, Guilherme)
                        Clicar(dlg, "btnSave")
                        Responder("Pretende importar os registos dos 2 alunos selecionados?", "Sim")
                        Esperar(Function() Ui.Opened(Of MyMsgForm)() IsNot Nothing)
-                       Responder("Foram importados os registos de 2 alunos: " & Afonso & ", " & Guilherme & ".", "OK")
+                       Responder("Foram importados os registos de 2 alunos: " & Afonso & ", " & Guilherme & ".")
                        Assert.Equal({Afonso, Guilherme}, Alunos(menu))
                        Assert.True(Store.Dados.SubMedidasAlunoDL54.Where(Function(x) x.AnoLetivo = Ano).All(Function(x) x.IdProfessor = -1 AndAlso x.IdMatricula = 2601))
                        Assert.Equal(3, Store.Dados.SubMedidasAlunoDL54.Where(Function(x) x.AnoLetivo = Ano).Count)
@@ -143,16 +81,16 @@ Public Class OutrasAcoesTests
     Public Sub A7_MassPrintingWritesTheDocumentOfEachChosenProcess()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim menu = Abrir(data, "emaei", Afonso, Goncalo, Guilherme)
+                       Dim menu = AbrirComImportados(data, "emaei", Afonso, Goncalo, Guilherme)
                        Dim dlg = Acao(Of DL54_JReports)(menu, "Imprimir relatórios em massa")
                        Clicar(dlg, "btnSave")
-                       Responder("Não selecionou o relatório.", "OK")
+                       Responder("Não selecionou o relatório.")
                        Dim cmb = Ctl(Of SWF.ComboBox)(dlg, "cmbReport")
                        cmb.SelectedIndex = cmb.FindString("EB209f")
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
                        Assert.Equal({Afonso, Guilherme}, Coluna(dg, 2))
                        Clicar(dlg, "btnSave")
-                       Responder("Não selecionou nenhum aluno.", "OK")
+                       Responder("Não selecionou nenhum aluno.")
                        Ctl(Of SWF.CheckBox)(dlg, "chkAll").Checked = True
                        Clicar(dlg, "btnSave")
                        Responder("Pretende imprimir para os 2 alunos selecionados?", "Sim")
@@ -166,17 +104,17 @@ Public Class OutrasAcoesTests
     Public Sub A8_SpecialEducationTeacherIsAssignedAndRemoved()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim menu = Abrir(data, "emaei", Afonso, Carolina, Guilherme)
+                       Dim menu = AbrirComImportados(data, "emaei", Afonso, Carolina, Guilherme)
                        Dim dlg = Acao(Of DL54_JUserEducEspecialAlunos)(menu, "Atribuir docente de educação especial a aluno com RTP")
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
                        Assert.Equal({Carolina, Guilherme}, Coluna(dg, 2))
                        Clicar(dlg, "btnSave")
-                       Responder("Não selecionou qualquer aluno." & Environment.NewLine & "Não selecionou o docente.", "OK")
+                       Responder("Não selecionou qualquer aluno." & Environment.NewLine & "Não selecionou o docente.")
                        Ctl(Of SWF.ComboBox)(dlg, "cbmUserEducEspecial").SelectedValue = 6
                        Marcar(dg, 2, Carolina, Guilherme)
                        Clicar(dlg, "btnSave")
                        Responder("Pretende atribuir o docente ao(s) 2 aluno(s) selecionado(s)?", "Sim")
-                       Responder("Dados gravados com sucesso.", "OK")
+                       Responder("Dados gravados com sucesso.")
 
                        dlg = Acao(Of DL54_JUserEducEspecialAlunos)(menu, "Atribuir docente de educação especial a aluno com RTP")
                        dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
@@ -186,7 +124,7 @@ Public Class OutrasAcoesTests
                        Marcar(dg, 2, Afonso)
                        Clicar(dlg, "btnRemove")
                        Responder("Pretende remover o docente ao(s) 1 aluno(s) selecionado(s)?", "Sim")
-                       Responder("Dados gravados com sucesso.", "OK")
+                       Responder("Dados gravados com sucesso.")
                        Assert.Equal(0, Processo(Afonso).IdUtilizadorEducacaoEspecial)
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.IdProcesso = Processo(Carolina).Id AndAlso x.Descricao = "Docente de educação especial: Carla Sousa Pinto.")
                    End Sub)
@@ -202,7 +140,7 @@ Public Class OutrasAcoesTests
     Public Sub A9_HomologatedRtpIsPublishedToTheGuardian()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim menu = Abrir(data, "emaei", Afonso, Carolina)
+                       Dim menu = AbrirComImportados(data, "emaei", Afonso, Carolina)
                        Dim c = DL54_Service.GetProcessoCompletoAtivo(DL54_Service.GetAlunosPropostos_V2(Ano, Nothing, True).Single(Function(x) x.AlunoNome = Carolina))
                        c.RTPAprovadoPorEE = True : c.RTPAprovadoPorEEData = Today : c.Homologacao = Today
                        DL54_Service.SaveProcessoCompleto(c, "Teste", "127.0.0.1", 3)
@@ -212,11 +150,11 @@ Public Class OutrasAcoesTests
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
                        Assert.Equal({Carolina}, Coluna(dg, 2))
                        Clicar(dlg, "btnSave")
-                       Responder("Não selecionou qualquer aluno.", "OK")
+                       Responder("Não selecionou qualquer aluno.")
                        Marcar(dg, 2, Carolina)
                        Clicar(dlg, "btnSave")
                        Responder("Pretende disponibilizar o RTP ao encarregado de educação do aluno selecionado?", "Sim")
-                       Responder("Dados gravados com sucesso.", "OK")
+                       Responder("Dados gravados com sucesso.")
                        Assert.True(Processo(Carolina).RTP_Publicado)
 
                        dlg = Acao(Of DL54_JPublicarRTPs)(menu, "Disponibilizar documentos ao encarregado de educação")
@@ -230,27 +168,24 @@ Public Class OutrasAcoesTests
     Public Sub A10_ChangeLogShowsStudentsAlsoAfterTheirFlagIsDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim menu = Abrir(data, "admin", Goncalo)
-                       DL54_Service.AddSinalizacaoEProcesso(Ano, 1002, 0, 1, "Helena Marques Duarte", "")
+                       Dim menu = AbrirComImportados(data, "admin", Goncalo)
+                       Dim s = DL54_Service.AddSinalizacaoEProcesso(Ano, 1002, 0, 1, "Helena Marques Duarte", "")
                        Clicar(menu, "btnRefresh")
                        Dim dlg = Acao(Of DL54_JLogAlunoViewer)(menu, "Registo de alterações")
                        Assert.False(Ctl(Of SWF.Panel)(dlg, "pnlOpcoes").Visible)
                        Dim cmb = Ctl(Of SWF.ComboBox)(dlg, "cmbAluno")
-                       Assert.Equal({"4102 - Beatriz Lopes Martins", "4107 - " & Goncalo}, cmb.Items.Cast(Of DL54_Aluno).Select(Function(x) x.Descricao))
+                       Assert.Equal({"4102 - " & Beatriz, "4107 - " & Goncalo}, cmb.Items.Cast(Of DL54_Aluno).Select(Function(x) x.Descricao))
                        cmb.SelectedIndex = 1
                        Assert.Contains("Registo importado do ano letivo 2025/26.", Coluna(Ctl(Of SWF.DataGridView)(dlg, "dg"), 2))
                        dlg.Close()
 
-                       Dim dgAlunos = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-                       Dim m = GetType(SWF.DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                       m.Invoke(dgAlunos, {New SWF.DataGridViewCellEventArgs(3, Alunos(menu).IndexOf("Beatriz Lopes Martins"))})
-                       Ui.Pump()
-                       Responder("Deseja eliminar todos os registos relativos a medidas de suporte à aprendizagem e à inclusão, do aluno Beatriz Lopes Martins?", "Sim")
+                       DL54_Service.DeleteSinalizacao(s.Id, "Helena Marques Duarte", "")
+                       Clicar(menu, "btnRefresh")
 
                        dlg = Acao(Of DL54_JLogAlunoViewer)(menu, "Registo de alterações")
                        Assert.True(Ctl(Of SWF.Panel)(dlg, "pnlOpcoes").Visible)
                        Ctl(Of SWF.RadioButton)(dlg, "rbSemSinalizacao").Checked = True
-                       Assert.Equal({"4102 - Beatriz Lopes Martins"}, Ctl(Of SWF.ComboBox)(dlg, "cmbAluno").Items.Cast(Of DL54_Aluno).Select(Function(x) x.Descricao))
+                       Assert.Equal({"4102 - " & Beatriz}, Ctl(Of SWF.ComboBox)(dlg, "cmbAluno").Items.Cast(Of DL54_Aluno).Select(Function(x) x.Descricao))
                        Assert.Equal({"Eliminado o registo do aluno (sinalização, processo e submedidas).", "Aluno sinalizado para medidas de suporte à aprendizagem e à inclusão."},
                                     Coluna(Ctl(Of SWF.DataGridView)(dlg, "dg"), 2))
                    End Sub)
@@ -260,8 +195,8 @@ Public Class OutrasAcoesTests
     <Fact>
     Public Sub Rules_ImportCandidatesAndWhatIsCopied()
         Using data As New TestData()
-            AbrirDados(data)
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
+            AbrirDados(data, "emaei")
+            Configurar()
             Dim candidatos = Function(f As ProcessoTipoFiltroEnum, ignorar As Integer()) DL54_ImportService.GetAlunosParaImportar(Ano - 1, Ano, f, ignorar.ToList)
             Dim rtp = candidatos(ProcessoTipoFiltroEnum.AlunosRTP, {})
             Assert.Equal({Afonso, Diogo, Carolina, Guilherme}, rtp.Select(Function(x) x.NomeAluno))
@@ -297,8 +232,8 @@ Public Class OutrasAcoesTests
     <Fact>
     Public Sub Rules_ImportMapsTheSchoolsOwnMeasuresAndPitWithItsPlacements()
         Using data As New TestData()
-            AbrirDados(data)
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
+            AbrirDados(data, "emaei")
+            Configurar()
             Importar(Guilherme)
             Dim p = Processo(Guilherme)
             Assert.Contains(Store.Dados.ProcessoMedidasDL54, Function(x) x.IdProcesso = p.Id AndAlso Store.Dados.MedidasDL54.Single(Function(m) m.Id = x.IdMedida).Descricao = "Apoio ao estudo em sala de estudo" AndAlso x.IdMedida <> 30)
@@ -311,7 +246,7 @@ Public Class OutrasAcoesTests
     <Fact>
     Public Sub Rules_StudentsWithLogsIncludeDeletedFlags()
         Using data As New TestData()
-            AbrirDados(data)
+            AbrirDados(data, "emaei")
             Assert.Equal(7, DL54_ProcessoLogService.GetAlunosComLogs(Ano - 1).Count)
             DL54_Service.DeleteSinalizacao(Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = 1008).Id, "Helena", "::1")
             Dim leonor = DL54_ProcessoLogService.GetAlunosComLogs(Ano - 1).Single(Function(x) x.Id = 1008)

@@ -1,10 +1,5 @@
 Imports System.Reflection
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
-Imports InovarDal
-Imports InovarDal.IdentOrmModel
+Imports InovarMais.Core.Web
 Imports SWF = System.Windows.Forms
 
 ''' <summary>
@@ -14,44 +9,24 @@ Imports SWF = System.Windows.Forms
 ''' </summary>
 Public Class RelatoriosTests
 
-    Private Const Ano As Integer = 2026
-    Private Const Afonso As String = "Afonso Miguel Santos"
-    Private Const Beatriz As String = "Beatriz Lopes Martins"
     Private Const Vazia As String = "__-__-____"
 
 #Region "Helpers"
 
-    ''' <summary>Signs in on the data copy (the first time: 2026 configured as 2025 and the two students flagged with decided measures) and opens "DL 54".</summary>
-    Private Shared Function Abrir(data As TestData, login As String) As DL54_Menu
-        Dim w = Program.Start(data.File, login, data.File & ".downloads")
-        If Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
-            Sinalizar(1001, "O apoio tutorial")
-            Sinalizar(1002, "O apoio tutorial", "As adaptações curriculares significativas", "O plano individual de transição")
+    ''' <summary>Signs in on the data copy (the first time flagging the two students with decided measures) and opens "DL 54".</summary>
+    Private Shared Function Lista(data As TestData, login As String) As DL54_Menu
+        Dim w = Entrar(data, login)
+        If Not Store.Dados.SinalizacoesDL54.Any(Function(s) s.AnoLetivo = Ano) Then
+            CriarProcesso(1001, {Diferenciacao, ApoioTutorial})
+            CriarProcesso(1002, {Diferenciacao, ApoioTutorial, "As adaptações curriculares significativas", "O plano individual de transição"})
         End If
-        w.Show()
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = "DL 54").PerformClick()
-        Ui.Pump()
-        Return CType(w.Content.Controls(0), DL54_Menu)
+        Return CType(Entrada(w, "DL 54"), DL54_Menu)
     End Function
-
-    ''' <summary>Flags the student with the universal measure and these, all decided by the EMAEI.</summary>
-    Private Shared Sub Sinalizar(idAluno As Integer, ParamArray medidas As String())
-        Dim p = DL54_Service.GetProcessoCompletoAtivo(DL54_Service.AddSinalizacaoEProcesso(Ano, idAluno, 13, 4, "Teste", ""))
-        For Each d In {"A diferenciação pedagógica"}.Concat(medidas)
-            Dim m = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = d)
-            p.Medidas.Add(New DL54_ProcessoMedidas With {.IdMedida = m.Id, .IdCategoria = m.IdCategoria, .Proposta = True, .Decidida = True})
-        Next
-        p.Fundamentacao = "Dificuldades na leitura."
-        p.IneficienciaMedidas = If(medidas.Length > 1, "As seletivas não bastaram.", "")
-        DL54_Service.SaveProcessoCompleto(p, "Teste", "", 1)
-    End Sub
 
     ''' <summary>Opens the record of the student (by name) as the user and returns it.</summary>
     Private Shared Function Registo(data As TestData, login As String, nome As String) As DL54_MenuAluno
-        Dim menu = Abrir(data, login)
-        Dim dg = Ctl(Of SWF.DataGridView)(menu, "dgAlunos")
-        Clicar(dg, 1, dg.Rows.Cast(Of SWF.DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = nome).Index)
+        Dim menu = Lista(data, login)
+        Selecionar(menu, nome)
         Return Ctl(Of DL54_MenuAluno)(menu, "menuAluno")
     End Function
 
@@ -71,52 +46,9 @@ Public Class RelatoriosTests
         Return Store.Dados.ProcessosDL54.Any(Function(p) p.Id = idProcesso AndAlso Store.Dados.SinalizacoesDL54.Any(Function(s) s.Id = p.IdSinalizacao AndAlso s.AnoLetivo = Ano))
     End Function
 
-    Private Shared Function Processo(nome As String) As ProcessoDL54
-        Dim a = Store.Dados.Alunos.Single(Function(x) x.Nome = nome)
-        Dim s = Store.Dados.SinalizacoesDL54.Single(Function(x) x.IdAluno = a.Id AndAlso x.AnoLetivo = Ano)
-        Return Store.Dados.ProcessosDL54.Single(Function(x) x.IdSinalizacao = s.Id AndAlso x.Ativo)
-    End Function
-
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
-        Return Todos(dono).OfType(Of T).First(Function(c) nome Is Nothing OrElse c.Name = nome)
-    End Function
-
-    Private Shared Iterator Function Todos(c As SWF.Control) As IEnumerable(Of SWF.Control)
-        For Each f As SWF.Control In c.Controls
-            Yield f
-            For Each n In Todos(f)
-                Yield n
-            Next
-        Next
-    End Function
-
-    ''' <summary>Clicks the control (a button, a label).</summary>
-    Private Shared Sub Clicar(c As SWF.Control)
-        GetType(SWF.Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Clicar(Ctl(Of SWF.Control)(dono, nome))
-    End Sub
-
-    Private Shared Sub Clicar(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
-        GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
-        Ui.Pump()
-    End Sub
-
     ''' <summary>Clicks an entry of a "+" menu (a field of the screen).</summary>
     Private Shared Sub Opcao(dono As Object, item As String)
         CType(dono.GetType.GetProperty(item, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dono), SWF.MenuItem).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, resposta As String)
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
         Ui.Pump()
     End Sub
 
@@ -142,10 +74,6 @@ Public Class RelatoriosTests
 
     Private Shared Function DataElaboracao(q As DL54_AlunoQuestionariosControl) As SWF.Label
         Return Todos(q.Viewer).OfType(Of SWF.Label).Single(Function(x) x.Parent.Parent Is q.Viewer AndAlso x.Parent.Controls.Count = 1)
-    End Function
-
-    Private Shared Function Linhas(dg As SWF.DataGridView, Optional coluna As Integer = 0) As List(Of String)
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(coluna).Value)).ToList
     End Function
 
     ''' <summary>Creates the tab's document with "Criar …".</summary>
@@ -196,7 +124,7 @@ Public Class RelatoriosTests
                        Responsavel(resp, True, "Ana Lima", "Psicóloga")
                        Responsavel(resp, False, 6, "Docente de educação especial")
                        Responsavel(resp, False, 6, "Docente de educação especial")
-                       Responder("Já existe um responsável com os mesmos dados", "OK")
+                       Responder("Já existe um responsável com os mesmos dados")
                        Ui.Opened(Of JOutroElementoAtas)().Close()
                        Opcao(resp, "miAddResp_ProfsTurma")
                        Ctl(Of SWF.ComboBox)(rtp, "cbmUserEducEspecial").SelectedValue = 6
@@ -207,9 +135,9 @@ Public Class RelatoriosTests
                        Dim rtp = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Afonso), "RTP")
                        Assert.Equal("Lê com dificuldade.", Respostas(rtp)(0).Text)
                        Assert.Equal({"Ana Lima", "Carla Sousa Pinto", "João Pedro Ferreira", "Marta Ribeiro Lopes", "Teresa Costa Nunes"},
-                                    Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis")))
+                                    Coluna(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis")))
                        Assert.Equal({"Psicóloga", "Docente de educação especial", "Diretor de turma", "Docente", "Docente"},
-                                    Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis"), 1))
+                                    Coluna(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(rtp), "dgResponsaveis"), 1))
                        Assert.Equal(6, CInt(Ctl(Of SWF.ComboBox)(rtp, "cbmUserEducEspecial").SelectedValue))
                        Assert.Equal(Today.ToString("dd-MM-yyyy"), DataElaboracao(rtp).Text)
                        Assert.Equal("Sofia Almeida Costa", Store.Dados.RelatoriosDL54.Single(Function(x) DoAno(x.IdProcesso)).Respostas.Single.Utilizador)
@@ -246,7 +174,7 @@ Public Class RelatoriosTests
                        Dim dlg = Ui.Opened(Of DL54_JAddEstagio)()
                        Ctl(Of SWF.TextBox)(dlg, "txtLocal").Text = "Oficina Silva"
                        Clicar(dlg, "btnSave")
-                       Responder("Os campos são todos de preenchimento obrigatório", "OK")
+                       Responder("Os campos são todos de preenchimento obrigatório")
                        For Each x In {"txtCalendarizacao:Às segundas-feiras", "txtAtividades:Reparações", "txtCompetencias:Autonomia", "txtResponsavel:José Silva"}
                            Ctl(Of SWF.TextBox)(dlg, x.Split(":"c)(0)).Text = x.Split(":"c)(1)
                        Next
@@ -257,7 +185,7 @@ Public Class RelatoriosTests
             Ui.Run(Sub()
                        Dim pit = Separador(Of DL54_AlunoQuestionariosControl)(Registo(data, "emaei", Beatriz), "PIT")
                        Assert.Equal({"Oficina Silva", "Às segundas-feiras", "José Silva"}, Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Estagios)(pit), "dgResponsaveis").Rows(0).Cells.Cast(Of SWF.DataGridViewCell).Take(3).Select(Function(c) CStr(c.Value)))
-                       Assert.Equal({"Rui Faria"}, Linhas(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(pit), "dgResponsaveis")))
+                       Assert.Equal({"Rui Faria"}, Coluna(Ctl(Of SWF.DataGridView)(Ctl(Of DL54_Responsaveis)(pit), "dgResponsaveis")))
                        Assert.Equal("Autonomia", Store.Dados.EstagiosDL54.Single(Function(x) DoAno(x.IdProcesso)).Competencias)
                    End Sub)
         End Using
@@ -267,7 +195,7 @@ Public Class RelatoriosTests
     Public Sub B10_HomologationNeedsFavourableOpinionAndClosesTheProcess()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        DL54_Service.AssociarReport(Processo(Afonso).Id, DL54_TipoQuestionario.RTP, "Teste", "")
                        Dim aluno = Registo(data, "emaei", Afonso)
                        Dim decisao = Separador(Of DL54_AlunoDecisao)(aluno, "Parecer e decisão")
@@ -276,12 +204,12 @@ Public Class RelatoriosTests
                        Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Sim").Checked = True
                        Datar(homologacao)
                        Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Nao").Checked = True
-                       Responder("A data de homologação (" & Today.ToString("dd-MM-yyyy") & ") foi removida por não existir aprovação do encarregado de educação.", "OK")
+                       Responder("A data de homologação (" & Today.ToString("dd-MM-yyyy") & ") foi removida por não existir aprovação do encarregado de educação.")
                        Assert.Equal(Vazia, homologacao.Text)
                        homologacao.Text = Today.ToString("dd-MM-yyyy")
                        Clicar(aluno, "btnSave")
                        Responder("É necessário preencher a data do parecer do encarregado de educação." & Environment.NewLine &
-                                 "Enquanto não existir parecer favorável do encarregado de educação não pode preencher a data de homologação.", "OK")
+                                 "Enquanto não existir parecer favorável do encarregado de educação não pode preencher a data de homologação.")
                        Assert.Null(Processo(Afonso).RTPAprovadoPorEE)
 
                        Ctl(Of SWF.CheckBox)(decisao, "chkAprovadoEE_Sim").Checked = True
@@ -302,7 +230,7 @@ Public Class RelatoriosTests
     Public Sub B12_RevisionIsAnEditableCopy()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Encerrar(Afonso)
                        Dim aluno = Registo(data, "emaei", Afonso)
                        Clicar(aluno, "btnAddRevisao")
@@ -325,7 +253,7 @@ Public Class RelatoriosTests
     Public Sub B13_OlderRevisionIsShownReadOnly()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Encerrar(Afonso)
                        DL54_Service.AddRevisao(Processo(Afonso).IdSinalizacao, "Teste", "")
                        Dim aluno = Registo(data, "emaei", Afonso)
@@ -347,7 +275,7 @@ Public Class RelatoriosTests
     Public Sub B14_CoordinatorDeletesTheRevision()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Encerrar(Afonso)
                        Dim inicial = Processo(Afonso).Id
                        DL54_Service.AddRevisao(Processo(Afonso).IdSinalizacao, "Teste", "")
@@ -370,7 +298,7 @@ Public Class RelatoriosTests
                        Dim aluno = Registo(data, "emaei", Afonso)
                        Clicar(aluno, "btnLogs")
                        Dim dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
-                       Assert.Equal("Aluno sinalizado para medidas de suporte à aprendizagem e à inclusão.", Linhas(dg, dg.Columns("colDescr").Index).Last)
+                       Assert.Equal("Aluno sinalizado para medidas de suporte à aprendizagem e à inclusão.", Coluna(dg, "colDescr").Last)
                        Ui.Opened(Of DL54_JLogViewer)().Close()
 
                        Encerrar(Afonso)
@@ -379,13 +307,13 @@ Public Class RelatoriosTests
                        Clicar(aluno, "btnLogs")
                        Responder("Pretende consultar alterações:", "da revisão atual")
                        dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
-                       Assert.Equal({"Criada a revisão 1, cópia de ""Registo inicial - " & Today.ToString("dd-MM-yyyy") & """."}, Linhas(dg, dg.Columns("colDescr").Index))
+                       Assert.Equal({"Criada a revisão 1, cópia de ""Registo inicial - " & Today.ToString("dd-MM-yyyy") & """."}, Coluna(dg, "colDescr"))
                        Ui.Opened(Of DL54_JLogViewer)().Close()
                        Clicar(aluno, "btnLogs")
                        Responder("Pretende consultar alterações:", "todas")
                        dg = Ctl(Of SWF.DataGridView)(Ui.Opened(Of DL54_JLogViewer)(), "dg")
                        Assert.Equal(Store.Dados.RegistosProcessoDL54.Where(Function(x) x.IdAluno = 1001 AndAlso x.AnoLetivo = Ano).Count, dg.Rows.Count)
-                       Assert.Contains("Homologação: " & Today.ToString("dd-MM-yyyy") & ".", Linhas(dg, dg.Columns("colDescr").Index))
+                       Assert.Contains("Homologação: " & Today.ToString("dd-MM-yyyy") & ".", Coluna(dg, "colDescr"))
                    End Sub)
         End Using
     End Sub
@@ -398,13 +326,13 @@ Public Class RelatoriosTests
                        Clicar(aluno, "btnDatasValidacao")
                        Dim dlg = Ui.Opened(Of DL54_JMedidasDataValidacao)()
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
-                       Assert.Equal({"A diferenciação pedagógica", "O apoio tutorial"}, Linhas(dg, 1))
-                       Clicar(dg, 2, 1)
+                       Assert.Equal({"A diferenciação pedagógica", "O apoio tutorial"}, Coluna(dg, 1))
+                       ClicarCelula(dg, 2, 1)
                        Dim f = Ui.Opened(Of MyMsgDateForm)()
                        f.Seletor.Value = New Date(2026, 10, 5)
                        f.Botao("OK").PerformClick()
                        Clicar(dlg, "btnSave")
-                       Responder("Dados gravados com sucesso", "OK")
+                       Responder("Dados gravados com sucesso")
                        Assert.True(dlg.IsDisposed)
                        Dim m = Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = Processo(Afonso).Id).OrderBy(Function(x) x.IdCategoria).ToList
                        Assert.Equal({Today, New Date(2026, 10, 5)}, m.Select(Function(x) x.DataValidacao.Value))
@@ -417,21 +345,20 @@ Public Class RelatoriosTests
     Public Sub B18_PrintButtonsWriteTheStudentsDocuments()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Encerrar(Afonso)
                        Dim aluno = Registo(data, "emaei", Afonso)
                        Dim barra = Ctl(Of SWF.Panel)(aluno, "pnlImpressao")
                        For Each x In {"EB209a:Medidas propostas", "EB209e:O apoio tutorial", "EB209f:Responsáveis pela implementação das medidas", "EB209i:Homologação:</b> " & Today.ToString("dd-MM-yyyy")}
-                           Clicar(barra, x.Split(":"c)(0))
-                           Dim html = Net.WebUtility.HtmlDecode(File.ReadAllText(InovarMais.Core.Web.FileDownloads.LastPath))
-                           Assert.EndsWith(x.Split(":"c)(0) & "_4101.html", InovarMais.Core.Web.FileDownloads.LastPath)
+                           Dim html = Relatorio(barra, x.Split(":"c)(0))
+                           Assert.EndsWith(x.Split(":"c)(0) & "_4101.html", FileDownloads.LastPath)
                            Assert.Contains(Afonso, html)
                            Assert.Contains(x.Substring(7), html)
                        Next
-                       Dim ultimo = InovarMais.Core.Web.FileDownloads.LastPath
+                       Dim ultimo = FileDownloads.LastPath
                        Clicar(barra, "EB209g")
-                       Responder(MyMsg.Texto(MyMsg.MyWarnings.DL54_Relatorio_NoRTP_PEI_PIT), "OK")
-                       Assert.Equal(ultimo, InovarMais.Core.Web.FileDownloads.LastPath)
+                       Responder(MyMsg.Texto(MyMsg.MyWarnings.DL54_Relatorio_NoRTP_PEI_PIT))
+                       Assert.Equal(ultimo, FileDownloads.LastPath)
                    End Sub)
         End Using
     End Sub
@@ -440,7 +367,7 @@ Public Class RelatoriosTests
     Public Sub Rules_RevisionsCopyTheProcessAndDeletingRestoresThePrevious()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Dim p = Processo(Beatriz)
                        DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
                        DL54_Service.AssociarReport(p.Id, DL54_TipoQuestionario.PIT, "Teste", "")
@@ -470,7 +397,7 @@ Public Class RelatoriosTests
     Public Sub Rules_DocumentsNoLongerRequiredAreDeletedAndAnswersStamped()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        Dim p = Processo(Beatriz)
                        For Each t In {DL54_TipoQuestionario.RTP, DL54_TipoQuestionario.PIT}
                            DL54_Service.AssociarReport(p.Id, t, "Teste", "")
@@ -498,26 +425,25 @@ Public Class RelatoriosTests
     Public Sub Rules_ReportsPrintOnlyProcessesWithTheDocument()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Abrir(data, "emaei")
+                       Lista(data, "emaei")
                        DL54_Service.AssociarReport(Processo(Afonso).Id, DL54_TipoQuestionario.RTP, "Teste", "")
                        Dim ids = {Processo(Afonso).Id, Processo(Beatriz).Id}.ToList
-                       Dim texto = Function() Net.WebUtility.HtmlDecode(File.ReadAllText(InovarMais.Core.Web.FileDownloads.LastPath))
                        Call New EB209f().PrintMany(ids)
-                       Assert.Contains(Afonso, texto())
-                       Assert.DoesNotContain(Beatriz, texto())
+                       Assert.Contains(Afonso, Impresso())
+                       Assert.DoesNotContain(Beatriz, Impresso())
                        Call New EB209i().PrintMany(ids)
-                       Assert.Contains(Afonso, texto())
-                       Assert.Contains(Beatriz, texto())
+                       Assert.Contains(Afonso, Impresso())
+                       Assert.Contains(Beatriz, Impresso())
 
                        Dim pedidos As New List(Of Relatorios.Alunos.EB209_RTP_PEI_PIT.Relatorio)
                        Dim recusa As New EB209f(ids(0), Function(t)
                                                              pedidos.Add(t)
                                                              Return False
                                                          End Function)
-                       Dim antes = InovarMais.Core.Web.FileDownloads.LastPath
+                       Dim antes = FileDownloads.LastPath
                        Clicar(recusa)
                        Assert.Equal("RTP", String.Join(",", pedidos))
-                       Assert.Equal(antes, InovarMais.Core.Web.FileDownloads.LastPath)
+                       Assert.Equal(antes, FileDownloads.LastPath)
                    End Sub)
         End Using
     End Sub

@@ -1,10 +1,3 @@
-Imports System.Reflection
-Imports DL54
-Imports DL54.Host
-Imports DL54.UI
-Imports EnsinoBasico
-Imports InovarDal
-Imports InovarDal.IdentOrmModel
 Imports InovarMais.Core.Shared
 Imports SWF = System.Windows.Forms
 
@@ -14,61 +7,20 @@ Imports SWF = System.Windows.Forms
 ''' </summary>
 Public Class SubMedidasTests
 
-    Private Const Ano As Integer = 2026
-    Private Const Afonso As String = "Afonso Miguel Santos"
     Private Const Tempo As String = "Tempo suplementar para a realização da prova"
     Private Const Materiais As String = "Adaptação de materiais e recursos educativos"
     Private Const Acomodacoes As String = "As acomodações curriculares"
 
 #Region "Helpers"
 
-    ''' <summary>Signs in on the data copy (2026 configured as 2025 was) and shows the main window.</summary>
-    Private Shared Function Entrar(data As TestData, login As String) As MainWindow
-        Dim w = Program.Start(data.File, login, data.File & ".downloads")
-        If Not DL54_ConfigService.ExistemMedidasConfiguradas(Ano) Then
-            Assert.True(DL54_ConfigService.RecuperarDeAno(False, Ano - 1, Ano, True, True, True, "Teste", "127.0.0.1").IsValid)
-        End If
-        w.Show()
-        Return w
-    End Function
-
-    Private Shared Function Entrada(w As MainWindow, texto As String) As SWF.Control
-        w.Menu.Controls.OfType(Of SWF.Button).Single(Function(b) b.Text = texto).PerformClick()
-        Ui.Pump()
-        Return If(w.Content.Controls.Count = 0, Nothing, w.Content.Controls(0))
-    End Function
-
     ''' <summary>"Submedidas do aluno" with the student picked.</summary>
     Private Shared Function SubMedidas(w As MainWindow, aluno As String) As DL54_AcomodacoesAlunoMatricula
-        w.CmbAluno.SelectedItem = w.CmbAluno.Items.Cast(Of InovarServices.DALDTOs.DTOAlunosDaDisciplinaDoProfessor).First(Function(x) x.NomeAluno.Contains(aluno))
+        Escolher(w.CmbAluno, aluno)
         Return CType(Entrada(w, "Submedidas do aluno"), DL54_AcomodacoesAlunoMatricula)
     End Function
 
-    Private Shared Function Ctl(Of T As SWF.Control)(dono As SWF.Control, Optional nome As String = Nothing) As T
-        Return Todos(dono).OfType(Of T).First(Function(c) nome Is Nothing OrElse c.Name = nome)
-    End Function
-
-    Private Shared Iterator Function Todos(c As SWF.Control) As IEnumerable(Of SWF.Control)
-        For Each f As SWF.Control In c.Controls
-            Yield f
-            For Each n In Todos(f)
-                Yield n
-            Next
-        Next
-    End Function
-
-    Private Shared Sub Clicar(dono As SWF.Control, nome As String)
-        Ctl(Of SWF.Button)(dono, nome).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Sub ClicarCelula(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
-        GetType(SWF.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
-        Ui.Pump()
-    End Sub
-
     ''' <summary>Clicks the sub-measure's box: the last column of a teacher's grid, or the discipline's column of the EMAEI's.</summary>
-    Private Shared Sub Marcar(dono As SWF.Control, subMedida As String, Optional sigla As String = Nothing)
+    Private Shared Sub Assinalar(dono As SWF.Control, subMedida As String, Optional sigla As String = Nothing)
         For Each dg In Todos(dono).OfType(Of MyDataGridViewNoFocus)
             For Each r As SWF.DataGridViewRow In dg.Rows
                 If r.Cells.Cast(Of SWF.DataGridViewCell).Any(Function(c) Equals(c.Value, subMedida)) Then
@@ -79,23 +31,6 @@ Public Class SubMedidasTests
         Next
         Throw New InvalidOperationException(subMedida)
     End Sub
-
-    ''' <summary>Answers the message on top, which must contain texto.</summary>
-    Private Shared Sub Responder(texto As String, Optional resposta As String = "OK")
-        Dim f = Ui.Opened(Of MyMsgForm)()
-        Assert.NotNull(f)
-        Assert.Contains(texto, f.Mensagem)
-        f.Botao(resposta).PerformClick()
-        Ui.Pump()
-    End Sub
-
-    Private Shared Function Linhas(dg As SWF.DataGridView, Optional coluna As Integer = 0) As List(Of String)
-        Return dg.Rows.Cast(Of SWF.DataGridViewRow).Where(Function(r) r.Visible).Select(Function(r) CStr(r.Cells(coluna).Value)).ToList
-    End Function
-
-    Private Shared Function Alunos(menu As DL54_Menu) As List(Of String)
-        Return Linhas(Ctl(Of SWF.DataGridView)(menu, "dgAlunos"), 1)
-    End Function
 
     ''' <summary>Afonso (enrolment 2601 of 8.º A) in the discipline.</summary>
     Private Shared Function DadosAfonso(idDisciplina As Integer) As DadosAlunoDisciplina
@@ -125,7 +60,7 @@ Public Class SubMedidasTests
     ''' <summary>The measure "As acomodações curriculares" in Afonso's active process, or Nothing.</summary>
     Private Shared Function MedidaAcomodacoes() As ProcessoMedidaDL54
         Dim idProcesso = DL54_Service.GetIdProcessoAtivo(1001, Ano)
-        Dim idMedida = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.IdMedidaParent = 0 AndAlso x.Descricao = Acomodacoes).Id
+        Dim idMedida = Medida(Acomodacoes).Id
         Return Store.Dados.ProcessoMedidasDL54.SingleOrDefault(Function(x) x.IdProcesso = idProcesso AndAlso x.IdMedida = idMedida)
     End Function
 
@@ -142,7 +77,7 @@ Public Class SubMedidasTests
                        Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
                        Assert.Equal({"Medida", "PT", "MAT", "ING", "CN", " "}, Ctl(Of MyDataGridViewNoFocus)(Ctl(Of SWF.Panel)(j, "pnlHeaders")).Columns.Cast(Of SWF.DataGridViewColumn).Select(Function(c) c.HeaderText))
                        Assert.Contains(Todos(j).OfType(Of SWF.Label), Function(l) l.Text = "Universal: " & Acomodacoes & " » Adaptações ao processo de avaliação")
-                       Marcar(j, Tempo, "MAT")
+                       Assinalar(j, Tempo, "MAT")
                        Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Precisa de mais tempo."
                        Clicar(j, "btnSave")
                        Assert.Equal({True, True}, {MedidaAcomodacoes().Proposta, MedidaAcomodacoes().Decidida})
@@ -150,7 +85,7 @@ Public Class SubMedidasTests
 
                        Clicar(aluno, "btnSubMedidas")
                        j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
-                       Marcar(j, Tempo, "MAT")
+                       Assinalar(j, Tempo, "MAT")
                        Clicar(j, "btnSave")
                        Assert.Null(MedidaAcomodacoes())
                        Assert.Empty(DoAno)
@@ -169,7 +104,7 @@ Public Class SubMedidasTests
                        Dim ecra = SubMedidas(w, Afonso)
                        Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
                        Assert.Equal({"Português", Today.ToString("dd/MM/yyyy"), Today.ToString("dd/MM/yyyy"), "João Pedro Ferreira", "Consultar"},
-                                    {Linhas(dg, 0).Single, Linhas(dg, 1).Single, Linhas(dg, 2).Single, Linhas(dg, 3).Single, dg.Rows(0).Cells(4).ToolTipText})
+                                    {Coluna(dg, 0).Single, Coluna(dg, 1).Single, Coluna(dg, 2).Single, Coluna(dg, 3).Single, dg.Rows(0).Cells(4).ToolTipText})
                        Assert.True(Ctl(Of SWF.Button)(ecra, "btnAdd").Visible)
                        Gravar(3, 14, Nova(Tempo, 14))
                        ecra = SubMedidas(w, Afonso)
@@ -197,7 +132,7 @@ Public Class SubMedidasTests
                        Clicar(ecra, "btnAdd")
                        Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()
                        Assert.Equal("Medidas (DL 54) - Inglês -  (4101 - Afonso Miguel Santos)", j.Text)
-                       Marcar(j, Tempo)
+                       Assinalar(j, Tempo)
                        Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Não termina as fichas."
                        Ctl(Of SWF.TextBox)(j, "txtEstrategias").Text = "Fichas mais curtas."
                        Clicar(j, "btnSave")
@@ -205,11 +140,11 @@ Public Class SubMedidasTests
                        Assert.Equal({Afonso}, Alunos(menu))
                        Assert.Equal({True, False}, {MedidaAcomodacoes().Proposta, MedidaAcomodacoes().Decidida})
                        Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
-                       Assert.Equal({"Inglês"}, Linhas(dg))
+                       Assert.Equal({"Inglês"}, Coluna(dg))
 
                        ClicarCelula(dg, 4, 0)
                        j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()
-                       Marcar(j, Tempo)
+                       Assinalar(j, Tempo)
                        Clicar(j, "btnSave")
                        Responder("Para preencher a secção 'Razões que levaram à necessidade de medidas de suporte à aprendizagem e à inclusão' ou 'Estratégias utilizadas para ultrapassar as dificuldades apresentadas', precisa de ter alguma medida assinalada.")
                        Assert.Single(DoAno)
@@ -218,7 +153,7 @@ Public Class SubMedidasTests
                        Responder("Foi eliminado o registo deste aluno em 'Área Docente » DL 54'.")
                        Assert.Empty(Alunos(menu))
                        Assert.False(DL54_Service.ExisteSinalizacao(1001, Ano))
-                       Assert.Empty(Linhas(dg))
+                       Assert.Empty(Coluna(dg))
                    End Sub)
         End Using
     End Sub
@@ -233,7 +168,7 @@ Public Class SubMedidasTests
                        Clicar(SubMedidas(w, Afonso), "btnLogs")
                        Dim j = Ui.Opened(Of DL54_JLogAcomodacoesAlunoViewer)()
                        Assert.Equal({"Inglês"}, Ctl(Of SWF.ComboBox)(j, "cmbDisciplina").Items.Cast(Of Object).Select(Function(x) CStr(x.GetType.GetProperty("Item1").GetValue(x))))
-                       Assert.Equal({"Assinalada a submedida ""Adaptação de materiais e recursos educativos"" (medida ""As acomodações curriculares"")."}, Linhas(Ctl(Of SWF.DataGridView)(j, "dg"), 2))
+                       Assert.Equal({"Assinalada a submedida ""Adaptação de materiais e recursos educativos"" (medida ""As acomodações curriculares"")."}, Coluna(Ctl(Of SWF.DataGridView)(j, "dg"), 2))
                    End Sub)
             Ui.Run(Sub()
                        Dim w = Entrar(data, "dt")
@@ -241,10 +176,10 @@ Public Class SubMedidasTests
                        Dim j = Ui.Opened(Of DL54_JLogAcomodacoesAlunoViewer)()
                        Dim cmb = Ctl(Of SWF.ComboBox)(j, "cmbDisciplina")
                        Assert.Equal({"Todas", "Inglês", "Português"}, cmb.Items.Cast(Of Object).Select(Function(x) CStr(x.GetType.GetProperty("Item1").GetValue(x))))
-                       Assert.Equal(2, Linhas(Ctl(Of SWF.DataGridView)(j, "dg")).Count)
+                       Assert.Equal(2, Coluna(Ctl(Of SWF.DataGridView)(j, "dg")).Count)
                        cmb.SelectedIndex = 2
                        Ui.Pump()
-                       Assert.Equal({"Português"}, Linhas(Ctl(Of SWF.DataGridView)(j, "dg")))
+                       Assert.Equal({"Português"}, Coluna(Ctl(Of SWF.DataGridView)(j, "dg")))
                    End Sub)
         End Using
     End Sub
