@@ -34,7 +34,7 @@ Namespace DL54
         ''' <summary>The student's sub-measures of the year, in every discipline of every enrolment.</summary>
         Public Shared Function GetAcomodacoesAlunoDisciplinas(idAluno As Integer, anoLetivo As Integer) As List(Of DL54_Sub_MedidaAlunoDisciplina)
             Return Store.Dados.SubMedidasAlunoDL54.Where(Function(x) x.IdAluno = idAluno AndAlso x.AnoLetivo = anoLetivo).
-                Select(Function(x) New DL54_Sub_MedidaAlunoDisciplina(x.Id, x.IdSubMedida, x.IdProfessor, x.Data, Dados(x), False, Nothing, NomeProfessor(x.IdProfessor))).ToList
+                Select(Function(x) New DL54_Sub_MedidaAlunoDisciplina(x.Id, x.IdSubMedida, x.IdProfessor, x.Data, Dados(x), False, Nothing, "")).ToList
         End Function
 
         ''' <summary>The warning shown when imported sub-measures wait to be confirmed.</summary>
@@ -151,11 +151,6 @@ Namespace DL54
         Private Shared Function NomeDisciplina(disciplina As DL54_Disciplina) As String
             Dim c = Store.Dados.Disciplinas.FirstOrDefault(Function(x) x.Id = disciplina.Id)
             Return If(c Is Nothing, "", c.Nome)
-        End Function
-
-        Private Shared Function NomeProfessor(idProfessor As Integer) As String
-            Dim docente = Store.Dados.Docentes.FirstOrDefault(Function(x) x.Id = idProfessor)
-            Return If(docente Is Nothing, "", EnsinoBasico.UserNameCache.GetUserFullName(docente.IdUtilizador))
         End Function
 
         ''' <summary>'"Descrição" (medida "X")'.</summary>

@@ -13,7 +13,6 @@ Namespace DL54
 
         ''' <summary>What an import did.</summary>
         Public Class DL54_ImportResult
-            Public Property AnoOrigem As Integer
             ''' <summary>The students whose records were imported.</summary>
             Public Property Importados As New List(Of String)
             ''' <summary>The students left out because they are already flagged this year.</summary>
@@ -71,7 +70,7 @@ Namespace DL54
         ''' </summary>
         Public Shared Function Importar(anoOrigem As Integer, anoDestino As Integer, registos As List(Of DL54_ProcessoParaImportar), idProfessor As Integer, idUtilizador As Integer, user As String, ip As String) As DL54_ImportResult
             Dim d = Store.Dados
-            Dim res As New DL54_ImportResult With {.AnoOrigem = anoOrigem}
+            Dim res As New DL54_ImportResult
             Dim doAno = " do ano letivo " & DL54_ConfigLogService.NomeAno(anoOrigem)
             For Each reg In registos
                 Dim idAluno = reg.Processo.IdAluno

@@ -208,13 +208,4 @@ Namespace DL54
         Public Property ImportarSubMedidas As Boolean
     End Class
 
-    ''' <summary>A file attached to a record.</summary>
-    Public Class DL54_Anexo
-        Public Property Id As Integer
-        Public Property Filename As String
-        Public Property date_created As Date
-        ''' <summary>Shown to the guardian on the school's site.</summary>
-        Public Property Available As Boolean
-    End Class
-
 End Namespace

@@ -36,8 +36,8 @@ Namespace DL54
         Private Shared Function Questionario(tipo As DL54_TipoQuestionario, respostas As DL54_QuestionarioRespostas) As QQuestionario
             Dim q = Store.Dados.Questionarios.First(Function(x) x.Tipo = tipo.ToString)
             Dim resposta = Function(idPergunta As Integer) If(respostas Is Nothing, Nothing, respostas.Respostas.Where(Function(r) r.IdPergunta = idPergunta).Select(Function(r) r.Texto).FirstOrDefault)
-            Return New QQuestionario With {.Id = q.Id, .Nome = q.Nome,
-                .Seccoes = q.Seccoes.Select(Function(s) New QSeccao With {.Id = s.Id, .Nome = s.Nome,
+            Return New QQuestionario With {
+                .Seccoes = q.Seccoes.Select(Function(s) New QSeccao With {.Nome = s.Nome,
                     .Perguntas = s.Perguntas.Select(Function(p) New QPergunta With {.Id = p.Id, .Texto = p.Texto, .Resposta = resposta(p.Id)}).ToList}).ToList}
         End Function
 

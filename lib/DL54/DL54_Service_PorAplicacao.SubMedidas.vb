@@ -41,7 +41,7 @@ Namespace DL54
         Private Shared Function ComNome(disciplinas As IEnumerable(Of DL54_Disciplina)) As List(Of DL54_DisciplinaComNome)
             Return disciplinas.Select(Function(x)
                                           Dim c = Store.Dados.Disciplinas.FirstOrDefault(Function(y) y.Id = x.Id)
-                                          Return New DL54_DisciplinaComNome With {.Disciplina = x, .Nome = If(c Is Nothing, "", c.Nome), .Sigla = If(c Is Nothing, "", c.Sigla)}
+                                          Return New DL54_DisciplinaComNome With {.Disciplina = x, .Sigla = If(c Is Nothing, "", c.Sigla)}
                                       End Function).ToList
         End Function
 

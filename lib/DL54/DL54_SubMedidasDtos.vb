@@ -14,10 +14,9 @@ Namespace DL54
         End Function
     End Class
 
-    ''' <summary>A discipline with its names.</summary>
+    ''' <summary>A discipline with its short name.</summary>
     Public Class DL54_DisciplinaComNome
         Public Property Disciplina As DL54_Disciplina
-        Public Property Nome As String
         Public Property Sigla As String
     End Class
 
@@ -77,8 +76,6 @@ Namespace DL54
             Me.Data = data
             Me.DadosAlunoDisciplina = dados
             Me.Deleted = deleted
-            Me.DataAlteracao = dataAlteracao
-            Me.NomeProfessor = nomeProfessor
         End Sub
 
         Public Property Id As Integer
@@ -89,8 +86,6 @@ Namespace DL54
         Public Property Data As Date
         Public Property DadosAlunoDisciplina As DadosAlunoDisciplina
         Public Property Deleted As Boolean
-        Public Property DataAlteracao As Date?
-        Public Property NomeProfessor As String
     End Class
 
     ''' <summary>A sub-measure with the student's rows of it to save.</summary>

@@ -144,16 +144,9 @@ Namespace EnsinoBasico
             End Get
         End Property
 
-        ''' <summary>The answer buttons, in the order they were added.</summary>
-        Public ReadOnly Property Botoes As IEnumerable(Of Button)
-            Get
-                Return _pnlBotoes.Controls.OfType(Of Button)().Reverse().ToList()
-            End Get
-        End Property
-
         ''' <summary>The button of the answer with this text, or Nothing.</summary>
         Public Function Botao(resposta As String) As Button
-            Return Botoes.FirstOrDefault(Function(b) b.Text = resposta)
+            Return _pnlBotoes.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = resposta)
         End Function
 
         Friend Sub Preparar(titulo As String, mensagem As String)

@@ -59,11 +59,8 @@ Namespace EnsinoBasico
     Public Class EB209a
         Inherits BotaoRelatorio
 
-        Private ReadOnly _isEb1 As Boolean
-
         Public Sub New(isEb1 As Boolean, emBranco As Boolean)
             MyBase.New("EB209a", "Sinalização do aluno")
-            _isEb1 = isEb1
         End Sub
 
         ''' <summary>The referral of the session's student (report context) in the session's year.</summary>

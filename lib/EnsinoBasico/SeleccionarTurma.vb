@@ -42,13 +42,6 @@ Namespace EnsinoBasico
             AddHandler _lst.SelectedIndexChanged, AddressOf AoMudar
         End Sub
 
-        ''' <summary>The classes listed, in order.</summary>
-        Public ReadOnly Property Turmas As IEnumerable(Of DTOTurmas)
-            Get
-                Return _lst.Items.OfType(Of DTOTurmas)().Skip(1).ToList()
-            End Get
-        End Property
-
         ''' <summary>The class chosen, or Nothing.</summary>
         Public Property TurmaSelecionada As DTOTurmas
             Get

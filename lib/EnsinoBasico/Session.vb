@@ -83,7 +83,7 @@ Namespace EnsinoBasico
 
         Public Class AcessoPorJanela
             Public Function DaConfiguracao(grupo As String, nomeDescritivo As String) As InovarServices.AcessoMenusAlunos.ConfiguracaoDeAcesso
-                Return New InovarServices.AcessoMenusAlunos.ConfiguracaoDeAcesso(grupo, nomeDescritivo)
+                Return New InovarServices.AcessoMenusAlunos.ConfiguracaoDeAcesso
             End Function
         End Class
 

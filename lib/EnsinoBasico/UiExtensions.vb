@@ -394,9 +394,9 @@ Namespace EnsinoBasico
             Next
         End Sub
 
-        ''' <summary>Re-applies the control's CustomTemplate (and its children's, when recursivo).</summary>
+        ''' <summary>Re-applies the CustomTemplate of the control and its children (Styler.ForceApply).</summary>
         <Extension>
-        Public Sub ForceApplyCustomTemplate(controlo As Control, Optional recursivo As Boolean = False)
+        Public Sub ForceApplyCustomTemplate(controlo As Control, recursivo As Boolean)
             Styler.ForceApply(controlo)
         End Sub
 
@@ -449,8 +449,8 @@ Namespace EnsinoBasico
         End Function
 
         ''' <summary>See InovarMais.Core.Extensions.DictionaryExtensions.Merge.</summary>
-        Public Sub Merge(Of TKey, TValue)(destino As IDictionary(Of TKey, TValue), origem As IDictionary(Of TKey, TValue), Optional substituir As Boolean = False)
-            InovarMais.Core.Extensions.DictionaryExtensions.Merge(destino, origem, substituir)
+        Public Sub Merge(Of TKey, TValue)(destino As IDictionary(Of TKey, TValue), origem As IDictionary(Of TKey, TValue))
+            InovarMais.Core.Extensions.DictionaryExtensions.Merge(destino, origem)
         End Sub
 
 #End Region

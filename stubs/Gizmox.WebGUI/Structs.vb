@@ -4,7 +4,7 @@ Imports SWF = System.Windows.Forms
 
 Namespace Gizmox.WebGUI.Forms
 
-    ''' <summary>Inner spacing; converts both ways to the System.Windows.Forms Padding.</summary>
+    ''' <summary>Inner spacing; converts to the System.Windows.Forms Padding.</summary>
     Public Structure Padding
         Public Sub New(all As Integer)
             Me.New(all, all, all, all)
@@ -25,10 +25,6 @@ Namespace Gizmox.WebGUI.Forms
         Public Shared Widening Operator CType(p As Padding) As SWF.Padding
             Return New SWF.Padding(p.Left, p.Top, p.Right, p.Bottom)
         End Operator
-
-        Public Shared Widening Operator CType(p As SWF.Padding) As Padding
-            Return New Padding(p.Left, p.Top, p.Right, p.Bottom)
-        End Operator
     End Structure
 
     ''' <summary>Border colour of a web control (stored only).</summary>
@@ -44,18 +40,14 @@ Namespace Gizmox.WebGUI.Forms
         End Operator
     End Structure
 
-    ''' <summary>Border width of a web control, per side (stored only).</summary>
+    ''' <summary>Border width of a web control (stored only; the screens read its top and bottom).</summary>
     Public Structure BorderWidth
         Public Sub New(all As Integer)
-            Left = all
             Top = all
-            Right = all
             Bottom = all
         End Sub
 
-        Public ReadOnly Property Left As Integer
         Public ReadOnly Property Top As Integer
-        Public ReadOnly Property Right As Integer
         Public ReadOnly Property Bottom As Integer
     End Structure
 

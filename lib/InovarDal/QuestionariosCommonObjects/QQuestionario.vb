@@ -2,13 +2,10 @@ Namespace InovarDal.QuestionariosCommonObjects
 
     ''' <summary>A questionnaire as it is shown and answered: its sections and their questions.</summary>
     Public Class QQuestionario
-        Public Property Id As Integer
-        Public Property Nome As String
         Public Property Seccoes As New List(Of QSeccao)
     End Class
 
     Public Class QSeccao
-        Public Property Id As Integer
         Public Property Nome As String
         Public Property Perguntas As New List(Of QPergunta)
     End Class

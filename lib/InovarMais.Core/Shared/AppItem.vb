@@ -12,7 +12,6 @@ Namespace InovarMais.Core.Shared
     ''' <summary>Kind of a file sent to the user.</summary>
     Public Enum DownloadContentType
         Excel
-        Html
     End Enum
 
 End Namespace

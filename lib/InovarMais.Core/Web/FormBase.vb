@@ -17,12 +17,6 @@ Namespace InovarMais.Core.Web
                 Return WebSession.Bus
             End Get
         End Property
-
-        Public ReadOnly Property IsInDesignMode As Boolean
-            Get
-                Return DesignMode
-            End Get
-        End Property
     End Class
 
 End Namespace
