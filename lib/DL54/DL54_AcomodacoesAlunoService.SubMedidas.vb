@@ -91,7 +91,7 @@ Namespace DL54
                     p.Fundamentacao = If(fundamentacao, "")
                     p.EstrategiasDificuldades = If(estrategias, "")
                     DL54_ProcessoLogService.Registar(p, DL54_ProcessoLogService.GrupoSinalizacao, DL54_ProcessoLogService.TipoInsercao,
-                                                     "Aluno sinalizado pelas submedidas assinaladas na disciplina " & NomeDisciplina(dados.Disciplina) & ".", user, idUtilizadorLog, ip, False)
+                                                     "Aluno sinalizado pelas submedidas assinaladas na disciplina " & NomeDisciplina(dados.Disciplina.Id) & ".", user, idUtilizadorLog, ip, False)
                     DL54_Service.AtualizarMedidasPelasSubMedidas(p, dados.IdAluno, dados.AnoLetivo, idsMedida, False, user, idUtilizadorLog, ip)
                     res.TipoResultado = DL54_TipoResultadoGravacaoAcomodacoes.SENT_TO_DOCENT
                     res.IdSinalizacao = s.Id
@@ -138,8 +138,14 @@ Namespace DL54
         End Sub
 
         Private Shared Function Dados(x As SubMedidaAlunoDL54) As DadosAlunoDisciplina
-            Dim disciplina = New DL54_Disciplina With {.Id = x.IdDisciplina, .IdGrupo = x.IdGrupo, .IdTipo = x.IdTipo}
-            Return New DadosAlunoDisciplina(x.IdAluno, x.AnoLetivo, x.IdTurma, x.App, x.IdMatricula, disciplina) With {.NomeDisciplina = NomeDisciplina(disciplina)}
+            Return Dados(x.IdAluno, x.AnoLetivo, x.IdTurma, x.App, x.IdMatricula, x.IdDisciplina, x.IdGrupo, x.IdTipo)
+        End Function
+
+        ''' <summary>The student's discipline in the enrolment, with the discipline's name.</summary>
+        Friend Shared Function Dados(idAluno As Integer, anoLetivo As Integer, idTurma As Integer, app As InovarMais.Core.Shared.AppItem, idMatricula As Integer,
+                                     idDisciplina As Integer, idGrupo As Integer, idTipo As Integer) As DadosAlunoDisciplina
+            Return New DadosAlunoDisciplina(idAluno, anoLetivo, idTurma, app, idMatricula, New DL54_Disciplina With {.Id = idDisciplina, .IdGrupo = idGrupo, .IdTipo = idTipo}) With {
+                .NomeDisciplina = NomeDisciplina(idDisciplina)}
         End Function
 
         Private Shared Function DaDisciplina(dados As DadosAlunoDisciplina) As IEnumerable(Of SubMedidaAlunoDL54)
@@ -148,8 +154,8 @@ Namespace DL54
                 x.IdGrupo = dados.Disciplina.IdGrupo AndAlso x.IdTipo = dados.Disciplina.IdTipo).OrderBy(Function(x) x.Id)
         End Function
 
-        Private Shared Function NomeDisciplina(disciplina As DL54_Disciplina) As String
-            Dim c = Store.Dados.Disciplinas.FirstOrDefault(Function(x) x.Id = disciplina.Id)
+        Friend Shared Function NomeDisciplina(idDisciplina As Integer) As String
+            Dim c = Store.Dados.Disciplinas.FirstOrDefault(Function(x) x.Id = idDisciplina)
             Return If(c Is Nothing, "", c.Nome)
         End Function
 

@@ -12,13 +12,10 @@ Namespace DL54
                 GroupBy(Function(x) Tuple.Create(x.App, x.IdMatricula, x.IdTurma, x.IdDisciplina, x.IdGrupo, x.IdTipo)).
                 Select(Function(g)
                            Dim k = g.Key
-                           Dim disciplina = d.Disciplinas.FirstOrDefault(Function(x) x.Id = k.Item4)
                            Dim ultima = g.OrderByDescending(Function(x) x.Data).First
                            Dim docente = d.Docentes.FirstOrDefault(Function(x) x.Id = ultima.IdProfessor)
                            Return New DL54_AlunoAcomodacoesDisciplina With {
-                               .DadosAlunoEDisciplina = New DadosAlunoDisciplina(idAluno, anoLetivo, k.Item3, k.Item1, k.Item2,
-                                   New DL54_Disciplina With {.Id = k.Item4, .IdGrupo = k.Item5, .IdTipo = k.Item6}) With {
-                                   .NomeDisciplina = If(disciplina Is Nothing, "", disciplina.Nome)},
+                               .DadosAlunoEDisciplina = Dados(idAluno, anoLetivo, k.Item3, k.Item1, k.Item2, k.Item4, k.Item5, k.Item6),
                                .IdsMedidas = g.Select(Function(x) d.MedidasDL54.Where(Function(m) m.Id = x.IdSubMedida).Select(Function(m) m.IdMedidaParent).FirstOrDefault).
                                    Where(Function(id) id > 0).Distinct.ToList,
                                .DataPrimeiraSinalizacao = g.Min(Function(x) x.Data),

@@ -23,23 +23,7 @@ Namespace DL54
 
         ''' <summary>Adds (Id 0) or updates the sub-measure; returns it as saved.</summary>
         Public Shared Function Save(m As DL54_Medida, user As String, ip As String) As DL54_Medida
-            Dim d = Store.Dados
-            Dim e = d.MedidasDL54.FirstOrDefault(Function(x) m.Id > 0 AndAlso x.Id = m.Id)
-            Dim antes = If(e Is Nothing, Nothing, Texto(e))
-            If e Is Nothing Then
-                e = New MedidaDL54 With {.Id = Store.NextId(d.MedidasDL54, Function(x) x.Id), .AnoLetivo = m.AnoLetivo,
-                                         .IdMedidaParent = m.IdMedidaParent, .Ordem = m.Ordem, .Ativa = m.Ativa}
-                d.MedidasDL54.Add(e)
-            End If
-            e.IdCategoria = m.Categoria.Id
-            e.Descricao = m.Descricao
-            e.DisponivelDocentes = m.DisponivelDocentes
-            If antes Is Nothing Then
-                Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoInsercao, "Adicionada a submedida " & Texto(e) & ".", user, ip)
-            Else
-                Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao, "Alterada a submedida " & antes & " para " & Texto(e) & ".", user, ip)
-            End If
-            Return DL54_MedidasService.ToDto(e)
+            Return DL54_MedidasService.Gravar(m, DL54_ConfigLogService.GrupoSubMedidas, "submedida", AddressOf Texto, user, ip)
         End Function
 
         ''' <summary>Adds (Id 0, which then gets its new Id) or updates the section; the log row only when registarLog.</summary>
@@ -123,12 +107,7 @@ Namespace DL54
 
         ''' <summary>Stores the order of the given sub-measures (two that swapped places).</summary>
         Public Shared Sub UpdateOrdem(list As List(Of DL54_Medida), user As String, ip As String)
-            If Not list.Any Then Return
-            For Each m In list
-                Store.Dados.MedidasDL54.First(Function(x) x.Id = m.Id).Ordem = m.Ordem
-            Next
-            Registar(list(0).AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao,
-                     "Alterada a ordem das submedidas: " & String.Join(", ", list.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
+            DL54_MedidasService.GravarOrdem(list, DL54_ConfigLogService.GrupoSubMedidas, "submedidas", user, ip)
         End Sub
 
         ''' <summary>Stores the order of the given sections (two that swapped places).</summary>

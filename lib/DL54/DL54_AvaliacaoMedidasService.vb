@@ -132,7 +132,7 @@ Namespace DL54
                 Dim guardada = d.AvaliacoesMedidasDL54.FirstOrDefault(Function(x) x.IdMatricula = a.Aluno.IdMatricula AndAlso x.IdDisciplina = a.IdDisciplina AndAlso x.IdMomento = a.IdMomento)
                 Dim eficacia = a.Avaliacao.EficaciaMedidas
                 Dim avaliado = eficacia IsNot Nothing AndAlso DL54_AvaliacaoMedidas.IsAvaliacao(eficacia.Id)
-                Dim contexto = NomeDisciplina(a.IdDisciplina) & ", " & NomeMomento(a.IdMomento) & ": "
+                Dim contexto = DL54_AcomodacoesAlunoService.NomeDisciplina(a.IdDisciplina) & ", " & NomeMomento(a.IdMomento) & ": "
                 If Not avaliado Then
                     If guardada Is Nothing Then Continue For
                     d.AvaliacoesMedidasDL54.Remove(guardada)
@@ -211,11 +211,6 @@ Namespace DL54
 
         Private Shared Function Descricao(eficacia As DL54_AvaliacaoMedidas, obs As String) As String
             Return """" & eficacia.Descricao & """" & If(String.IsNullOrWhiteSpace(obs), "", " (" & obs & ")") & "."
-        End Function
-
-        Private Shared Function NomeDisciplina(idDisciplina As Integer) As String
-            Dim x = Store.Dados.Disciplinas.FirstOrDefault(Function(disc) disc.Id = idDisciplina)
-            Return If(x Is Nothing, "", x.Nome)
         End Function
 
         Private Shared Function NomeMomento(idMomento As Integer) As String

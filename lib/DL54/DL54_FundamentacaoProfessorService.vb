@@ -35,11 +35,8 @@ Namespace DL54
         End Function
 
         Private Shared Function ToDto(f As FundamentacaoProfessorDL54) As DL54_FundamentacaoAlunoDisciplina
-            Dim disciplina = Store.Dados.Disciplinas.FirstOrDefault(Function(x) x.Id = f.IdDisciplina)
             Return New DL54_FundamentacaoAlunoDisciplina With {
-                .DadosAlunoDisciplina = New DadosAlunoDisciplina(f.IdAluno, f.AnoLetivo, f.IdTurma, f.App, f.IdMatricula,
-                    New DL54_Disciplina With {.Id = f.IdDisciplina, .IdGrupo = f.IdGrupo, .IdTipo = f.IdTipo}) With {
-                    .NomeDisciplina = If(disciplina Is Nothing, "", disciplina.Nome)},
+                .DadosAlunoDisciplina = DL54_AcomodacoesAlunoService.Dados(f.IdAluno, f.AnoLetivo, f.IdTurma, f.App, f.IdMatricula, f.IdDisciplina, f.IdGrupo, f.IdTipo),
                 .Fundamentacao = If(f.Fundamentacao, ""), .EstrategiasDificuldades = If(f.EstrategiasDificuldades, "")}
         End Function
 

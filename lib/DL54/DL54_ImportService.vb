@@ -109,21 +109,13 @@ Namespace DL54
                     Dim incluir = If(tipo = DL54_TipoQuestionario.RTP, reg.ImportarRTP, If(tipo = DL54_TipoQuestionario.PEI, reg.ImportarPEI, reg.ImportarPIT))
                     Dim r = d.RelatoriosDL54.FirstOrDefault(Function(x) x.IdProcesso = origem.Id AndAlso x.Tipo = tipo)
                     If Not incluir OrElse r Is Nothing Then Continue For
-                    d.RelatoriosDL54.Add(New RelatorioDL54 With {.Id = Store.NextId(d.RelatoriosDL54, Function(x) x.Id), .IdProcesso = p.Id, .Tipo = tipo, .Data = r.Data,
-                        .Respostas = r.Respostas.Select(Function(x) New RespostaRelatorioDL54 With {.IdPergunta = x.IdPergunta, .Texto = x.Texto,
-                            .IdUtilizador = x.IdUtilizador, .Utilizador = x.Utilizador, .Data = x.Data}).ToList})
-                    For Each x In d.ResponsaveisDL54.Where(Function(o) o.IdProcesso = origem.Id AndAlso o.Lista = tipo.ToString).ToList
-                        d.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = Store.NextId(d.ResponsaveisDL54, Function(o) o.Id), .IdProcesso = p.Id, .Lista = x.Lista,
-                            .Ordem = x.Ordem, .IdUtilizador = x.IdUtilizador, .Nome = x.Nome, .Funcao = x.Funcao, .Livre = x.Livre})
-                    Next
+                    DL54_Service.Copiar({r}, p.Id)
+                    DL54_Service.Copiar(d.ResponsaveisDL54.Where(Function(o) o.IdProcesso = origem.Id AndAlso o.Lista = tipo.ToString), p.Id)
                     If tipo = DL54_TipoQuestionario.RTP Then
                         p.RTP_ReduzTurma = origem.RTP_ReduzTurma
                         p.IdUtilizadorEducacaoEspecial = origem.IdUtilizadorEducacaoEspecial
                     ElseIf tipo = DL54_TipoQuestionario.PIT Then
-                        For Each x In d.EstagiosDL54.Where(Function(o) o.IdProcesso = origem.Id).ToList
-                            d.EstagiosDL54.Add(New EstagioDL54 With {.Id = Store.NextId(d.EstagiosDL54, Function(o) o.Id), .IdProcesso = p.Id, .Local = x.Local,
-                                .Atividades = x.Atividades, .Competencias = x.Competencias, .Calendarizacao = x.Calendarizacao, .Responsavel = x.Responsavel})
-                        Next
+                        DL54_Service.Copiar(d.EstagiosDL54.Where(Function(o) o.IdProcesso = origem.Id), p.Id)
                     End If
                     log(DL54_ProcessoLogService.GrupoRelatorios, DL54_ProcessoLogService.TipoInsercao, "Importado o " & tipo.ToString & doAno & ".")
                     res.Documentos += 1
@@ -166,12 +158,8 @@ Namespace DL54
                     nomes.Add(nova.Descricao)
                 Next
                 If Not nomes.Any Then Continue For
-                Dim disciplina = d.Disciplinas.FirstOrDefault(Function(x) x.Id = g.Key.Item1)
-                d.RegistosSubMedidasDL54.Add(New RegistoSubMedidaDL54 With {.Id = Store.NextId(d.RegistosSubMedidasDL54, Function(x) x.Id), .App = turma.App,
-                    .IdMatricula = m.Id, .IdDisciplina = g.Key.Item1, .IdGrupo = g.Key.Item2, .IdTipo = g.Key.Item3,
-                    .Grupo = If(disciplina Is Nothing, "", disciplina.Nome), .GrupoReduzido = If(disciplina Is Nothing, "", disciplina.Sigla),
-                    .Tipo = DL54_ProcessoLogService.TipoInsercao, .User = user, .Ip = ip, .Data = Now,
-                    .Descricao = "Importadas do ano letivo " & DL54_ConfigLogService.NomeAno(anoOrigem) & ", a rever pelo docente: " & String.Join("; ", nomes) & "."})
+                DL54_AcomodacoesAlunoLogService.Registar(turma.App, m.Id, New DL54_Disciplina With {.Id = g.Key.Item1, .IdGrupo = g.Key.Item2, .IdTipo = g.Key.Item3},
+                    DL54_AcomodacoesAlunoLogService.TipoInsercao, "Importadas do ano letivo " & DL54_ConfigLogService.NomeAno(anoOrigem) & ", a rever pelo docente: " & String.Join("; ", nomes) & ".", user, ip)
                 total += nomes.Count
             Next
             Return total

@@ -14,23 +14,29 @@ Namespace DL54
 
         ''' <summary>Adds (Id 0) or updates the measure; returns it as saved.</summary>
         Public Shared Function Save(m As DL54_Medida, user As String, ip As String) As DL54_Medida
+            Return Gravar(m, DL54_ConfigLogService.GrupoMedidas, "medida", AddressOf Texto, user, ip)
+        End Function
+
+        ''' <summary>
+        ''' Adds (Id 0) or updates the measure or sub-measure and logs it in the group, naming it
+        ''' nome and texto(row); returns it as saved.
+        ''' </summary>
+        Friend Shared Function Gravar(m As DL54_Medida, grupo As String, nome As String, texto As Func(Of MedidaDL54, String), user As String, ip As String) As DL54_Medida
             Dim d = Store.Dados
             Dim e = d.MedidasDL54.FirstOrDefault(Function(x) m.Id > 0 AndAlso x.Id = m.Id)
-            Dim antes = If(e Is Nothing, Nothing, Texto(e))
+            Dim antes = If(e Is Nothing, Nothing, texto(e))
             If e Is Nothing Then
                 e = New MedidaDL54 With {.Id = Store.NextId(d.MedidasDL54, Function(x) x.Id), .AnoLetivo = m.AnoLetivo,
-                                         .Ordem = m.Ordem, .Ativa = m.Ativa}
+                                         .IdMedidaParent = m.IdMedidaParent, .Ordem = m.Ordem, .Ativa = m.Ativa}
                 d.MedidasDL54.Add(e)
             End If
             e.IdCategoria = m.Categoria.Id
             e.Descricao = m.Descricao
             e.DisponivelDocentes = m.DisponivelDocentes
             If antes Is Nothing Then
-                DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoMedidas, DL54_ConfigLogService.TipoInsercao,
-                                               "Adicionada a medida " & Texto(e) & ".", user, ip)
+                DL54_ConfigLogService.Registar(e.AnoLetivo, grupo, DL54_ConfigLogService.TipoInsercao, "Adicionada a " & nome & " " & texto(e) & ".", user, ip)
             Else
-                DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoMedidas, DL54_ConfigLogService.TipoAlteracao,
-                                               "Alterada a medida " & antes & " para " & Texto(e) & ".", user, ip)
+                DL54_ConfigLogService.Registar(e.AnoLetivo, grupo, DL54_ConfigLogService.TipoAlteracao, "Alterada a " & nome & " " & antes & " para " & texto(e) & ".", user, ip)
             End If
             Return ToDto(e)
         End Function
@@ -61,12 +67,17 @@ Namespace DL54
 
         ''' <summary>Stores the order of the given measures (two that swapped places).</summary>
         Public Shared Sub UpdateOrdem(medidas As List(Of DL54_Medida), user As String, ip As String)
+            GravarOrdem(medidas, DL54_ConfigLogService.GrupoMedidas, "medidas", user, ip)
+        End Sub
+
+        ''' <summary>Stores the order of the measures or sub-measures and logs it in the group, naming them nome.</summary>
+        Friend Shared Sub GravarOrdem(medidas As List(Of DL54_Medida), grupo As String, nome As String, user As String, ip As String)
             If Not medidas.Any Then Return
             For Each m In medidas
                 Store.Dados.MedidasDL54.First(Function(x) x.Id = m.Id).Ordem = m.Ordem
             Next
-            DL54_ConfigLogService.Registar(medidas(0).AnoLetivo, DL54_ConfigLogService.GrupoMedidas, DL54_ConfigLogService.TipoAlteracao,
-                                           "Alterada a ordem das medidas: " & String.Join(", ", medidas.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
+            DL54_ConfigLogService.Registar(medidas(0).AnoLetivo, grupo, DL54_ConfigLogService.TipoAlteracao,
+                                           "Alterada a ordem das " & nome & ": " & String.Join(", ", medidas.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
         End Sub
 
         ''' <summary>The order a new measure of the category takes in the session's school year.</summary>

@@ -18,9 +18,7 @@ Namespace DL54
 
         ''' <summary>The student's log rows of the year, newest first.</summary>
         Public Shared Function GetLogsAluno(anoLetivo As Integer, idAluno As Integer) As IEnumerable(Of DL54_Log)
-            Return Store.Dados.RegistosProcessoDL54.Where(Function(x) x.AnoLetivo = anoLetivo AndAlso x.IdAluno = idAluno).
-                OrderByDescending(Function(x) x.Data).ThenByDescending(Function(x) x.Id).
-                Select(Function(x) New DL54_Log With {.Grupo = x.Grupo, .GrupoReduzido = x.Grupo, .Tipo = x.Tipo, .Descricao = x.Descricao, .User = x.User, .Data = x.Data}).ToList
+            Return LogsOrdenados(Store.Dados.RegistosProcessoDL54.Where(Function(x) x.AnoLetivo = anoLetivo AndAlso x.IdAluno = idAluno))
         End Function
 
     End Class

@@ -37,21 +37,39 @@ Namespace DL54
                 d.ProcessoMedidasDL54.Add(New ProcessoMedidaDL54 With {.Id = Store.NextId(d.ProcessoMedidasDL54, Function(x) x.Id), .IdProcesso = p.Id,
                     .IdMedida = m.IdMedida, .IdCategoria = m.IdCategoria, .Proposta = m.Proposta, .Decidida = m.Decidida, .DataValidacao = m.DataValidacao})
             Next
-            For Each r In d.RelatoriosDL54.Where(Function(x) x.IdProcesso = antigo.Id).ToList
-                d.RelatoriosDL54.Add(New RelatorioDL54 With {.Id = Store.NextId(d.RelatoriosDL54, Function(x) x.Id), .IdProcesso = p.Id, .Tipo = r.Tipo, .Data = r.Data,
+            Copiar(d.RelatoriosDL54.Where(Function(x) x.IdProcesso = antigo.Id), p.Id)
+            Copiar(d.ResponsaveisDL54.Where(Function(x) x.IdProcesso = antigo.Id), p.Id)
+            Copiar(d.EstagiosDL54.Where(Function(x) x.IdProcesso = antigo.Id), p.Id)
+            DL54_ProcessoLogService.Registar(p, DL54_ProcessoLogService.GrupoRevisoes, DL54_ProcessoLogService.TipoInsercao,
+                                             "Criada a revisão " & p.Revisao & ", cópia de """ & DescricaoRevisao(antigo) & """.", user, 0, ip)
+        End Sub
+
+        ''' <summary>Adds copies of the documents (with their answers) to the process.</summary>
+        Friend Shared Sub Copiar(relatorios As IEnumerable(Of RelatorioDL54), idProcesso As Integer)
+            Dim d = Store.Dados
+            For Each r In relatorios.ToList
+                d.RelatoriosDL54.Add(New RelatorioDL54 With {.Id = Store.NextId(d.RelatoriosDL54, Function(x) x.Id), .IdProcesso = idProcesso, .Tipo = r.Tipo, .Data = r.Data,
                     .Respostas = r.Respostas.Select(Function(x) New RespostaRelatorioDL54 With {.IdPergunta = x.IdPergunta, .Texto = x.Texto,
                         .IdUtilizador = x.IdUtilizador, .Utilizador = x.Utilizador, .Data = x.Data}).ToList})
             Next
-            For Each r In d.ResponsaveisDL54.Where(Function(x) x.IdProcesso = antigo.Id).ToList
-                d.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = Store.NextId(d.ResponsaveisDL54, Function(x) x.Id), .IdProcesso = p.Id, .Lista = r.Lista,
+        End Sub
+
+        ''' <summary>Adds copies of the people responsible to the process.</summary>
+        Friend Shared Sub Copiar(responsaveis As IEnumerable(Of ResponsavelDL54), idProcesso As Integer)
+            Dim d = Store.Dados
+            For Each r In responsaveis.ToList
+                d.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = Store.NextId(d.ResponsaveisDL54, Function(x) x.Id), .IdProcesso = idProcesso, .Lista = r.Lista,
                     .Ordem = r.Ordem, .IdUtilizador = r.IdUtilizador, .Nome = r.Nome, .Funcao = r.Funcao, .Livre = r.Livre})
             Next
-            For Each e In d.EstagiosDL54.Where(Function(x) x.IdProcesso = antigo.Id).ToList
-                d.EstagiosDL54.Add(New EstagioDL54 With {.Id = Store.NextId(d.EstagiosDL54, Function(x) x.Id), .IdProcesso = p.Id, .Local = e.Local,
+        End Sub
+
+        ''' <summary>Adds copies of the work placements to the process.</summary>
+        Friend Shared Sub Copiar(estagios As IEnumerable(Of EstagioDL54), idProcesso As Integer)
+            Dim d = Store.Dados
+            For Each e In estagios.ToList
+                d.EstagiosDL54.Add(New EstagioDL54 With {.Id = Store.NextId(d.EstagiosDL54, Function(x) x.Id), .IdProcesso = idProcesso, .Local = e.Local,
                     .Atividades = e.Atividades, .Competencias = e.Competencias, .Calendarizacao = e.Calendarizacao, .Responsavel = e.Responsavel})
             Next
-            DL54_ProcessoLogService.Registar(p, DL54_ProcessoLogService.GrupoRevisoes, DL54_ProcessoLogService.TipoInsercao,
-                                             "Criada a revisão " & p.Revisao & ", cópia de """ & DescricaoRevisao(antigo) & """.", user, 0, ip)
         End Sub
 
         ''' <summary>

@@ -75,30 +75,39 @@ Namespace EnsinoBasico
         End Sub
     End Class
 
-    ''' <summary>The measures of a process.</summary>
-    Public Class EB209e
+    ''' <summary>A document of a process, written by escrever: the record's process, or one per process for many, in one file.</summary>
+    Public MustInherit Class BotaoRelatorioProcesso
         Inherits BotaoRelatorio
         Implements IDL54ProcessoReport
 
         Private ReadOnly _idProcesso As Integer
+        Private ReadOnly _escrever As Action(Of RelatorioHtml, DL54.DL54_ProcessoCompleto)
+
+        Protected Sub New(nomeReduzido As String, nomeExtenso As String, idProcesso As Integer, escrever As Action(Of RelatorioHtml, DL54.DL54_ProcessoCompleto))
+            MyBase.New(nomeReduzido, nomeExtenso)
+            _idProcesso = idProcesso
+            _escrever = escrever
+        End Sub
+
+        Protected Overrides Sub Imprimir()
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {Relatorios.Alunos.DL54Documentos.Processo(_idProcesso)}, True, _escrever)
+        End Sub
+
+        Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
+            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf Relatorios.Alunos.DL54Documentos.Processo), False, _escrever)
+        End Sub
+    End Class
+
+    ''' <summary>The measures of a process.</summary>
+    Public Class EB209e
+        Inherits BotaoRelatorioProcesso
 
         Public Sub New()
             Me.New(0)
         End Sub
 
         Public Sub New(idProcesso As Integer)
-            MyBase.New("EB209e", "Medidas de suporte à aprendizagem e à inclusão")
-            _idProcesso = idProcesso
-        End Sub
-
-        ''' <summary>The document of the record's process.</summary>
-        Protected Overrides Sub Imprimir()
-            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {Relatorios.Alunos.DL54Documentos.Processo(_idProcesso)}, True, AddressOf Relatorios.Alunos.DL54Documentos.Medidas)
-        End Sub
-
-        ''' <summary>One document per process, in one file.</summary>
-        Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf Relatorios.Alunos.DL54Documentos.Processo), False, AddressOf Relatorios.Alunos.DL54Documentos.Medidas)
+            MyBase.New("EB209e", "Medidas de suporte à aprendizagem e à inclusão", idProcesso, AddressOf Relatorios.Alunos.DL54Documentos.Medidas)
         End Sub
     End Class
 
@@ -143,28 +152,14 @@ Namespace EnsinoBasico
 
     ''' <summary>The whole process: referral, measures and documents.</summary>
     Public Class EB209i
-        Inherits BotaoRelatorio
-        Implements IDL54ProcessoReport
-
-        Private ReadOnly _idProcesso As Integer
+        Inherits BotaoRelatorioProcesso
 
         Public Sub New()
             Me.New(0)
         End Sub
 
         Public Sub New(idProcesso As Integer)
-            MyBase.New("EB209i", "Processo do aluno")
-            _idProcesso = idProcesso
-        End Sub
-
-        ''' <summary>The document of the record's process.</summary>
-        Protected Overrides Sub Imprimir()
-            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, {Relatorios.Alunos.DL54Documentos.Processo(_idProcesso)}, True, AddressOf Escrever)
-        End Sub
-
-        ''' <summary>One document per process, in one file.</summary>
-        Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            Relatorios.Alunos.DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf Relatorios.Alunos.DL54Documentos.Processo), False, AddressOf Escrever)
+            MyBase.New("EB209i", "Processo do aluno", idProcesso, AddressOf Escrever)
         End Sub
 
         ''' <summary>The referral, the measures, the documents the process has and the decision.</summary>

@@ -29,11 +29,7 @@ Namespace EnsinoBasico
             Dim ano = SessionHelper.GetFromSession().AnoLectivo.Inteiro
             Dim turmas = Store.Dados.Turmas.Where(Function(t) t.AnoLetivo = ano).
                 OrderBy(Function(t) t.App).ThenBy(Function(t) t.IdAnoCurricular).ThenBy(Function(t) t.Nome).
-                Select(Function(t) New DTOTurmas With {
-                    .PK_Turma = t.Id,
-                    .AppItem_ = t.App,
-                    .Nome = InovarServices.NomesTurmas.NomeTurma(t, True, " ", True),
-                    .FK_Ano = t.IdAnoCurricular}).ToList()
+                Select(Function(t) InovarServices.NomesTurmas.DTOTurma(t, True)).ToList()
             _lst.Items.Clear()
             _lst.Items.Add(New DTOTurmas With {.Nome = "(nenhuma)"})
             For Each t In turmas

@@ -1,6 +1,7 @@
 Imports InovarDal
 Imports InovarDal.IdentOrmModel
 Imports InovarMais.Core.Shared
+Imports InovarServices.DALDTOs
 
 Namespace InovarServices
 
@@ -21,6 +22,11 @@ Namespace InovarServices
             End If
             If comCurso AndAlso Not String.IsNullOrEmpty(t.Curso) Then nome &= " - " & t.Curso
             Return nome
+        End Function
+
+        ''' <summary>The class as the lists show it: Nome with the year ("8.º A", and the course when comCurso).</summary>
+        Function DTOTurma(t As TurmaEscolar, Optional comCurso As Boolean = False) As DTOTurmas
+            Return New DTOTurmas With {.PK_Turma = t.Id, .AppItem_ = t.App, .Nome = NomeTurma(t, True, " ", comCurso), .FK_Ano = t.IdAnoCurricular}
         End Function
 
     End Module

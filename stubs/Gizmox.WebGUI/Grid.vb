@@ -176,7 +176,7 @@ Namespace Gizmox.WebGUI.Forms
     Public Interface DataGridViewCell
         Property Value As Object
         Property [ReadOnly] As Boolean
-        Property Style As SWF.DataGridViewCellStyle
+        ReadOnly Property Style As SWF.DataGridViewCellStyle
     End Interface
 
     Public Class DataGridViewTextBoxCell
@@ -201,13 +201,10 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
-        Private Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
+        Private ReadOnly Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
             Get
                 Return Style
             End Get
-            Set(value As SWF.DataGridViewCellStyle)
-                Style = value
-            End Set
         End Property
     End Class
 
@@ -237,13 +234,10 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
-        Private Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
+        Private ReadOnly Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
             Get
                 Return Style
             End Get
-            Set(value As SWF.DataGridViewCellStyle)
-                Style = value
-            End Set
         End Property
     End Class
 
@@ -281,13 +275,10 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
-        Private Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
+        Private ReadOnly Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
             Get
                 Return Style
             End Get
-            Set(value As SWF.DataGridViewCellStyle)
-                Style = value
-            End Set
         End Property
     End Class
 
@@ -313,13 +304,10 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
-        Private Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
+        Private ReadOnly Property CellStyle As SWF.DataGridViewCellStyle Implements DataGridViewCell.Style
             Get
                 Return Style
             End Get
-            Set(value As SWF.DataGridViewCellStyle)
-                Style = value
-            End Set
         End Property
     End Class
 

@@ -3,9 +3,6 @@ Namespace InovarServices.DALDTOs
     ''' <summary>One person of a list of people responsible: a user, or someone typed in (ElementoLivre).</summary>
     Public Class DTOElemento
 
-        Public Sub New()
-        End Sub
-
         ''' <param name="nomeDisciplina">The person's role ("Diretor de turma", "Docente" …).</param>
         Public Sub New(fkUtilizador As Integer, nomeElemento As String, nomeDisciplina As String)
             Me.FK_Utilizador = fkUtilizador

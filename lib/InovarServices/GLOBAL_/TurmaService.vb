@@ -39,11 +39,7 @@ Namespace InovarServices.GLOBAL_
             Return d.Turmas.
                 Where(Function(t) t.AnoLetivo = anoLetivo AndAlso idProfessor > 0 AndAlso (t.IdDiretorTurma = idProfessor OrElse idsTurmaAulas.Contains(t.Id))).
                 OrderBy(Function(t) t.App).ThenBy(Function(t) t.IdAnoCurricular).ThenBy(Function(t) t.Nome).
-                Select(Function(t) New DTOTurmas With {
-                    .PK_Turma = t.Id,
-                    .AppItem_ = t.App,
-                    .Nome = NomesTurmas.NomeTurma(t, True, " "),
-                    .FK_Ano = t.IdAnoCurricular}).ToList
+                Select(Function(t) NomesTurmas.DTOTurma(t)).ToList
         End Function
 
         ''' <summary>The disciplines the teacher teaches in the class, with the teacher's shifts of each.</summary>

@@ -8,11 +8,7 @@ Namespace InovarServices.API.Turmas
 
         ''' <summary>Class id → class (Nome with the year, "8.º A") for the given ids of one application.</summary>
         Public Shared Function GetNomesTurmas(app As AppItem, idsTurma As List(Of Integer)) As Dictionary(Of Integer, DTOTurmas)
-            Return NomesTurmas.GetTurmas(app, idsTurma).ToDictionary(Function(t) t.Id, Function(t) New DTOTurmas With {
-                .PK_Turma = t.Id,
-                .AppItem_ = t.App,
-                .Nome = NomesTurmas.NomeTurma(t, True, " "),
-                .FK_Ano = t.IdAnoCurricular})
+            Return NomesTurmas.GetTurmas(app, idsTurma).ToDictionary(Function(t) t.Id, Function(t) NomesTurmas.DTOTurma(t))
         End Function
 
         ''' <summary>The class's name with the year, or "" when there is no such class.</summary>
