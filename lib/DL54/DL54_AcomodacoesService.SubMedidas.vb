@@ -6,8 +6,7 @@ Namespace DL54
 
         ''' <summary>
         ''' The year's active sub-measures (of active measures and sections) and, whatever their
-        ''' state, those of idsIncluir; with apenasDisponiveisDocentes given, the active ones are only
-        ''' those teachers may tick (True) or may not (False).
+        ''' state, those of idsIncluir. Every caller passes Nothing for apenasDisponiveisDocentes (no filter).
         ''' </summary>
         Public Shared Function LoadAtivas(anoLetivo As Integer, idsIncluir As List(Of Integer), apenasDisponiveisDocentes As Boolean?) As List(Of DL54_Medida)
             Dim d = Store.Dados
@@ -16,8 +15,7 @@ Namespace DL54
             Dim seccoesAtivas = New HashSet(Of Integer)(d.SeccoesDL54.Where(Function(x) x.AnoLetivo = anoLetivo AndAlso x.Ativa).Select(Function(x) x.Id))
             Return d.MedidasDL54.Where(Function(x) x.IdMedidaParent > 0 AndAlso
                 (incluir.Contains(x.Id) OrElse
-                 (x.AnoLetivo = anoLetivo AndAlso x.Ativa AndAlso medidasAtivas.Contains(x.IdMedidaParent) AndAlso seccoesAtivas.Contains(x.IdCategoria) AndAlso
-                  (Not apenasDisponiveisDocentes.HasValue OrElse x.DisponivelDocentes = apenasDisponiveisDocentes.Value)))).
+                 (x.AnoLetivo = anoLetivo AndAlso x.Ativa AndAlso medidasAtivas.Contains(x.IdMedidaParent) AndAlso seccoesAtivas.Contains(x.IdCategoria)))).
                 Select(AddressOf DL54_MedidasService.ToDto).OrderBy(Function(x) x.IdMedidaParent).ThenBy(Function(x) x.Categoria.Ordem).ThenBy(Function(x) x.Ordem).ToList
         End Function
 

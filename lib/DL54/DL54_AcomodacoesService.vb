@@ -42,9 +42,9 @@ Namespace DL54
             If Not registarLog Then
                 Store.Save()
             ElseIf antes Is Nothing Then
-                Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoInsercao, "Adicionada a secção " & Texto(e) & ".", user, ip)
+                DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoInsercao, "Adicionada a secção " & Texto(e) & ".", user, ip)
             Else
-                Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao, "Alterada a secção " & antes & " para " & Texto(e) & ".", user, ip)
+                DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao, "Alterada a secção " & antes & " para " & Texto(e) & ".", user, ip)
             End If
             Return ToDto(e)
         End Function
@@ -53,24 +53,24 @@ Namespace DL54
             Dim e = Store.Dados.MedidasDL54.FirstOrDefault(Function(x) x.Id = m.Id)
             If e Is Nothing Then Return
             Store.Dados.MedidasDL54.Remove(e)
-            Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoRemocao, "Eliminada a submedida " & Texto(e) & ".", user, ip)
+            DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoRemocao, "Eliminada a submedida " & Texto(e) & ".", user, ip)
         End Sub
 
-        ''' <summary>Deletes the section and, when cascata, its sub-measures.</summary>
+        ''' <summary>Deletes the section and its sub-measures (every caller asks for cascata).</summary>
         Public Shared Sub DeleteCategoria(c As DL54_Categoria, cascata As Boolean, user As String, ip As String)
             Dim e = Store.Dados.SeccoesDL54.FirstOrDefault(Function(x) x.Id = c.Id)
             If e Is Nothing Then Return
             Store.Dados.SeccoesDL54.Remove(e)
-            If cascata Then Store.Dados.MedidasDL54.RemoveAll(Function(x) x.IdMedidaParent = e.IdMedidaParent AndAlso x.IdCategoria = e.Id)
-            Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoRemocao,
-                     "Eliminada a secção " & Texto(e) & If(cascata, " e as suas submedidas.", "."), user, ip)
+            Store.Dados.MedidasDL54.RemoveAll(Function(x) x.IdMedidaParent = e.IdMedidaParent AndAlso x.IdCategoria = e.Id)
+            DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoRemocao,
+                     "Eliminada a secção " & Texto(e) & " e as suas submedidas.", user, ip)
         End Sub
 
         ''' <summary>Stores the sub-measure's Ativa.</summary>
         Public Shared Sub AtivarDesactivar(m As DL54_Medida, user As String, ip As String)
             Dim e = Store.Dados.MedidasDL54.First(Function(x) x.Id = m.Id)
             e.Ativa = m.Ativa
-            Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao,
+            DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao,
                      If(e.Ativa, "Ativada", "Desativada") & " a submedida " & Texto(e) & ".", user, ip)
         End Sub
 
@@ -78,21 +78,19 @@ Namespace DL54
         Public Shared Sub AtivarDesactivarDisponivelDocentes(m As DL54_Medida, user As String, ip As String)
             Dim e = Store.Dados.MedidasDL54.First(Function(x) x.Id = m.Id)
             e.DisponivelDocentes = m.DisponivelDocentes
-            Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao,
+            DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSubMedidas, DL54_ConfigLogService.TipoAlteracao,
                      If(e.DisponivelDocentes, "Disponibilizada aos docentes", "Retirada aos docentes") & " a submedida " & Texto(e) & ".", user, ip)
         End Sub
 
-        ''' <summary>Stores the section's Ativa and, when cascata, gives its sub-measures the same state.</summary>
+        ''' <summary>Stores the section's Ativa and gives its sub-measures the same state (every caller asks for cascata).</summary>
         Public Shared Sub AtivarDesactivarCategoria(c As DL54_Categoria, cascata As Boolean, user As String, ip As String)
             Dim e = Store.Dados.SeccoesDL54.First(Function(x) x.Id = c.Id)
             e.Ativa = c.Ativa
-            If cascata Then
-                For Each s In SubMedidas(e.AnoLetivo, e.IdMedidaParent).Where(Function(x) x.IdCategoria = e.Id)
-                    s.Ativa = e.Ativa
-                Next
-            End If
-            Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
-                     If(e.Ativa, "Ativada", "Desativada") & " a secção " & Texto(e) & If(cascata, " e as suas submedidas.", "."), user, ip)
+            For Each s In SubMedidas(e.AnoLetivo, e.IdMedidaParent).Where(Function(x) x.IdCategoria = e.Id)
+                s.Ativa = e.Ativa
+            Next
+            DL54_ConfigLogService.Registar(e.AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
+                     If(e.Ativa, "Ativada", "Desativada") & " a secção " & Texto(e) & " e as suas submedidas.", user, ip)
         End Sub
 
         ''' <summary>Whether a student's record refers to the sub-measure.</summary>
@@ -116,7 +114,7 @@ Namespace DL54
             For Each c In list
                 Store.Dados.SeccoesDL54.First(Function(x) x.Id = c.Id).Ordem = c.Ordem
             Next
-            Registar(list(0).AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
+            DL54_ConfigLogService.Registar(list(0).AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
                      "Alterada a ordem das secções: " & String.Join(", ", list.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
         End Sub
 
@@ -143,10 +141,6 @@ Namespace DL54
             If e Is Nothing Then Return Nothing
             Return New DL54_Categoria(e.Id, e.Descricao, e.Ativa, e.Oficial, e.Ordem, e.AnoLetivo, e.IdMedidaParent)
         End Function
-
-        Private Shared Sub Registar(anoLetivo As Integer, grupo As String, tipo As String, descricao As String, user As String, ip As String)
-            DL54_ConfigLogService.Registar(anoLetivo, grupo, tipo, descricao, user, ip)
-        End Sub
 
         ''' <summary>'"Descrição" da medida "X"' (with the section when it has one).</summary>
         Private Shared Function Texto(e As MedidaDL54) As String

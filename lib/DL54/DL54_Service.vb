@@ -339,7 +339,8 @@ Namespace DL54
             End Select
         End Function
 
-        Private Shared Function Relatorio(processo As DL54_ProcessoCompleto, tipo As DL54_TipoQuestionario) As DL54_QuestionarioRespostas
+        ''' <summary>The process's RTP, PEI or PIT (Nothing when it has not got it).</summary>
+        Friend Shared Function Relatorio(processo As DL54_ProcessoCompleto, tipo As DL54_TipoQuestionario) As DL54_QuestionarioRespostas
             Select Case tipo
                 Case DL54_TipoQuestionario.RTP : Return processo.RTP
                 Case DL54_TipoQuestionario.PEI : Return processo.PEI

@@ -13,7 +13,6 @@ Namespace EnsinoBasico
 
         Private _dg As DataGridView
         Private _coluna As DataGridViewColumn
-        Private _aoMudar As Action(Of Boolean)
         Private _apenasVisiveis As Boolean
         Private _deslocamento As Point
 
@@ -23,7 +22,7 @@ Namespace EnsinoBasico
         End Sub
 
         ''' <param name="inicial">Whether the box starts ticked.</param>
-        ''' <param name="aoMudar">Called with the new state after the cells are set (may be Nothing).</param>
+        ''' <param name="aoMudar">Nothing from every caller.</param>
         ''' <param name="apenasVisiveis">Set the visible rows only.</param>
         ''' <param name="deslocamentoX">Pixels to move the box from the centre of the header cell.</param>
         Public Sub Populate(dg As DataGridView, coluna As DataGridViewCheckBoxColumn, inicial As Boolean, aoMudar As Action(Of Boolean), apenasVisiveis As Boolean,
@@ -32,7 +31,6 @@ Namespace EnsinoBasico
             Checked = inicial
             _dg = dg
             _coluna = coluna
-            _aoMudar = aoMudar
             _apenasVisiveis = apenasVisiveis
             _deslocamento = New Point(deslocamentoX, deslocamentoY)
             AddHandler dg.Layout, Sub() Posicionar()
@@ -52,7 +50,6 @@ Namespace EnsinoBasico
             For Each r As SWF.DataGridViewRow In _dg.Rows
                 If Not _apenasVisiveis OrElse r.Visible Then r.Cells(_coluna.Index).Value = Checked
             Next
-            If _aoMudar IsNot Nothing Then _aoMudar(Checked)
         End Sub
 
         ''' <summary>Centres the box over the column's header cell (plus the offset), in the coordinates of its own parent.</summary>

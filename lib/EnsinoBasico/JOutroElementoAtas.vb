@@ -22,9 +22,7 @@ Namespace EnsinoBasico
         Private ReadOnly cmbFuncao As New ComboBox With {.Name = "cmbFuncao", .Location = New Point(90, 48), .Width = 300, .DropDownStyle = SWF.ComboBoxStyle.DropDown}
         Private ReadOnly btnSave As New Button With {.Name = "btnSave", .Text = "Gravar", .Location = New Point(310, 88), .Width = 80}
 
-        Private _elemento As DTOElemento
         Private _livre As Boolean
-        Private _comFuncao As Boolean
         Private _textoEscolher As String
 
         ''' <summary>Checks the person before it is saved; a message refuses it.</summary>
@@ -44,13 +42,11 @@ Namespace EnsinoBasico
         End Sub
 
         ''' <summary>
-        ''' Shows the person: livre, the name is typed in, otherwise chosen among the users; with
-        ''' comFuncao, the role too, under tituloFuncao. textoEscolher is the text of no choice.
+        ''' Shows the person: livre, the name is typed in, otherwise chosen among the users; and the
+        ''' role, under tituloFuncao (every caller asks for it: comFuncao). textoEscolher is the text of no choice.
         ''' </summary>
         Public Sub PopulateForm(elemento As DTOElemento, livre As Boolean, comFuncao As Boolean, tituloFuncao As String, textoEscolher As String)
-            _elemento = elemento
             _livre = livre
-            _comFuncao = comFuncao
             _textoEscolher = textoEscolher
 
             txtNome.Visible = livre
@@ -63,8 +59,6 @@ Namespace EnsinoBasico
             If cmbUtilizador.SelectedIndex < 0 Then cmbUtilizador.SelectedIndex = 0
 
             lblFuncao.Text = tituloFuncao
-            lblFuncao.Visible = comFuncao
-            cmbFuncao.Visible = comFuncao
             cmbFuncao.Items.Clear()
             cmbFuncao.Items.Add(textoEscolher)
             cmbFuncao.Items.AddRange(Funcoes)
@@ -76,12 +70,12 @@ Namespace EnsinoBasico
             If funcao = _textoEscolher Then funcao = ""
             Dim idUtilizador = If(_livre, 0, CInt(If(cmbUtilizador.SelectedValue, 0)))
             Dim nome = If(_livre, txtNome.Text.Trim, If(idUtilizador > 0, UserNameCache.GetUserFullName(idUtilizador), ""))
-            If nome = "" OrElse (_comFuncao AndAlso funcao = "") Then
-                MyMsg.W(If(_livre, "Tem de indicar o nome", "Tem de escolher um utilizador") & If(_comFuncao, " e a função.", "."))
+            If nome = "" OrElse funcao = "" Then
+                MyMsg.W(If(_livre, "Tem de indicar o nome", "Tem de escolher um utilizador") & " e a função.")
                 Return
             End If
 
-            Dim novo As New DTOElemento(idUtilizador, nome, If(_comFuncao, funcao, _elemento.NomeDisciplina)) With {.ElementoLivre = _livre}
+            Dim novo As New DTOElemento(idUtilizador, nome, funcao) With {.ElementoLivre = _livre}
             Dim erro = If(OnValidatingElemento Is Nothing, "", OnValidatingElemento.Invoke(novo))
             If Not String.IsNullOrEmpty(erro) Then
                 MyMsg.W(erro)

@@ -1,6 +1,5 @@
 Imports DL54
 Imports InovarDal
-Imports InovarMais.Core.Shared
 Imports InovarServices.API.Turmas
 Imports InovarServices.Semestres
 

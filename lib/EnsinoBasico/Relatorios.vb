@@ -167,7 +167,7 @@ Namespace EnsinoBasico
             Relatorios.Alunos.DL54Documentos.Sinalizacao(doc, p, False)
             Relatorios.Alunos.DL54Documentos.Medidas(doc, p)
             For Each tipo In {InovarDal.IdentOrmModel.DL54_TipoQuestionario.RTP, InovarDal.IdentOrmModel.DL54_TipoQuestionario.PEI, InovarDal.IdentOrmModel.DL54_TipoQuestionario.PIT}
-                If {p.RTP, p.PEI, p.PIT}(tipo) Is Nothing Then Continue For
+                If DL54.DL54_Service.Relatorio(p, tipo) Is Nothing Then Continue For
                 doc.Seccao(tipo.ToString)
                 Relatorios.Alunos.DL54Documentos.Documento(doc, p, tipo)
             Next

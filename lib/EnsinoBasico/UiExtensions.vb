@@ -166,16 +166,14 @@ Namespace EnsinoBasico
         End Sub
 
         ''' <summary>
-        ''' The grid's rows as a table with one column per grid column, named by its header text;
-        ''' only the visible rows, and only the visible columns unless comColunasOcultas. Image
-        ''' columns (icons) are left out. colunas, when given, lists the names of the only grid
-        ''' columns to take.
+        ''' The grid's visible rows as a table with one column per visible grid column, named by its
+        ''' header text; image columns (icons) are left out. Every caller passes False for
+        ''' comColunasOcultas and Nothing for colunas.
         ''' </summary>
         <Extension>
         Public Function ToDataTableByHeaderText(dg As DataGridView, comColunasOcultas As Boolean, colunas As IEnumerable(Of String)) As DataTable
             Dim cols = dg.Columns.Cast(Of SWF.DataGridViewColumn)().
-                Where(Function(c) (comColunasOcultas OrElse c.Visible) AndAlso Not TypeOf c.CellTemplate Is SWF.DataGridViewImageCell AndAlso
-                                  (colunas Is Nothing OrElse colunas.Contains(c.Name))).
+                Where(Function(c) c.Visible AndAlso Not TypeOf c.CellTemplate Is SWF.DataGridViewImageCell).
                 OrderBy(Function(c) c.DisplayIndex).ToList()
             Dim dt As New DataTable()
             For Each c In cols
@@ -303,19 +301,14 @@ Namespace EnsinoBasico
         End Sub
 
         ''' <summary>
-        ''' Covers the control with a "no data" text with this alignment; negrito shows it in bold
-        ''' and imagem (an Image or a resource handle, or Nothing) beside it.
+        ''' Covers the control with a "no data" text with this alignment (every caller passes False
+        ''' for negrito and Nothing for imagem).
         ''' </summary>
         <Extension>
         Public Sub SetNoData(controlo As Control, texto As String, alinhamento As System.Drawing.ContentAlignment, negrito As Boolean, imagem As Object)
             Dim c = DirectCast(controlo, SWF.Control)
             RemoveNoData(controlo)
             Dim lbl As New Label With {.Name = NomeSemDados, .Text = texto, .TextAlign = alinhamento, .Dock = SWF.DockStyle.Fill, .BackColor = c.BackColor}
-            If negrito Then lbl.Font = New Font(lbl.Font, FontStyle.Bold)
-            If imagem IsNot Nothing Then
-                lbl.Image = If(TryCast(imagem, Image), CType(TryCast(imagem, ResourceHandle), Image))
-                lbl.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-            End If
             ' The children shown are hidden behind the text (and shown again by RemoveNoData).
             Dim escondidos = c.Controls.Cast(Of SWF.Control)().Where(Function(x) x.Visible).ToList()
             For Each x In escondidos
@@ -374,20 +367,18 @@ Namespace EnsinoBasico
         End Sub
 
         ''' <summary>
-        ''' Enables or disables each input control inside raiz (its children only, or every level
-        ''' when recursivo), leaving the containers alone so the screen still scrolls. With
-        ''' textoSoLeitura, text boxes become read-only rather than disabled. Controls whose Tag is
+        ''' Enables or disables each input control inside raiz, at every level, leaving the containers
+        ''' alone so the screen still scrolls; text boxes become read-only rather than disabled (the
+        ''' only caller asks for recursivo and textoSoLeitura). Controls whose Tag is
         ''' "IgnoreByReflection" are left as they are.
         ''' </summary>
         <Extension>
         Public Sub EnableDisableIndividualControls(raiz As Control, recursivo As Boolean, ativo As Boolean, textoSoLeitura As Boolean)
-            Dim r = DirectCast(raiz, SWF.Control)
-            Dim controlos = If(recursivo, Descendentes(r), r.Controls.Cast(Of SWF.Control)())
-            For Each c In controlos.ToList()
+            For Each c In Descendentes(DirectCast(raiz, SWF.Control)).ToList()
                 If TypeOf c.Tag Is String AndAlso CStr(c.Tag) = "IgnoreByReflection" Then Continue For
-                If TypeOf c Is SWF.TextBoxBase AndAlso textoSoLeitura Then
+                If TypeOf c Is SWF.TextBoxBase Then
                     DirectCast(c, SWF.TextBoxBase).ReadOnly = Not ativo
-                ElseIf TypeOf c Is SWF.TextBoxBase OrElse TypeOf c Is SWF.ButtonBase OrElse TypeOf c Is SWF.ComboBox OrElse
+                ElseIf TypeOf c Is SWF.ButtonBase OrElse TypeOf c Is SWF.ComboBox OrElse
                        TypeOf c Is SWF.DateTimePicker OrElse TypeOf c Is SWF.DataGridView Then
                     c.Enabled = ativo
                 End If

@@ -11,7 +11,7 @@ Namespace ManageExcel
 
         ''' <summary>
         ''' Adds a sheet with the table: a bold, shaded header row alturaCabecalho points high, the
-        ''' rows in tamanhoLetra-point type, columns fitted to their contents; filters on the header when comFiltros.
+        ''' rows in tamanhoLetra-point type, columns fitted to their contents (no caller asks for comFiltros).
         ''' </summary>
         Public Sub AddShet(dt As DataTable, alturaCabecalho As Integer, tamanhoLetra As Integer, nomeFolha As String, comFiltros As Boolean)
             Dim folha = _livro.Worksheets.Add(nomeFolha)
@@ -31,7 +31,6 @@ Namespace ManageExcel
                 .Fill.BackgroundColor = XLColor.FromHtml("#e1ebf1")
             End With
             folha.Row(1).Height = alturaCabecalho
-            If comFiltros Then usado.SetAutoFilter()
             folha.Columns().AdjustToContents(10.0, 60.0)
         End Sub
 

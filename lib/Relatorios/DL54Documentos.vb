@@ -71,7 +71,7 @@ Namespace Relatorios.Alunos
 
         ''' <summary>The RTP, PEI or PIT: its date, the questionnaire's answers and its lists.</summary>
         Friend Sub Documento(doc As RelatorioHtml, processo As DL54_ProcessoCompleto, tipo As DL54_TipoQuestionario)
-            Dim respostas = If(tipo = DL54_TipoQuestionario.RTP, processo.RTP, If(tipo = DL54_TipoQuestionario.PEI, processo.PEI, processo.PIT))
+            Dim respostas = DL54_Service.Relatorio(processo, tipo)
             Dim q = If(tipo = DL54_TipoQuestionario.RTP, DL54_QuestionarioService.GetQuestionarioRTP(processo),
                        If(tipo = DL54_TipoQuestionario.PEI, DL54_QuestionarioService.GetQuestionarioPEI(processo), DL54_QuestionarioService.GetQuestionarioPIT(processo, True)))
             doc.Campo("Data da elaboração", Data(respostas.Data))

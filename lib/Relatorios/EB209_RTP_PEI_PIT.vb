@@ -30,7 +30,7 @@ Namespace Relatorios.Alunos
         Protected Overrides Sub Imprimir()
             If CanPrint IsNot Nothing AndAlso Not CanPrint(Tipo) Then Return
             Dim p = DL54Documentos.Processo(IdProcesso)
-            If p Is Nothing OrElse Respostas(p) Is Nothing Then
+            If p Is Nothing OrElse DL54_Service.Relatorio(p, TipoQuestionario) Is Nothing Then
                 MyMsg.W(MyMsg.MyWarnings.DL54_Relatorio_NoRTP_PEI_PIT)
                 Return
             End If
@@ -39,7 +39,7 @@ Namespace Relatorios.Alunos
 
         ''' <summary>One document per process (those without it are left out), in one file.</summary>
         Public Sub PrintMany(idsProcesso As List(Of Integer)) Implements IDL54ProcessoReport.PrintMany
-            DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf DL54Documentos.Processo).Where(Function(x) x IsNot Nothing AndAlso Respostas(x) IsNot Nothing), False, Sub(doc, x) DL54Documentos.Documento(doc, x, TipoQuestionario))
+            DL54Documentos.Enviar(NomeReduzidoRelatorio, NomeExtensoRelatorio, idsProcesso.Select(AddressOf DL54Documentos.Processo).Where(Function(x) x IsNot Nothing AndAlso DL54_Service.Relatorio(x, TipoQuestionario) IsNot Nothing), False, Sub(doc, x) DL54Documentos.Documento(doc, x, TipoQuestionario))
         End Sub
 
         Private ReadOnly Property TipoQuestionario As DL54_TipoQuestionario
@@ -47,10 +47,6 @@ Namespace Relatorios.Alunos
                 Return If(Tipo = Relatorio.RTP, DL54_TipoQuestionario.RTP, If(Tipo = Relatorio.PEI, DL54_TipoQuestionario.PEI, DL54_TipoQuestionario.PIT))
             End Get
         End Property
-
-        Private Function Respostas(p As DL54_ProcessoCompleto) As DL54_QuestionarioRespostas
-            Return If(Tipo = Relatorio.RTP, p.RTP, If(Tipo = Relatorio.PEI, p.PEI, p.PIT))
-        End Function
 
     End Class
 

@@ -3,7 +3,7 @@
 
 Namespace Gizmox.WebGUI.Common.Resources
 
-    ''' <summary>A handle to an image resource; converts to the image it names.</summary>
+    ''' <summary>A handle to an image resource; ToImage gives the image it names.</summary>
     Public MustInherit Class ResourceHandle
         Private ReadOnly _image As Image
 
@@ -17,10 +17,6 @@ Namespace Gizmox.WebGUI.Common.Resources
         Public Function ToImage() As Image
             Return _image
         End Function
-
-        Public Shared Widening Operator CType(handle As ResourceHandle) As Image
-            Return If(handle Is Nothing, Nothing, handle.ToImage())
-        End Operator
 
         Public Overrides Function ToString() As String
             Return Name

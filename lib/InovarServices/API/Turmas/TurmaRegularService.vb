@@ -1,4 +1,3 @@
-Imports InovarDal
 Imports InovarMais.Core.Shared
 Imports InovarServices.DALDTOs
 
