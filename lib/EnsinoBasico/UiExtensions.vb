@@ -340,7 +340,8 @@ Namespace EnsinoBasico
             Next
         End Function
 
-        Private Iterator Function Descendentes(c As SWF.Control) As IEnumerable(Of SWF.Control)
+        ''' <summary>Every control inside c, at any depth, parents before their children.</summary>
+        Friend Iterator Function Descendentes(c As SWF.Control) As IEnumerable(Of SWF.Control)
             For Each filho As SWF.Control In c.Controls
                 Yield filho
                 For Each neto In Descendentes(filho)

@@ -135,15 +135,6 @@ Namespace EnsinoBasico
             End If
         End Sub
 
-        Private Shared Iterator Function Descendentes(c As SWF.Control) As IEnumerable(Of SWF.Control)
-            For Each filho As SWF.Control In c.Controls
-                Yield filho
-                For Each neto In Descendentes(filho)
-                    Yield neto
-                Next
-            Next
-        End Function
-
         Private Sub AoMudar(sender As Object, e As EventArgs)
             If _ativo Then IsInEditMode = True
         End Sub
