@@ -29,11 +29,7 @@ Namespace EnsinoBasico
             Dim ano = SessionHelper.GetFromSession().AnoLectivo.Inteiro
             Dim turmas = Store.Dados.Turmas.Where(Function(t) t.AnoLetivo = ano).
                 OrderBy(Function(t) t.App).ThenBy(Function(t) t.IdAnoCurricular).ThenBy(Function(t) t.Nome).
-                Select(Function(t) New DTOTurmas With {
-                    .PK_Turma = t.Id,
-                    .AppItem_ = t.App,
-                    .Nome = InovarServices.NomesTurmas.NomeTurma(t, True, " ", True),
-                    .FK_Ano = t.IdAnoCurricular}).ToList()
+                Select(Function(t) InovarServices.NomesTurmas.DTOTurma(t, True)).ToList()
             _lst.Items.Clear()
             _lst.Items.Add(New DTOTurmas With {.Nome = "(nenhuma)"})
             For Each t In turmas
@@ -41,13 +37,6 @@ Namespace EnsinoBasico
             Next
             AddHandler _lst.SelectedIndexChanged, AddressOf AoMudar
         End Sub
-
-        ''' <summary>The classes listed, in order.</summary>
-        Public ReadOnly Property Turmas As IEnumerable(Of DTOTurmas)
-            Get
-                Return _lst.Items.OfType(Of DTOTurmas)().Skip(1).ToList()
-            End Get
-        End Property
 
         ''' <summary>The class chosen, or Nothing.</summary>
         Public Property TurmaSelecionada As DTOTurmas
