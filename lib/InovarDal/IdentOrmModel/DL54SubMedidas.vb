@@ -4,8 +4,8 @@ Imports InovarMais.Core.Shared
 
 Namespace InovarDal.IdentOrmModel
 
-    ''' <summary>A sub-measure ticked for a student in one discipline of one enrolment.</summary>
-    Public Class SubMedidaAlunoDL54
+    ''' <summary>A row about a student in one discipline of one enrolment.</summary>
+    Public MustInherit Class AlunoDisciplinaDL54
         <XmlAttribute> Public Property Id As Integer
         <XmlAttribute> Public Property AnoLetivo As Integer
         <XmlAttribute> Public Property IdAluno As Integer
@@ -15,6 +15,11 @@ Namespace InovarDal.IdentOrmModel
         <XmlAttribute> Public Property IdDisciplina As Integer
         <XmlAttribute, DefaultValue(0)> Public Property IdGrupo As Integer
         <XmlAttribute, DefaultValue(0)> Public Property IdTipo As Integer
+    End Class
+
+    ''' <summary>A sub-measure ticked for a student in one discipline of one enrolment.</summary>
+    Public Class SubMedidaAlunoDL54
+        Inherits AlunoDisciplinaDL54
         ''' <summary>MedidaDL54.Id of the sub-measure.</summary>
         <XmlAttribute> Public Property IdSubMedida As Integer
         ''' <summary>Docente.Id of the teacher who ticked it; -1 when imported and not yet confirmed.</summary>
@@ -24,15 +29,7 @@ Namespace InovarDal.IdentOrmModel
 
     ''' <summary>A teacher's reasons and strategies for a student in one discipline of one enrolment.</summary>
     Public Class FundamentacaoProfessorDL54
-        <XmlAttribute> Public Property Id As Integer
-        <XmlAttribute> Public Property AnoLetivo As Integer
-        <XmlAttribute> Public Property IdAluno As Integer
-        <XmlAttribute> Public Property App As AppItem
-        <XmlAttribute> Public Property IdMatricula As Integer
-        <XmlAttribute> Public Property IdTurma As Integer
-        <XmlAttribute> Public Property IdDisciplina As Integer
-        <XmlAttribute, DefaultValue(0)> Public Property IdGrupo As Integer
-        <XmlAttribute, DefaultValue(0)> Public Property IdTipo As Integer
+        Inherits AlunoDisciplinaDL54
         <XmlAttribute> Public Property IdProfessor As Integer
         <XmlAttribute> Public Property Fundamentacao As String
         <XmlAttribute> Public Property EstrategiasDificuldades As String
