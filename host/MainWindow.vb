@@ -1,4 +1,6 @@
+Imports EnsinoBasico.Msg
 Imports Gizmox.WebGUI.Forms
+Imports InovarMais.Core.Bus
 Imports InovarServices.DALDTOs
 Imports InovarServices.GLOBAL_
 
@@ -7,10 +9,12 @@ Imports InovarServices.GLOBAL_
 ''' and, for a teacher, the class and discipline context he has selected; a menu with one entry per
 ''' top-level screen; and the area where the chosen screen is shown. The header also has a student
 ''' picker, for the entries other modules would offer on a student: the attachments of the student's
-''' DL 54 process and the student's global synthesis.
+''' DL 54 process and the student's global synthesis. The picker follows the student the module's
+''' screens make current (<see cref="AlteraNomeFotoAluno"/> on the bus).
 ''' </summary>
 Public Class MainWindow
     Inherits Form
+    Implements IHandle(Of AlteraNomeFotoAluno)
 
     Public ReadOnly Header As New Panel With {.Dock = DockStyle.Top, .Height = 40}
     Public ReadOnly Menu As New FlowLayoutPanel With {.Dock = DockStyle.Left, .Width = 230, .FlowDirection = System.Windows.Forms.FlowDirection.TopDown}
@@ -87,6 +91,19 @@ Public Class MainWindow
                                         End Sub)
 
         AddEntry("Avaliação de medidas", AddressOf AbrirAvaliacaoMedidas)
+        InovarMais.Core.Web.WebSession.Bus.Register(Of AlteraNomeFotoAluno)(Me)
+    End Sub
+
+    Public ReadOnly Property Identity As String Implements IHandle(Of AlteraNomeFotoAluno).Identity
+        Get
+            Return InovarMais.Core.Web.WebSession.Id
+        End Get
+    End Property
+
+    ''' <summary>The student made current: the picker moves to him when he is among its students (0, or another student, leaves it as it is).</summary>
+    Public Sub React(message As AlteraNomeFotoAluno) Implements IHandle(Of AlteraNomeFotoAluno).React
+        Dim i = CmbAluno.Items.Cast(Of DTOAlunosDaDisciplinaDoProfessor).ToList.FindIndex(Function(a) a.FK_Aluno = message.IdAluno)
+        If i >= 0 Then CmbAluno.SelectedIndex = i
     End Sub
 
     ''' <summary>

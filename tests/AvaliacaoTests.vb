@@ -1,6 +1,4 @@
 Imports ClosedXML.Excel
-Imports EnsinoBasico.Msg
-Imports InovarMais.Core.Bus
 Imports InovarMais.Core.Shared
 Imports InovarMais.Core.Web
 Imports InovarServices.Semestres
@@ -74,19 +72,6 @@ Public Class AvaliacaoTests
         Next
         Assert.True(DL54_AvaliacaoMedidasService.SaveAvaliacoesMedidas(AppItem.EMAEI, Ano, alunos, "Teste", "127.0.0.1").IsValid)
     End Sub
-
-    Private Class OuvinteAluno
-        Implements IHandle(Of AlteraNomeFotoAluno)
-        Public IdAluno As Integer = -1
-        Public ReadOnly Property Identity As String Implements IHandle(Of AlteraNomeFotoAluno).Identity
-            Get
-                Return WebSession.Id
-            End Get
-        End Property
-        Public Sub React(message As AlteraNomeFotoAluno) Implements IHandle(Of AlteraNomeFotoAluno).React
-            IdAluno = message.IdAluno
-        End Sub
-    End Class
 
 #End Region
 
@@ -298,15 +283,14 @@ Public Class AvaliacaoTests
     Public Sub E5_ClickMakesTheStudentCurrent()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim ecra = Avaliacao(Iniciar(data, "dt"))
-                       Dim ouvinte As New OuvinteAluno
-                       ecra.Bus.Register(ouvinte)
+                       Dim w = Iniciar(data, "dt")
+                       Dim ecra = Avaliacao(w)
+                       Assert.Equal(Afonso, w.Aluno.NomeAluno)
                        Dim dg = Ctl(Of SWF.DataGridView)(ecra, "dg")
                        ClicarCelula(dg, "colNome", Linha(dg, "colNome", Diogo))
                        Dim report = SessionHelper.GetFromSession().Report
                        Assert.Equal({2603, 1003, 4}, {report.FK_Matricula, report.FK_Aluno, report.FK_Turma})
-                       Assert.Equal(1003, ouvinte.IdAluno)
-                       GC.KeepAlive(ouvinte)
+                       Assert.Equal(Diogo, w.Aluno.NomeAluno)
                    End Sub)
         End Using
     End Sub

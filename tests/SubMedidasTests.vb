@@ -13,10 +13,11 @@ Public Class SubMedidasTests
 
 #Region "Helpers"
 
-    ''' <summary>"Submedidas do aluno" with the student picked.</summary>
+    ''' <summary>"Submedidas do aluno" with the student picked: the control of the window it opens.</summary>
     Private Shared Function SubMedidas(w As MainWindow, aluno As String) As DL54_AcomodacoesAlunoMatricula
         Escolher(w.CmbAluno, aluno)
-        Return CType(Entrada(w, "Submedidas do aluno"), DL54_AcomodacoesAlunoMatricula)
+        Entrada(w, "Submedidas do aluno")
+        Return Ui.Opened(Of SWF.Form)().Controls.OfType(Of DL54_AcomodacoesAlunoMatricula).Single
     End Function
 
     ''' <summary>Clicks the sub-measure's box: the last column of a teacher's grid, or the discipline's column of the EMAEI's.</summary>
@@ -124,10 +125,8 @@ Public Class SubMedidasTests
     Public Sub F2_TeacherMarksSubMeasuresAndTheRecordIsCreatedAndRemoved()
         Using data As New TestData()
             Ui.Run(Sub()
-                       Dim lista = Entrar(data, "prof")
-                       Dim menu = CType(Entrada(lista, "DL 54"), DL54_Menu)
-                       Dim w As New MainWindow()
-                       w.Show()
+                       Dim w = Entrar(data, "prof")
+                       Dim menu = CType(Entrada(w, "DL 54"), DL54_Menu)
                        Dim ecra = SubMedidas(w, Afonso)
                        Clicar(ecra, "btnAdd")
                        Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplina)()

@@ -30,10 +30,14 @@ Namespace Gizmox.WebGUI.Forms
         Public Shadows Event FormClosing As FormClosingEventHandler
         Public Shadows Event FormClosed As FormClosedEventHandler
 
-        ''' <summary>Shows the form over the active form and returns without waiting for it to close.</summary>
+        ''' <summary>
+        ''' Shows the form over the active form and returns without waiting for it to close; until it
+        ''' closes, the program's other windows take no input (see <see cref="ModalDialogs"/>).
+        ''' </summary>
         Public Shadows Function ShowDialog() As SWF.DialogResult
             Dim active = SWF.Form.ActiveForm
             If Owner Is Nothing AndAlso active IsNot Nothing AndAlso active IsNot Me Then Owner = active
+            ModalDialogs.Open(Me, active)
             Show()
             Return SWF.DialogResult.None
         End Function
@@ -54,6 +58,7 @@ Namespace Gizmox.WebGUI.Forms
 
         Protected Overrides Sub OnFormClosed(e As SWF.FormClosedEventArgs)
             _closed = True
+            ModalDialogs.Shown.Remove(Me)
             MyBase.OnFormClosed(e)
             RaiseEvent FormClosed(Me, New FormClosedEventArgs(e.CloseReason))
             If _disposePending Then Dispose()
@@ -85,6 +90,46 @@ Namespace Gizmox.WebGUI.Forms
                 Visible = value
             End Set
         End Property
+    End Class
+
+    ''' <summary>
+    ''' As in the web framework, a form shown with ShowDialog keeps the user away from the windows
+    ''' behind it until it closes: while dialogs are open, mouse and keyboard input to every other open
+    ''' form is dropped, and only the last dialog opened (with its drop-downs) takes it.
+    ''' </summary>
+    Friend Class ModalDialogs
+        Implements SWF.IMessageFilter
+
+        Friend Shared ReadOnly Shown As New List(Of Form)
+        Private Shared _filter As ModalDialogs
+
+        Friend Shared Sub Open(dialog As Form, behind As SWF.Control)
+            If _filter Is Nothing Then
+                _filter = New ModalDialogs
+                SWF.Application.AddMessageFilter(_filter)
+            End If
+            Shown.Add(dialog)
+            If behind IsNot Nothing Then ReleaseCapture(behind)
+        End Sub
+
+        ''' <summary>The control of the window behind that a mouse press opened the dialog from gives the mouse up: the release it waits for no longer reaches it.</summary>
+        Private Shared Sub ReleaseCapture(c As SWF.Control)
+            If c.Capture Then c.Capture = False
+            For Each child As SWF.Control In c.Controls
+                ReleaseCapture(child)
+            Next
+        End Sub
+
+        Public Function PreFilterMessage(ByRef m As SWF.Message) As Boolean Implements SWF.IMessageFilter.PreFilterMessage
+            Const WM_KEYFIRST = &H100, WM_KEYLAST = &H109, WM_MOUSEFIRST = &H200, WM_LBUTTONDOWN = &H201, WM_MOUSELAST = &H20E
+            If Not ((m.Msg >= WM_KEYFIRST AndAlso m.Msg <= WM_KEYLAST) OrElse (m.Msg >= WM_MOUSEFIRST AndAlso m.Msg <= WM_MOUSELAST)) Then Return False
+            Dim top = Shown.LastOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed)
+            Dim window = TryCast(SWF.Control.FromChildHandle(m.HWnd)?.TopLevelControl, SWF.Form)
+            If top Is Nothing OrElse window Is Nothing OrElse window Is top Then Return False
+            ' A click on a window behind brings the dialog back to the front.
+            If m.Msg = WM_LBUTTONDOWN Then top.Activate()
+            Return True
+        End Function
     End Class
 
     ''' <summary>A user control whose Load runs when it is added to a parent, not when its form is shown.</summary>
@@ -250,6 +295,14 @@ Namespace Gizmox.WebGUI.Forms
         Implements Control
 
         Public Property CustomTemplate As String
+
+        ''' <summary>The framework's small buttons (20 pixels high, captions such as "|||" or "Ex") show their caption: one too high for the space inside the border and padding, where System.Windows.Forms draws none, is drawn over the whole button.</summary>
+        Protected Overrides Sub OnPaint(e As SWF.PaintEventArgs)
+            MyBase.OnPaint(e)
+            If SWF.TextRenderer.MeasureText(Text, Font).Height <= ClientSize.Height - Padding.Vertical - 8 Then Return
+            SWF.TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, If(Enabled, ForeColor, SystemColors.GrayText),
+                                      SWF.TextFormatFlags.HorizontalCenter Or SWF.TextFormatFlags.VerticalCenter Or SWF.TextFormatFlags.SingleLine Or SWF.TextFormatFlags.NoPadding)
+        End Sub
 
         Private Property ControlDock As SWF.DockStyle Implements Control.Dock
             Get
