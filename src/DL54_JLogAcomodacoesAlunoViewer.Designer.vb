@@ -72,7 +72,7 @@ Partial Class DL54_JLogAcomodacoesAlunoViewer
         '
         Me.btnExcel.Anchor = CType((Gizmox.WebGUI.Forms.AnchorStyles.Top Or Gizmox.WebGUI.Forms.AnchorStyles.Right), Gizmox.WebGUI.Forms.AnchorStyles)
         Me.btnExcel.CustomTemplate = "BtReportExcel_Style"
-        Me.btnExcel.Location = New System.Drawing.Point(671, 6)
+        Me.btnExcel.Location = New System.Drawing.Point(564, 6)
         Me.btnExcel.Name = "btnExcel"
         Me.btnExcel.Size = New System.Drawing.Size(20, 20)
         Me.btnExcel.TabIndex = 0

@@ -444,7 +444,7 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
                 ShowConfirmation(confirmations, Sub() SaveWithoutCheck(reload, onOkCallbackAsync))
                 Return False
             Else
-                SaveWithoutCheck(reload, onOkCallbackAsync)
+                SaveWithoutCheck(reload)
                 Return True
             End If
         Else

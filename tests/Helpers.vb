@@ -63,6 +63,14 @@ Public Module Helpers
         Return DirectCast(c, Gizmox.WebGUI.Forms.Control).GetControlsOfType(GetType(SWF.Control))
     End Function
 
+    ''' <summary>Clicks the visible button of the name after checking that it lies inside its window, where a user can reach it.</summary>
+    Public Sub ClicarNaJanela(dono As SWF.Control, nome As String)
+        Dim b = Todos(dono).OfType(Of SWF.Button).Single(Function(x) x.Name = nome AndAlso x.Visible)
+        Dim f = b.FindForm()
+        Assert.True(f.ClientRectangle.Contains(f.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))), b.Name & " fora da janela")
+        Clicar(b)
+    End Sub
+
     ''' <summary>Clicks the control: a button as a user does, any other (a label, a check box) through its click.</summary>
     Public Sub Clicar(c As SWF.Control)
         If TypeOf c Is SWF.Button Then

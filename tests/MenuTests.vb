@@ -56,12 +56,14 @@ Public Class MenuTests
                        Dim menu = Abrir(data, "admin")
                        Assert.Empty(menu.Controls.Find("lblSemDados", True).Where(Function(c) c.Text.Contains("medidas configuradas")))
                        Assert.Empty(Alunos(menu))
-                       Assert.Equal("Não há alunos sinalizados", Ctl(Of SWF.Label)(Ctl(Of DL54_MenuAluno)(menu, "menuAluno"), "lblSemDados").Text)
+                       Assert.True(Ctl(Of SWF.Label)(menu, "lblSemDados").Visible)
+                       Assert.Equal("Não há alunos sinalizados", Ctl(Of SWF.Label)(menu, "lblSemDados").Text)
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1006, 0, 1, "Teste", "")
                        Clicar(menu, "btnRefresh")
                        Assert.Equal({Afonso, Carolina}, Alunos(menu))
                        Assert.Equal("Alunos: 2", Ctl(Of SWF.Label)(menu, "lblTotal").Text)
+                       Assert.Empty(menu.Controls.Find("lblSemDados", True))
                    End Sub)
         End Using
     End Sub
@@ -158,6 +160,7 @@ Public Class MenuTests
                        ClicarCelula(dg, 3, Linha(dg, 1, Afonso))
                        Responder("Deseja eliminar todos os registos relativos a medidas de suporte à aprendizagem e à inclusão, do aluno " & Afonso & "?", "Sim")
                        Assert.Empty(Alunos(menu))
+                       Assert.True(Ctl(Of SWF.Label)(menu, "lblSemDados").Visible)
                        Assert.Empty(Store.Dados.SinalizacoesDL54.Where(Function(x) x.AnoLetivo = Ano))
                        Assert.Empty(Store.Dados.ProcessoMedidasDL54.Where(Function(x) Not Store.Dados.ProcessosDL54.Any(Function(p) p.Id = x.IdProcesso)))
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.IdAluno = 1001 AndAlso x.Tipo = "Remoção" AndAlso x.Grupo = "Sinalização")

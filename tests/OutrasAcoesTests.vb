@@ -188,6 +188,8 @@ Public Class OutrasAcoesTests
                        Assert.Equal({"4102 - " & Beatriz}, Ctl(Of SWF.ComboBox)(dlg, "cmbAluno").Items.Cast(Of DL54_Aluno).Select(Function(x) x.Descricao))
                        Assert.Equal({"Eliminado o registo do aluno (sinalização, processo e submedidas).", "Aluno sinalizado para medidas de suporte à aprendizagem e à inclusão."},
                                     Coluna(Ctl(Of SWF.DataGridView)(dlg, "dg"), 2))
+                       ClicarNaJanela(dlg, "btnExcel")
+                       Assert.EndsWith("_HistóricoAlterações_4102.xls", InovarMais.Core.Web.FileDownloads.LastPath)
                    End Sub)
         End Using
     End Sub

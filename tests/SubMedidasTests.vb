@@ -74,7 +74,10 @@ Public Class SubMedidasTests
                        Dim w = Entrar(data, "emaei")
                        DL54_Service.AddSinalizacaoEProcesso(Ano, 1001, 0, 1, "Teste", "")
                        Dim aluno = Ctl(Of DL54_MenuAluno)(Entrada(w, "DL 54"), "menuAluno")
+                       Ctl(Of SWF.TextBox)(Ctl(Of DL54_AlunoMedidas)(aluno), "txtFundamentacao").Text = "Dificuldades na leitura."
                        Clicar(aluno, "btnSubMedidas")
+                       Responder("Pretende gravar?", "Sim")
+                       Assert.Single(SWF.Application.OpenForms.OfType(Of DL54_JAcomodacoesAlunoDisciplinas))
                        Dim j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
                        Assert.Equal({"Medida", "PT", "MAT", "ING", "CN", " "}, Ctl(Of MyDataGridViewNoFocus)(Ctl(Of SWF.Panel)(j, "pnlHeaders")).Columns.Cast(Of SWF.DataGridViewColumn).Select(Function(c) c.HeaderText))
                        Assert.Contains(Todos(j).OfType(Of SWF.Label), Function(l) l.Text = "Universal: " & Acomodacoes & " » Adaptações ao processo de avaliação")
@@ -179,6 +182,8 @@ Public Class SubMedidasTests
                        cmb.SelectedIndex = 2
                        Ui.Pump()
                        Assert.Equal({"Português"}, Coluna(Ctl(Of SWF.DataGridView)(j, "dg")))
+                       ClicarNaJanela(j, "btnExcel")
+                       Assert.EndsWith("_HistóricoAlterações_SubMedidas_4101_PT.xls", InovarMais.Core.Web.FileDownloads.LastPath)
                    End Sub)
         End Using
     End Sub

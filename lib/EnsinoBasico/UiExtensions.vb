@@ -302,13 +302,24 @@ Namespace EnsinoBasico
 
         ''' <summary>
         ''' Covers the control with a "no data" text with this alignment (every caller passes False
-        ''' for negrito and Nothing for imagem).
+        ''' for negrito and Nothing for imagem). A control its caller has hidden gets the text in its
+        ''' place instead, beside it in its parent.
         ''' </summary>
         <Extension>
         Public Sub SetNoData(controlo As Control, texto As String, alinhamento As System.Drawing.ContentAlignment, negrito As Boolean, imagem As Object)
             Dim c = DirectCast(controlo, SWF.Control)
             RemoveNoData(controlo)
-            Dim lbl As New Label With {.Name = NomeSemDados, .Text = texto, .TextAlign = alinhamento, .Dock = SWF.DockStyle.Fill, .BackColor = c.BackColor}
+            Dim lbl As New Label With {.Name = NomeSemDados, .Text = texto, .TextAlign = alinhamento, .BackColor = c.BackColor}
+            If Not c.Visible AndAlso c.Parent IsNot Nothing AndAlso c.Parent.Visible Then
+                lbl.Bounds = c.Bounds
+                lbl.Anchor = c.Anchor
+                lbl.Dock = c.Dock
+                lbl.Tag = c
+                c.Parent.Controls.Add(lbl)
+                c.Parent.Controls.SetChildIndex(lbl, c.Parent.Controls.GetChildIndex(c))
+                Return
+            End If
+            lbl.Dock = SWF.DockStyle.Fill
             ' The children shown are hidden behind the text (and shown again by RemoveNoData).
             Dim escondidos = c.Controls.Cast(Of SWF.Control)().Where(Function(x) x.Visible).ToList()
             For Each x In escondidos
@@ -319,12 +330,13 @@ Namespace EnsinoBasico
             lbl.BringToFront()
         End Sub
 
-        ''' <summary>Removes the "no data" text, if the control has one, and shows again the children it hid.</summary>
+        ''' <summary>Removes the "no data" text, if the control has one (inside it, or in its place), and shows again the children it hid.</summary>
         <Extension>
         Public Sub RemoveNoData(controlo As Control)
             Dim c = DirectCast(controlo, SWF.Control)
-            For Each lbl In c.Controls.Find(NomeSemDados, False)
-                c.Controls.Remove(lbl)
+            Dim noLugar = If(c.Parent?.Controls.Find(NomeSemDados, False).Where(Function(x) x.Tag Is c), Enumerable.Empty(Of SWF.Control)())
+            For Each lbl In c.Controls.Find(NomeSemDados, False).Where(Function(x) Not TypeOf x.Tag Is SWF.Control).Concat(noLugar).ToList()
+                lbl.Parent.Controls.Remove(lbl)
                 For Each x In If(TryCast(lbl.Tag, List(Of SWF.Control)), New List(Of SWF.Control))
                     x.Visible = True
                 Next
