@@ -37,7 +37,7 @@ Namespace Gizmox.WebGUI.Forms
         Public Shadows Function ShowDialog() As SWF.DialogResult
             Dim active = SWF.Form.ActiveForm
             If Owner Is Nothing AndAlso active IsNot Nothing AndAlso active IsNot Me Then Owner = active
-            ModalDialogs.Open(Me, active)
+            ModalDialogs.Open(Me)
             Show()
             Return SWF.DialogResult.None
         End Function
@@ -95,7 +95,8 @@ Namespace Gizmox.WebGUI.Forms
     ''' <summary>
     ''' As in the web framework, a form shown with ShowDialog keeps the user away from the windows
     ''' behind it until it closes: while dialogs are open, mouse and keyboard input to every other open
-    ''' form is dropped, and only the last dialog opened (with its drop-downs) takes it.
+    ''' form is dropped, and only the last dialog opened (with its drop-downs) takes it, as do the forms
+    ''' System.Windows.Forms shows modally above it (its open-file dialog, …).
     ''' </summary>
     Friend Class ModalDialogs
         Implements SWF.IMessageFilter
@@ -103,16 +104,18 @@ Namespace Gizmox.WebGUI.Forms
         Friend Shared ReadOnly Shown As New List(Of Form)
         Private Shared _filter As ModalDialogs
 
-        Friend Shared Sub Open(dialog As Form, behind As SWF.Control)
+        Friend Shared Sub Open(dialog As Form)
             If _filter Is Nothing Then
                 _filter = New ModalDialogs
                 SWF.Application.AddMessageFilter(_filter)
             End If
             Shown.Add(dialog)
-            If behind IsNot Nothing Then ReleaseCapture(behind)
+            For Each behind As SWF.Form In SWF.Application.OpenForms
+                ReleaseCapture(behind)
+            Next
         End Sub
 
-        ''' <summary>The control of the window behind that a mouse press opened the dialog from gives the mouse up: the release it waits for no longer reaches it.</summary>
+        ''' <summary>The control of a window behind that a mouse press opened the dialog from gives the mouse up: the release it waits for no longer reaches it.</summary>
         Private Shared Sub ReleaseCapture(c As SWF.Control)
             If c.Capture Then c.Capture = False
             For Each child As SWF.Control In c.Controls
@@ -125,7 +128,7 @@ Namespace Gizmox.WebGUI.Forms
             If Not ((m.Msg >= WM_KEYFIRST AndAlso m.Msg <= WM_KEYLAST) OrElse (m.Msg >= WM_MOUSEFIRST AndAlso m.Msg <= WM_MOUSELAST)) Then Return False
             Dim top = Shown.LastOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed)
             Dim window = TryCast(SWF.Control.FromChildHandle(m.HWnd)?.TopLevelControl, SWF.Form)
-            If top Is Nothing OrElse window Is Nothing OrElse window Is top Then Return False
+            If top Is Nothing OrElse window Is Nothing OrElse window Is top OrElse window.Modal Then Return False
             ' A click on a window behind brings the dialog back to the front.
             If m.Msg = WM_LBUTTONDOWN Then top.Activate()
             Return True
