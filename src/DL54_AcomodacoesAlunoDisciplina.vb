@@ -49,6 +49,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
         _isReadonly = isReadonly
         _dadosAlunoDisciplina = dadosAlunoDisciplina
         _onSave = onSave
+        _reloadAfterSave = reloadAfterSave
         _isDocente = isDocente
         _processo = numeroProcesso
 
@@ -89,8 +90,8 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
         If Me._isDocente Then
             ' For teachers, unsaved sub-measures that are not available to teachers are dropped.
             ' Stored ones are kept and later shown locked.
-            If acomodacoesAlunoDisciplina.Any(Function(x) Not x.Acomodacao.DisponivelDocentes AndAlso x.Acomodacao.Id = 0) Then
-                acomodacoesAlunoDisciplina = acomodacoesAlunoDisciplina.FindAll(Function(x) x.Acomodacao.DisponivelDocentes OrElse x.Acomodacao.Id > 0)
+            If acomodacoesAlunoDisciplina.Any(Function(x) Not x.Acomodacao.DisponivelDocentes AndAlso x.Id = 0) Then
+                acomodacoesAlunoDisciplina = acomodacoesAlunoDisciplina.FindAll(Function(x) x.Acomodacao.DisponivelDocentes OrElse x.Id > 0)
             End If
         End If
 
@@ -337,11 +338,11 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
             If Me.mainPnl.Controls.Count > 0 Then
                 Me.mainPnl.Controls(Me.mainPnl.Controls.Count - 1).Focus()
             End If
-            mainPnl.ResumeLayout(False)
 
             ' Dirty tracking is attached only after all grids exist.
             dirtyWarning.SetControlsToHandlerWhenDirty({mainPnl})
         End If
+        mainPnl.ResumeLayout(False)
 
     End Sub
 

@@ -242,10 +242,12 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
                     ' treats as new. An unticked cell only matters when a record exists, and that
                     ' record is flagged Deleted.
                     Dim tipo = CBool(row.Cells(dgCol.Index).Value)
-                    ' The lookup covers every loaded record of the pupil for the year, matched by
+                    ' The lookup covers the loaded records of the enrolment on screen, matched by
                     ' sub-measure id and subject.
                     Dim task2 = _subMedidasAluno.Find(Function(x) x.IdAcomodacao = idArea.Id AndAlso
-                                                              d.Disciplina.IsEqual(x.DadosAlunoDisciplina.Disciplina))
+                                                              d.Disciplina.IsEqual(x.DadosAlunoDisciplina.Disciplina) AndAlso
+                                                              x.DadosAlunoDisciplina.IdMatricula = _idMatricAplicacaoSelecionada.Item1 AndAlso
+                                                              x.DadosAlunoDisciplina.AplicacaoOrigem = _idMatricAplicacaoSelecionada.Item2)
                     If tipo Then 'gravar
                         If task2 Is Nothing Then
                             Dim dadosProfessor As New DadosAlunoDisciplina(_idAluno, _anoLetivo, _idTurma, _aplicacao, _idMatricula, d.Disciplina)
@@ -367,6 +369,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
             app = task.Item2
             matriculaAtual = False
         End If
+        _idMatricAplicacaoSelecionada = Tuple.Create(idMatricula, app)
 
         If _subMedidasAluno Is Nothing Then
             _subMedidasAluno = New List(Of DL54_Sub_MedidaAlunoDisciplina)

@@ -44,7 +44,7 @@ Partial Class DL54_AcomodacoesAlunoMatricula
         Me.dg.Name = "dg"
         Me.dg.ReadOnly = True
         Me.dg.RowTemplate.DefaultCellStyle.FormatProvider = New System.Globalization.CultureInfo("pt-PT")
-        Me.dg.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullColumnSelect
+        Me.dg.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dg.Size = New System.Drawing.Size(825, 343)
         Me.dg.TabIndex = 0
         Me.dg.UseInternalPaging = False

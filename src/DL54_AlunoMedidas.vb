@@ -390,8 +390,6 @@ Public Class DL54_AlunoMedidas
             Dim selectedIdsNovos As New HashSet(Of Integer)(selected.Select(Function(x) x.Id))
 
             Dim noProcessoIds = _processo.Medidas.Select(Function(x) x.Id)
-            ' If the selection keeps exactly the stored record ids, nothing more is checked.
-            If selectedIdsNovos.SetEquals(noProcessoIds) Then Return DL54_MenuAluno.DL54_MenuAlunoCanSaveResult.ValidResult
 
             ' The report service is consulted only when the process already has a report.
             Dim lvl = If(_processo.TemRTP OrElse _processo.TemPEI OrElse _processo.TemPIT,
@@ -416,6 +414,9 @@ Public Class DL54_AlunoMedidas
                     )
                 End If
             End If
+
+            ' If the selection keeps exactly the stored record ids, the lower-level check is skipped.
+            If selectedIdsNovos.SetEquals(noProcessoIds) Then Return DL54_MenuAluno.DL54_MenuAlunoCanSaveResult.ValidResult
 
             'AVISO de NÍVEL INFERIOR sem MEDIDA
             Dim medidasDecididasNovas As List(Of DL54_ProcessoMedidas) = selected.Where(Function(x) x.Decidida).ToList

@@ -51,7 +51,7 @@ Partial Class DL54_JAcomodacoesSeccoesConfig
         Me.dg.Name = "dg"
         Me.dg.ReadOnly = true
         Me.dg.RowTemplate.DefaultCellStyle.FormatProvider = New System.Globalization.CultureInfo("pt-PT")
-        Me.dg.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullColumnSelect
+        Me.dg.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dg.Size = New System.Drawing.Size(571, 400)
         Me.dg.TabIndex = 1
         Me.dg.UseInternalPaging = false

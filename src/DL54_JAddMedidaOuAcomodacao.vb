@@ -221,9 +221,9 @@ Public Class DL54_JAddMedidaOuAcomodacao
 
     Private Function JaExisteRegistoByTipo(idCategoria As Integer, descricao As String) As Boolean
         If _isAcomodacao Then
-            Return DL54_AcomodacoesService.ExisteSubMedida(_acomodacao.AnoLetivo, _acomodacao.IdMedidaParent, idCategoria, descricao)
+            Return DL54_AcomodacoesService.ExisteSubMedida(_acomodacao.AnoLetivo, _acomodacao.IdMedidaParent, idCategoria, descricao, _acomodacao.Id)
         Else
-            Return DL54_MedidasService.ExisteMedida(_acomodacao.AnoLetivo, idCategoria, descricao)
+            Return DL54_MedidasService.ExisteMedida(_acomodacao.AnoLetivo, idCategoria, descricao, _acomodacao.Id)
         End If
     End Function
 

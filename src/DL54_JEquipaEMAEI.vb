@@ -111,7 +111,7 @@ Public Class DL54_JEquipaEMAEI
                     ' For the coordinator, any other entry overlapping the range conflicts,
                     ' whoever its user is. Skipping the same Id stops an edited entry from
                     ' clashing with its own stored dates.
-                    Return x.Id <> _elemento.Id AndAlso (x.Inicio.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse x.Termo.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date))
+                    Return x.Id <> _elemento.Id AndAlso (x.Inicio.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse x.Termo.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse dtpInicio.Value.Date.IsBetween(x.Inicio, x.Termo))
                 End Function)
             badDataChecks.Add("As datas selecionadas estão em conflito com datas de elementos já atribuídos", anyBadDate)
         Else
@@ -119,7 +119,7 @@ Public Class DL54_JEquipaEMAEI
             Dim anyBadDate = _existentes.Any(
                 Function(x)
                     ' For permanent members, only entries of the same user conflict.
-                    Return x.Id <> _elemento.Id AndAlso x.IDUtilizador = idUtilizador AndAlso (x.Inicio.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse x.Termo.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date))
+                    Return x.Id <> _elemento.Id AndAlso x.IDUtilizador = idUtilizador AndAlso (x.Inicio.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse x.Termo.IsBetween(dtpInicio.Value.Date, dtpTermo.Value.Date) OrElse dtpInicio.Value.Date.IsBetween(x.Inicio, x.Termo))
                 End Function)
             badDataChecks.Add("O utilizador selecionado já está atribuido no intervalo de datas selecionado", anyBadDate)
         End If

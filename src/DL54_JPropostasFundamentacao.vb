@@ -26,6 +26,7 @@ Public Class DL54_JPropostasFundamentacao
             Me.Close()
             Me.Dispose()
             EnsinoBasico.MyMsg.W("Não existem propostas.")
+            Exit Sub
         End If
 
         ' Read-only hides the tick column and the add button, so nothing can be passed on.

@@ -74,17 +74,19 @@ Public Class DL54_JPublicarRTPs
         ' Keeps students whose process is approved and who still have at least one of the three
         ' documents unpublished. The per-type filter is applied later, in FillAlunos.
         _allAlunos = alunos.FindAll(
-            Function(x) x.ProcessoAtivo.Homologacao.HasValue AndAlso
+            Function(x) x.ProcessoAtivo IsNot Nothing AndAlso x.ProcessoAtivo.Homologacao.HasValue AndAlso
                         (Not x.ProcessoAtivo.RTP_Publicado OrElse
                          Not x.ProcessoAtivo.PEI_Publicado OrElse
                          Not x.ProcessoAtivo.PIT_Publicado
                          )
         )
 
-        Dim checkA = New DataGridViewCheckAll()
-        checkA.Populate(dg, colCheck, False, Nothing, True, -9, 4)
-        pnlMain.Controls.Add(checkA)
-        checkA.BringToFront()
+        If Not pnlMain.Controls.OfType(Of DataGridViewCheckAll).Any Then
+            Dim checkA = New DataGridViewCheckAll()
+            checkA.Populate(dg, colCheck, False, Nothing, True, -9, 4)
+            pnlMain.Controls.Add(checkA)
+            checkA.BringToFront()
+        End If
         ' The blank placeholder covers the empty grid until a type is selected.
         pnlMain.SetNoData(" ", System.Drawing.ContentAlignment.MiddleCenter, False, Nothing)
     End Sub
@@ -127,7 +129,7 @@ Public Class DL54_JPublicarRTPs
                 ' words, which always match.
                 Dim words() = Split(su.StripAccents, " ")
                 If Not ContainsAllStrings(d.Nome.ToLower.StripAccents, words) AndAlso
-                    Not d.Turma.Contains(su) AndAlso
+                    Not d.Turma.ToLower.Contains(su) AndAlso
                     Not d.Processo.ToString().Contains(su) Then
                     Continue For
                 End If

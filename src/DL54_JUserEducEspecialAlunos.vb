@@ -43,11 +43,13 @@ Public Class DL54_JUserEducEspecialAlunos
         FillAlunos(alunos, docentes)
         FillGrid()
 
-        Dim chkAll = New DataGridViewCheckAll
-        chkAll.Populate(dg, colCheck, False, Nothing, True, 2, 9)
+        If Not Me.Controls.OfType(Of DataGridViewCheckAll).Any Then
+            Dim chkAll = New DataGridViewCheckAll
+            chkAll.Populate(dg, colCheck, False, Nothing, True, 2, 9)
 
-        Me.Controls.Add(chkAll)
-        chkAll.BringToFront()
+            Me.Controls.Add(chkAll)
+            chkAll.BringToFront()
+        End If
 
         ' Hidden until chkTodosAlunos is ticked, because only then are students with a teacher
         ' listed.
@@ -75,7 +77,7 @@ Public Class DL54_JUserEducEspecialAlunos
                     Dim encontrouNome = ContainsAllStrings(aluno.Nome.ToLower().StripAccents(), searchWords)
 
                     ' Class and process number must contain the whole search text as typed.
-                    If Not encontrouNome AndAlso Not aluno.Turma.Contains(textToSearch) AndAlso Not aluno.Processo.ToString().Contains(textToSearch) Then
+                    If Not encontrouNome AndAlso Not aluno.Turma.ToLower.Contains(textToSearch) AndAlso Not aluno.Processo.ToString().Contains(textToSearch) Then
                         Continue For
                     End If
                 End If
@@ -98,7 +100,7 @@ Public Class DL54_JUserEducEspecialAlunos
         Dim docentesAlunos As New List(Of Helper)
 
         ' Only processes flagged RTP become rows.
-        For Each sinalizacao In alunos.Where(Function(x) x.ProcessoAtivo.RTP)
+        For Each sinalizacao In alunos.Where(Function(x) x.ProcessoAtivo IsNot Nothing AndAlso x.ProcessoAtivo.RTP)
             Dim dadosHelper As New Helper With {
                 .IdProcesso = sinalizacao.ProcessoAtivo.Id,
                 .Turma = If(sinalizacao.DadosTurma IsNot Nothing, sinalizacao.DadosTurma.NomeTurmaComAno, ""),

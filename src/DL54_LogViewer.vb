@@ -54,7 +54,7 @@ Public Class DL54_LogViewer
         File.AddShet(dt, 22, 9, "Folha1", False)
 
         ' Dots are stripped so the only extension is ".xls".
-        Dim fileName = String.Format("DL54_{0}_HistóricoAlterações_{1}", Now.ToString("yyyyMMdd_hh_mm_ss"), NomeFicheiroExcel.Replace(".", ""))
+        Dim fileName = String.Format("DL54_{0}_HistóricoAlterações_{1}", Now.ToString("yyyyMMdd_HH_mm_ss"), NomeFicheiroExcel.Replace(".", ""))
         SendFile(File.AsByteArray(), fileName.ReplaceInvalidFileNameChars("") + ".xls", InovarMais.Core.[Shared].DownloadContentType.Excel)
     End Sub
 

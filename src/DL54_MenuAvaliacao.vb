@@ -102,7 +102,7 @@ Public Class DL54_MenuAvaliacao
             Dim dispseleccionada = lst_ofertas.Find(Function(x) x.IdOfertaCurricular = idOfertaCurricular)
             If dispseleccionada IsNot Nothing Then
                 If (dispseleccionada.IDsOfertaTurno.Count > 1 AndAlso Not Me._isDTorAdmin) Then
-                    dispseleccionada.IDsOfertaTurno = DL54_AvaliacaoMedidasService.GetIdsOfertaTurnoProfessor(Me._app, Me._idProfessor, Me._idTurma, _idDisciplina, dispseleccionada.IDMatrizCurricular).ToArray()
+                    dispseleccionada.IDsOfertaTurno = DL54_AvaliacaoMedidasService.GetIdsOfertaTurnoProfessor(Me._app, Me._idProfessor, Me._idTurma, dispseleccionada.IDDisciplina, dispseleccionada.IDMatrizCurricular).ToArray()
                 End If
                 _ofertasTurma.Add(dispseleccionada)
             End If

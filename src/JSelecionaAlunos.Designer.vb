@@ -97,7 +97,7 @@ Partial Class JSelecionaAlunos
         Me.DGSeleccaoAluno.RowsDefaultCellStyle = DataGridViewCellStyle5
         Me.DGSeleccaoAluno.RowTemplate.DefaultCellStyle.FormatProvider = New System.Globalization.CultureInfo("pt-PT")
         Me.DGSeleccaoAluno.ScrollBars = Gizmox.WebGUI.Forms.ScrollBars.Vertical
-        Me.DGSeleccaoAluno.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullColumnSelect
+        Me.DGSeleccaoAluno.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DGSeleccaoAluno.Size = New System.Drawing.Size(399, 294)
         Me.DGSeleccaoAluno.TabIndex = 0
         Me.DGSeleccaoAluno.UseInternalPaging = False

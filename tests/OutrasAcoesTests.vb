@@ -108,6 +108,11 @@ Public Class OutrasAcoesTests
                        Dim dlg = Acao(Of DL54_JUserEducEspecialAlunos)(menu, "Atribuir docente de educação especial a aluno com RTP")
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
                        Assert.Equal({Carolina, Guilherme}, Coluna(dg, 2))
+                       Ctl(Of SWF.TextBox)(Ctl(Of ucPesquisa)(dlg)).Text = "TIG"
+                       Ctl(Of SWF.Button)(Ctl(Of ucPesquisa)(dlg)).PerformClick()
+                       Assert.Equal({Guilherme}, Coluna(dg, 2))
+                       Ctl(Of SWF.TextBox)(Ctl(Of ucPesquisa)(dlg)).Text = ""
+                       Ctl(Of SWF.Button)(Ctl(Of ucPesquisa)(dlg)).PerformClick()
                        Clicar(dlg, "btnSave")
                        Responder("Não selecionou qualquer aluno." & Environment.NewLine & "Não selecionou o docente.")
                        Ctl(Of SWF.ComboBox)(dlg, "cbmUserEducEspecial").SelectedValue = 6
@@ -148,6 +153,9 @@ Public Class OutrasAcoesTests
                        Dim dlg = Acao(Of DL54_JPublicarRTPs)(menu, "Disponibilizar documentos ao encarregado de educação")
                        Ctl(Of SWF.ComboBox)(dlg, "cmbTipo").SelectedValue = DL54_TipoQuestionario.RTP
                        Dim dg = Ctl(Of SWF.DataGridView)(dlg, "dg")
+                       Assert.Equal({Carolina}, Coluna(dg, 2))
+                       Ctl(Of SWF.TextBox)(Ctl(Of ucPesquisa)(dlg)).Text = "8.º B"
+                       Ctl(Of SWF.Button)(Ctl(Of ucPesquisa)(dlg)).PerformClick()
                        Assert.Equal({Carolina}, Coluna(dg, 2))
                        Clicar(dlg, "btnSave")
                        Responder("Não selecionou qualquer aluno.")

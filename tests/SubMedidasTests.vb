@@ -95,6 +95,14 @@ Public Class SubMedidasTests
                        Assert.Empty(DoAno)
                        Assert.Equal({"Retirada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"").", "Assinalada a submedida ""Tempo suplementar para a realização da prova"" (medida ""As acomodações curriculares"")."},
                                     DL54_AcomodacoesAlunoLogService.GetLogs(AppItem.EMAEI, 2601).Select(Function(x) x.Descricao))
+
+                       Store.Dados.SubMedidasAlunoDL54.Add(New SubMedidaAlunoDL54 With {.Id = 99, .AnoLetivo = Ano, .IdAluno = 1001, .App = AppItem.EMAEI, .IdMatricula = 2699, .IdTurma = 5,
+                           .IdDisciplina = 2, .IdTipo = 1, .IdSubMedida = Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.Descricao = Tempo).Id, .IdProfessor = 14, .Data = Today})
+                       Clicar(aluno, "btnSubMedidas")
+                       j = Ui.Opened(Of DL54_JAcomodacoesAlunoDisciplinas)()
+                       Assinalar(j, Tempo, "MAT")
+                       Clicar(j, "btnSave")
+                       Assert.Contains(DoAno, Function(x) x.IdMatricula = 2601 AndAlso x.IdDisciplina = 2)
                    End Sub)
         End Using
     End Sub

@@ -124,9 +124,9 @@ Namespace DL54
                 Select(Function(x) x.Ordem).DefaultIfEmpty(0).Max() + 1
         End Function
 
-        ''' <summary>Whether the section already has a sub-measure with this description (trimmed, any case).</summary>
-        Public Shared Function ExisteSubMedida(anoLetivo As Integer, idMedidaParent As Integer, idCategoria As Integer, descricao As String) As Boolean
-            Return SubMedidas(anoLetivo, idMedidaParent).Any(Function(x) x.IdCategoria = idCategoria AndAlso DL54_MedidasService.MesmaDescricao(x.Descricao, descricao))
+        ''' <summary>Whether the section already has another sub-measure (not idExcluir) with this description (trimmed, any case).</summary>
+        Public Shared Function ExisteSubMedida(anoLetivo As Integer, idMedidaParent As Integer, idCategoria As Integer, descricao As String, idExcluir As Integer) As Boolean
+            Return SubMedidas(anoLetivo, idMedidaParent).Any(Function(x) x.Id <> idExcluir AndAlso x.IdCategoria = idCategoria AndAlso DL54_MedidasService.MesmaDescricao(x.Descricao, descricao))
         End Function
 
         Friend Shared Function SubMedidas(anoLetivo As Integer, idMedidaParent As Integer) As IEnumerable(Of MedidaDL54)

@@ -86,9 +86,9 @@ Namespace DL54
             Return Medidas(ano).Where(Function(x) x.IdCategoria = idCategoria).Select(Function(x) x.Ordem).DefaultIfEmpty(0).Max() + 1
         End Function
 
-        ''' <summary>Whether the year already has a measure of the category with this description (trimmed, any case).</summary>
-        Public Shared Function ExisteMedida(anoLetivo As Integer, idCategoria As Integer, descricao As String) As Boolean
-            Return Medidas(anoLetivo).Any(Function(x) x.IdCategoria = idCategoria AndAlso MesmaDescricao(x.Descricao, descricao))
+        ''' <summary>Whether the year already has another measure (not idExcluir) of the category with this description (trimmed, any case).</summary>
+        Public Shared Function ExisteMedida(anoLetivo As Integer, idCategoria As Integer, descricao As String, idExcluir As Integer) As Boolean
+            Return Medidas(anoLetivo).Any(Function(x) x.Id <> idExcluir AndAlso x.IdCategoria = idCategoria AndAlso MesmaDescricao(x.Descricao, descricao))
         End Function
 
         Friend Shared Function Medidas(anoLetivo As Integer) As IEnumerable(Of MedidaDL54)

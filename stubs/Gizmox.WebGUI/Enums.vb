@@ -64,7 +64,6 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Enum DataGridViewSelectionMode
         FullRowSelect = SWF.DataGridViewSelectionMode.FullRowSelect
-        FullColumnSelect = SWF.DataGridViewSelectionMode.FullColumnSelect
     End Enum
 
     Public Enum DataGridViewTriState

@@ -9,7 +9,7 @@ Namespace Gizmox.WebGUI.Forms
     ''' A grid that holds only the rows the code adds (no new-row placeholder), whose rows are
     ''' <see cref="DataGridViewRow"/>, whose check-box cells commit at once and whose click and
     ''' value-changed events carry the framework's argument type. Columns are not sorted by a
-    ''' header click (SortMode stays NotSortable), which also lets a grid use FullColumnSelect.
+    ''' header click (SortMode stays NotSortable).
     ''' </summary>
     Public Class DataGridView
         Inherits SWF.DataGridView
