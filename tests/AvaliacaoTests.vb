@@ -375,7 +375,7 @@ Public Class AvaliacaoTests
                        Iniciar(data, "dt")
                        Assert.True(DL54_AvaliacaoMedidasService.IsProfessorDisciplina(AppItem.EMAEI, 13, 4, 1, 401))
                        Assert.False(DL54_AvaliacaoMedidasService.IsProfessorDisciplina(AppItem.EMAEI, 13, 4, 2, 402))
-                       Dim turnos = DL54_AvaliacaoMedidasService.GetIdsOfertaTurnoProfessor(AppItem.EMAEI, 16, 4, 0, 83)
+                       Dim turnos = DL54_AvaliacaoMedidasService.GetIdsOfertaTurnoProfessor(AppItem.EMAEI, 16, 4, 3, 83)
                        Assert.Equal({4032}, turnos)
                        Dim cfg = MomentosDeAvaliacaoHelper.MomentoWithAtivo.CreateFromSemestresOrClassica(4, AppItem.EMAEI, Ano, 1)
                        Dim ingles = DL54_AvaliacaoMedidasService.GetAvaliacoesPorDisciplina(AppItem.EMAEI, Ano, 4, 3, turnos, 1, 1, 83, cfg.momentos, cfg.MomentoAtivo, False)

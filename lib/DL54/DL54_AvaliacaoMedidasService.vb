@@ -37,14 +37,13 @@ Namespace DL54
         End Function
 
         ''' <summary>
-        ''' The shifts the teacher teaches of the class's offer of the matrix row (of the discipline,
-        ''' when idDisciplina is given).
+        ''' The shifts the teacher teaches of the class's offer of the discipline in the matrix row.
         ''' </summary>
         Public Shared Function GetIdsOfertaTurnoProfessor(app As AppItem, idProfessor As Integer, idTurma As Integer, idDisciplina As Integer, idMatrizCurricular As Integer) As List(Of Integer)
             Dim d = Store.Dados
             If Not d.Turmas.Any(Function(t) t.Id = idTurma AndAlso t.App = app) Then Return New List(Of Integer)
             Dim ofertas = d.OfertasCurriculares.Where(Function(o) o.IdTurma = idTurma AndAlso o.IdMatrizCurricular = idMatrizCurricular AndAlso
-                                                          (idDisciplina <= 0 OrElse o.IdDisciplina = idDisciplina)).Select(Function(o) o.Id).ToList
+                                                          o.IdDisciplina = idDisciplina).Select(Function(o) o.Id).ToList
             Return d.OfertasTurno.Where(Function(t) t.IdDocente = idProfessor AndAlso ofertas.Contains(t.IdOfertaCurricular)).Select(Function(t) t.Id).ToList
         End Function
 
