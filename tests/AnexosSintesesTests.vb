@@ -4,7 +4,7 @@ Imports SWF = System.Windows.Forms
 
 ''' <summary>
 ''' The attachments of a student's process and the import of the approved measures into the global
-''' synthesis (jobs G1–G3, H1–H2), from the start's "Anexos" and "Síntese global" entries.
+''' synthesis, from the start's "Anexos" and "Síntese global" entries.
 ''' </summary>
 Public Class AnexosSintesesTests
     Implements IDisposable
@@ -53,7 +53,7 @@ Public Class AnexosSintesesTests
                                t.Stop()
                                t.Dispose()
                                f.Controls.OfType(Of SWF.ComboBox).Single(Function(c) c.GetType() Is GetType(SWF.ComboBox) AndAlso c.DropDownStyle = SWF.ComboBoxStyle.DropDown).Text = caminho
-                               CType(f.AcceptButton, SWF.Button).PerformClick()
+                               f.AcceptButton.PerformClick()
                            End Sub
         t.Start()
         Return caminho
@@ -98,10 +98,10 @@ Public Class AnexosSintesesTests
 
 #End Region
 
-#Region "Jobs"
+#Region "Screens"
 
     <Fact>
-    Public Sub G1_AnexosListsTheAttachmentsOfThePickedStudentsProcess()
+    Public Sub AnexosListsTheAttachmentsOfThePickedStudentsProcess()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    Dim idAfonso = CriarProcesso(1001, {Diferenciacao}).Id
@@ -123,7 +123,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub G2_AdicionarAnexoCopiesTheChosenFileAndListsItWithItsDate()
+    Public Sub AdicionarAnexoCopiesTheChosenFileAndListsItWithItsDate()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    Dim id = CriarProcesso(1001, {Diferenciacao}).Id
@@ -142,7 +142,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub G3_RemoveDeletesTheAttachmentAndItsFile()
+    Public Sub RemoveDeletesTheAttachmentAndItsFile()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
@@ -161,7 +161,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub G3_FecharClosesAndTheCallerIsToldWhenClosed()
+    Public Sub FecharClosesAndTheCallerIsToldWhenClosed()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
@@ -176,7 +176,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub H1_EsteAlunoAppendsTheStudentsApprovedMeasuresAndSavesThem()
+    Public Sub EsteAlunoAppendsTheStudentsApprovedMeasuresAndSavesThem()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "dt")
                    CriarProcesso(1001, {Diferenciacao, ApoioTutorial}, {NaoSignificativas})
@@ -192,7 +192,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub H1_TodosOsAlunosAlsoWritesTheOtherStudentsTextsOfTheClass()
+    Public Sub TodosOsAlunosAlsoWritesTheOtherStudentsTextsOfTheClass()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    CriarProcesso(1001, {Diferenciacao})
@@ -213,7 +213,7 @@ Public Class AnexosSintesesTests
     End Sub
 
     <Fact>
-    Public Sub H2_ProfessionalClassImportsIntoObservacoes()
+    Public Sub ProfessionalClassImportsIntoObservacoes()
         Ui.Run(Sub()
                    Dim w = Entrar(_data, "admin")
                    CriarProcesso(1011, {ApoioTutorial})
@@ -242,13 +242,13 @@ Public Class AnexosSintesesTests
                    Dim r = Importar(w, Afonso)
                    r.Item1.TxtSintese.Text = "Empenhado." & vbCrLf & LinhaApoioTutorial
                    Optar(r.Item2, "Este aluno")
-                   Dim uma = r.Item1.TxtSintese.Text
-                   Assert.Equal("Empenhado." & vbCrLf & LinhaApoioTutorial & vbCrLf & DL54_SintesesGlobaisService.TituloMedidas & vbCrLf & LinhaDiferenciacao, uma)
+                   Dim texto = r.Item1.TxtSintese.Text
+                   Assert.Equal("Empenhado." & vbCrLf & LinhaApoioTutorial & vbCrLf & DL54_SintesesGlobaisService.TituloMedidas & vbCrLf & LinhaDiferenciacao, texto)
 
                    r.Item1.BtnImportar.PerformClick()
                    Optar(Ui.Opened(Of JEscolheUmaDeDuasOpcoes)(), "Todos os alunos")
-                   Assert.Equal(uma, r.Item1.TxtSintese.Text)
-                   Assert.Equal(uma, Sintese(2601))
+                   Assert.Equal(texto, r.Item1.TxtSintese.Text)
+                   Assert.Equal(texto, Sintese(2601))
                End Sub)
     End Sub
 

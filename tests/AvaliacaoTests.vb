@@ -5,8 +5,8 @@ Imports InovarServices.Semestres
 Imports SWF = System.Windows.Forms
 
 ''' <summary>
-''' The monitoring (jobs D1–D3, as admin, from "Monitorização DL 54") and the evaluation of measures
-''' (jobs E1–E5, as dt, director of 8.º A, from "Avaliação de medidas"), then the rules they rest on.
+''' The monitoring (as admin, from "Monitorização DL 54") and the evaluation of measures
+''' (as dt, director of 8.º A, from "Avaliação de medidas"), then the rules they rest on.
 ''' </summary>
 Public Class AvaliacaoTests
 
@@ -75,10 +75,10 @@ Public Class AvaliacaoTests
 
 #End Region
 
-#Region "D. Monitoring"
+#Region "Monitoring"
 
     <Fact>
-    Public Sub D1_MonitoringListsTheYearsRecordsFiltersAndSwitchesYear()
+    Public Sub MonitoringListsTheYearsRecordsFiltersAndSwitchesYear()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = CType(Entrada(Iniciar(data, "admin"), "Monitorização DL 54"), DL54_MenuMonitorizacao)
@@ -113,7 +113,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub D2_ExcelHoldsTheFilteredRows()
+    Public Sub ExcelHoldsTheFilteredRows()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Entrada(Iniciar(data, "admin"), "Monitorização DL 54")
@@ -131,7 +131,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub D3_PrintWritesTheMonitoringList()
+    Public Sub PrintWritesTheMonitoringList()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Entrada(Iniciar(data, "admin"), "Monitorização DL 54")
@@ -147,10 +147,10 @@ Public Class AvaliacaoTests
 
 #End Region
 
-#Region "E. Evaluation of measures"
+#Region "Evaluation of measures"
 
     <Fact>
-    Public Sub E1_ClassListsItsStudentsWithMeasuresPerMoment()
+    Public Sub ClassListsItsStudentsWithMeasuresPerMoment()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Iniciar(data, "dt")
@@ -189,7 +189,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub E2_TeacherRatesTheMeasuresOfHisDisciplineAtTheCurrentMoment()
+    Public Sub TeacherRatesTheMeasuresOfHisDisciplineAtTheCurrentMoment()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Avaliacao(Iniciar(data, "dt"))
@@ -231,7 +231,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub E3_ExcelHoldsEveryDisciplineOfTheClass()
+    Public Sub ExcelHoldsEveryDisciplineOfTheClass()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Iniciar(data, "dt")
@@ -251,7 +251,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub E4_PrintBarWritesTheClassAndStudentsEvaluation()
+    Public Sub PrintBarWritesTheClassAndStudentsEvaluation()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Iniciar(data, "dt")
@@ -280,7 +280,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub E5_ClickMakesTheStudentCurrent()
+    Public Sub ClickMakesTheStudentCurrent()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Iniciar(data, "dt")
@@ -300,7 +300,7 @@ Public Class AvaliacaoTests
 #Region "Rules"
 
     <Fact>
-    Public Sub Regra_SuggestionComparesTheCurrentProposalWithThePreviousMomentsOnly()
+    Public Sub Rules_SuggestionComparesTheCurrentProposalWithThePreviousMomentsOnly()
         Using data As New TestData()
             Ui.Run(Sub()
                        Iniciar(data, "dt")
@@ -330,7 +330,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub Regra_SaveAddsChangesAndRemovesRatingsAndRefusesBadRows()
+    Public Sub Rules_SaveAddsChangesAndRemovesRatingsAndRefusesBadRows()
         Using data As New TestData()
             Ui.Run(Sub()
                        Iniciar(data, "dt")
@@ -369,7 +369,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub Regra_ShiftsAndTeachersDecideWhoIsEvaluated()
+    Public Sub Rules_ShiftsAndTeachersDecideWhoIsEvaluated()
         Using data As New TestData()
             Ui.Run(Sub()
                        Iniciar(data, "dt")
@@ -387,7 +387,7 @@ Public Class AvaliacaoTests
     End Sub
 
     <Fact>
-    Public Sub Regra_MonitoringStateFollowsTheProcess()
+    Public Sub Rules_MonitoringStateFollowsTheProcess()
         Using data As New TestData()
             Ui.Run(Sub()
                        Iniciar(data, "admin")

@@ -1,6 +1,6 @@
 Imports SWF = System.Windows.Forms
 
-''' <summary>The yearly configuration (jobs C1 to C8), driven from the start's "Configuração DL 54" entry as admin.</summary>
+''' <summary>The yearly configuration, driven from the start's "Configuração DL 54" entry as admin.</summary>
 Public Class ConfigTests
 
     ''' <summary>Signs in as admin on the data copy, opens "Configuração DL 54" and answers the first-open message if asked.</summary>
@@ -21,7 +21,7 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C1_FirstOpenOfTheYearSeedsTheOfficialMeasuresInactive()
+    Public Sub FirstOpenOfTheYearSeedsTheOfficialMeasuresInactive()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data, "As medidas oficiais e as acomodações curriculares foram disponibilizadas com o estado de não ativas.")
@@ -29,7 +29,7 @@ Public Class ConfigTests
                        Assert.Equal(15, dg.Rows.Count)
                        Assert.Equal({"Universal", "Seletiva", "Adicional"}, Coluna(dg, "dgColCateg").Distinct)
                        Assert.All(Coluna(dg, "dgColAtiva"), Sub(v) Assert.Equal("False", v))
-                       Assert.True(DL54_ConfigService.TemMedidasSubMedidasOficiaisNoAno(2026))
+                       Assert.True(DL54_ConfigService.TemMedidasSubMedidasOficiaisNoAno(Ano))
 
                        ecra.Populate()
                        Assert.Null(Ui.Opened(Of MyMsgForm)())
@@ -38,13 +38,13 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C2_MeasuresAreActivatedAddedEditedMovedAndDeleted()
+    Public Sub MeasuresAreActivatedAddedEditedMovedAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim gestor = Ctl(Of DL54_GestorMedidas)(Configuracao(data), "menuMedidas")
                        Dim dg = Ctl(Of SWF.DataGridView)(gestor, "dg")
                        ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "O apoio tutorial"))
-                       Assert.True(Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = 2026 AndAlso x.Descricao = "O apoio tutorial").Ativa)
+                       Assert.True(Store.Dados.MedidasDL54.Single(Function(x) x.AnoLetivo = Ano AndAlso x.Descricao = "O apoio tutorial").Ativa)
 
                        Clicar(gestor, "btnAdd")
                        Dim dlg = Ui.Opened(Of DL54_JAddMedidaOuAcomodacao)()
@@ -77,13 +77,13 @@ Public Class ConfigTests
                        ClicarCelula(dg, "dgColDelete", Linha(dg, "dgColDescr", "Tutoria entre pares na turma"))
                        Responder("Tem a certeza que pretende eliminar a medida selecionada e submedidas associadas?", "Sim")
                        Assert.DoesNotContain("Tutoria entre pares na turma", Coluna(dg, "dgColDescr"))
-                       Assert.Equal(15, DL54_MedidasService.Load(2026).Count)
+                       Assert.Equal(15, DL54_MedidasService.Load(Ano).Count)
                    End Sub)
         End Using
     End Sub
 
     <Fact>
-    Public Sub C3_SubMeasureIsAddedInANewSectionAndToggled()
+    Public Sub SubMeasureIsAddedInANewSectionAndToggled()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -114,9 +114,9 @@ Public Class ConfigTests
                        Assert.Equal({"Apoios em sala de aula", "Tutoria entre pares", "True", "True"}, {0, 1, 2, 3}.Select(Function(i) CStr(r.Cells(i).Value)))
                        ClicarCelula(dg, "colEMAEI", Linha(dg, "dgColDescr", "Tutoria entre pares"))
                        ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "Tutoria entre pares"))
-                       Dim e = Store.Dados.MedidasDL54.Single(Function(x) x.Descricao = "Tutoria entre pares")
-                       Assert.False(e.DisponivelDocentes OrElse e.Ativa)
-                       Assert.Equal("Apoios em sala de aula", Store.Dados.SeccoesDL54.Single(Function(x) x.Id = e.IdCategoria).Descricao)
+                       Dim subMedida = Store.Dados.MedidasDL54.Single(Function(x) x.Descricao = "Tutoria entre pares")
+                       Assert.False(subMedida.DisponivelDocentes OrElse subMedida.Ativa)
+                       Assert.Equal("Apoios em sala de aula", Store.Dados.SeccoesDL54.Single(Function(x) x.Id = subMedida.IdCategoria).Descricao)
                        Assert.Equal({"False", "False"}, {2, 3}.Select(Function(i) CStr(r.Cells(i).Value)))
 
                        ClicarCelula(dg, "dgColEdit", Linha(dg, "dgColDescr", "Tutoria entre pares"))
@@ -130,7 +130,7 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C4_SectionsAreAddedToggledMovedEditedAndDeleted()
+    Public Sub SectionsAreAddedToggledMovedEditedAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -152,7 +152,7 @@ Public Class ConfigTests
                        Assert.Equal({"Acomodações curriculares", "Adaptações ao processo de avaliação", "Apoios em sala de aula"}, Coluna(dg, "dgColDescr"))
 
                        ClicarCelula(dg, "dgColAtiva", Linha(dg, "dgColDescr", "Adaptações ao processo de avaliação"))
-                       Assert.Equal(10, Store.Dados.MedidasDL54.Where(Function(x) x.AnoLetivo = 2026 AndAlso x.Ativa AndAlso If(x.CodigoOficial, "").StartsWith("SEC_ADAPTACOES_AVALIACAO")).Count)
+                       Assert.Equal(10, Store.Dados.MedidasDL54.Where(Function(x) x.AnoLetivo = Ano AndAlso x.Ativa AndAlso If(x.CodigoOficial, "").StartsWith("SEC_ADAPTACOES_AVALIACAO")).Count)
                        ClicarCelula(dg, "dgColUp", Linha(dg, "dgColDescr", "Apoios em sala de aula"))
                        Assert.Equal("Apoios em sala de aula", Coluna(dg, "dgColDescr")(1))
                        ClicarCelula(dg, "dgColEdit", Linha(dg, "dgColDescr", "Apoios em sala de aula"))
@@ -169,7 +169,7 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C5_EmaeiCoordinatorAndMemberAreAddedWithoutOverlapAndDeleted()
+    Public Sub EmaeiCoordinatorAndMemberAreAddedWithoutOverlapAndDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -204,13 +204,13 @@ Public Class ConfigTests
                        ClicarCelula(dgCoord, "colDelete", Linha(dgCoord, "colNome", "Sofia Almeida Costa"))
                        Responder("Deseja remover o registo?", "Sim")
                        Assert.Equal({"Rui Manuel Tavares"}, Coluna(dgCoord, "colNome"))
-                       Assert.Equal({"2:True", "3:False"}, Store.Dados.EquipaEMAEI.Where(Function(x) x.AnoLetivo = 2026).Select(Function(x) x.IdUtilizador & ":" & x.Coordenador))
+                       Assert.Equal({"2:True", "3:False"}, Store.Dados.EquipaEMAEI.Where(Function(x) x.AnoLetivo = Ano).Select(Function(x) x.IdUtilizador & ":" & x.Coordenador))
                    End Sub)
         End Using
     End Sub
 
     <Fact>
-    Public Sub C6_SignatureNeedsRoleAndNameAndIsSaved()
+    Public Sub SignatureNeedsRoleAndNameAndIsSaved()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -223,7 +223,7 @@ Public Class ConfigTests
                        cargo.SelectedValue = "O Diretor Pedagógico"
                        Clicar(ecra, "btnSaveAssinaturas")
                        Responder("Assinaturas gravadas com sucessso")
-                       Dim a = DL54_ConfigService.AssinaturasGet(2026)
+                       Dim a = DL54_ConfigService.AssinaturasGet(Ano)
                        Assert.Equal({"O Diretor Pedagógico", "Ana Paula Moura"}, {a.Cargo, a.Nome})
 
                        cargo.SelectedValue = "0"
@@ -233,7 +233,7 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C7_LastYearsConfigurationIsAppliedAndTheScreenReloads()
+    Public Sub LastYearsConfigurationIsAppliedAndTheScreenReloads()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -266,7 +266,7 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub C8_ChangeLogListsTheChangesAndExportsThemToExcel()
+    Public Sub ChangeLogListsTheChangesAndExportsThemToExcel()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim ecra = Configuracao(data)
@@ -296,15 +296,15 @@ Public Class ConfigTests
     Public Sub DefaultsGiveTheYearTheOfficialRowsOnceInactiveAsSeededFor2025()
         Using data As New TestData()
             AbrirDados(data, "admin")
-            DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(2026, False, "Helena", "::1")
-            DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(2026, False, "Helena", "::1")
+            DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(Ano, False, "Helena", "::1")
+            DL54_ConfigService.RecuperarMedidasSubMedidasDefaults(Ano, False, "Helena", "::1")
             Dim forma = Function(ano As Integer) Store.Dados.MedidasDL54.Where(Function(x) x.AnoLetivo = ano AndAlso x.Oficial).
                 Select(Function(x) $"{x.CodigoOficial}|{If(x.IdMedidaParent = 0, x.IdCategoria, 0)}|{x.Descricao}|{x.Ordem}").ToList
-            Assert.Equal(forma(2025), forma(2026))
-            Assert.Equal(29, forma(2026).Count)
-            Assert.DoesNotContain(Store.Dados.MedidasDL54, Function(x) x.AnoLetivo = 2026 AndAlso x.Ativa)
-            Assert.DoesNotContain(Store.Dados.SeccoesDL54, Function(x) x.AnoLetivo = 2026 AndAlso x.Ativa)
-            Assert.False(DL54_ConfigService.ExistemMedidasConfiguradas(2026))
+            Assert.Equal(forma(2025), forma(Ano))
+            Assert.Equal(29, forma(Ano).Count)
+            Assert.DoesNotContain(Store.Dados.MedidasDL54, Function(x) x.AnoLetivo = Ano AndAlso x.Ativa)
+            Assert.DoesNotContain(Store.Dados.SeccoesDL54, Function(x) x.AnoLetivo = Ano AndAlso x.Ativa)
+            Assert.False(DL54_ConfigService.ExistemMedidasConfiguradas(Ano))
             Assert.True(DL54_ConfigService.ExistemAcomodacoesConfiguradas(2025))
         End Using
     End Sub
@@ -317,12 +317,12 @@ Public Class ConfigTests
             Assert.Equal("O ano letivo 2024/25 não tem medidas configuradas.", r.Message)
             Assert.False(r.IsValid)
             For i = 1 To 2
-                Assert.True(DL54_ConfigService.RecuperarDeAno(False, 2025, 2026, True, True, True, "Helena", "::1").IsValid)
+                Assert.True(DL54_ConfigService.RecuperarDeAno(False, 2025, Ano, True, True, True, "Helena", "::1").IsValid)
             Next
-            Assert.Equal(16, DL54_MedidasService.Load(2026, True).Count)
-            Dim acomodacoes = DL54_MedidasService.Load(2026).Single(Function(x) x.CodigoOficial = DL54_MedidasOficiais.AcomodacoesCurriculares)
-            Assert.Equal({"Acomodações curriculares", "Adaptações ao processo de avaliação"}, DL54_AcomodacoesService.LoadCategorias(2026, acomodacoes.Id, True).Select(Function(c) c.Descricao))
-            Assert.Equal(4, DL54_AcomodacoesService.Load(2026, True, acomodacoes.Id).Count)
+            Assert.Equal(16, DL54_MedidasService.Load(Ano, True).Count)
+            Dim acomodacoes = DL54_MedidasService.Load(Ano).Single(Function(x) x.CodigoOficial = DL54_MedidasOficiais.AcomodacoesCurriculares)
+            Assert.Equal({"Acomodações curriculares", "Adaptações ao processo de avaliação"}, DL54_AcomodacoesService.LoadCategorias(Ano, acomodacoes.Id, True).Select(Function(c) c.Descricao))
+            Assert.Equal(4, DL54_AcomodacoesService.Load(Ano, True, acomodacoes.Id).Count)
             Dim equipa = DL54_EquipaEMAEIService.GetEquipaEMAEI(#2026-09-01#, #2027-08-31#)
             Assert.Equal({"Rui Manuel Tavares 01-09-2026 31-08-2027 True", "Sofia Almeida Costa 01-09-2026 31-08-2027 False"},
                          equipa.Select(Function(x) $"{x.Nome} {x.Inicio:dd-MM-yyyy} {x.Termo:dd-MM-yyyy} {x.IsCoordenador}"))
@@ -334,9 +334,9 @@ Public Class ConfigTests
         Using data As New TestData()
             AbrirDados(data, "admin")
             Dim membro As New DL54_EquipaEMAEI(0, 3, Today.AddDays(-1), Today.AddDays(1), False)
-            DL54_EquipaEMAEIService.SaveEquipaEMAEI(membro, 2026, "Helena", "::1")
-            DL54_EquipaEMAEIService.SaveEquipaEMAEI(New DL54_EquipaEMAEI(0, 2, Today, Today, True), 2026, "Helena", "::1")
-            DL54_EquipaEMAEIService.SaveEquipaEMAEI(New DL54_EquipaEMAEI(0, 5, Today.AddDays(1), Today.AddDays(9), False), 2026, "Helena", "::1")
+            DL54_EquipaEMAEIService.SaveEquipaEMAEI(membro, Ano, "Helena", "::1")
+            DL54_EquipaEMAEIService.SaveEquipaEMAEI(New DL54_EquipaEMAEI(0, 2, Today, Today, True), Ano, "Helena", "::1")
+            DL54_EquipaEMAEIService.SaveEquipaEMAEI(New DL54_EquipaEMAEI(0, 5, Today.AddDays(1), Today.AddDays(9), False), Ano, "Helena", "::1")
             Assert.True(membro.Id > 2)
             Assert.Equal(Tuple.Create(True, False), DL54_EquipaEMAEIService.IsEquipaOuCoordenadorEMAEI_Atual(3))
             Assert.Equal(Tuple.Create(False, True), DL54_EquipaEMAEIService.IsEquipaOuCoordenadorEMAEI_Atual(2))

@@ -1,6 +1,6 @@
 Imports SWF = System.Windows.Forms
 
-''' <summary>The list of flagged students and the student's measures (jobs A1–A5, A11, B1–B5, B11), from the start's "DL 54" entry.</summary>
+''' <summary>The list of flagged students and the student's measures, from the start's "DL 54" entry.</summary>
 Public Class MenuTests
 
 #Region "Helpers"
@@ -45,7 +45,7 @@ Public Class MenuTests
 #End Region
 
     <Fact>
-    Public Sub A1_ListOpensOnlyWithMeasuresConfigured()
+    Public Sub ListOpensOnlyWithMeasuresConfigured()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "admin", configurar:=False)
@@ -69,7 +69,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A4_DtFlagsStudentsOfTheHeaderClass()
+    Public Sub DtFlagsStudentsOfTheHeaderClass()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
@@ -93,7 +93,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A2_SearchAndFiltersNarrowTheList()
+    Public Sub SearchAndFiltersNarrowTheList()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "emaei")
@@ -128,7 +128,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A3_RefreshAsksToSavePendingEdits()
+    Public Sub RefreshAsksToSavePendingEdits()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
@@ -144,7 +144,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A5_FlagsAreDeletedWithConfirmation()
+    Public Sub FlagsAreDeletedWithConfirmation()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = SinalizarEPropor(data)
@@ -169,7 +169,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A11_BusMessagesKeepTheListInStep()
+    Public Sub BusMessagesKeepTheListInStep()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "emaei")
@@ -184,7 +184,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B1_RecordShowsTabsAndButtonsByRole()
+    Public Sub RecordShowsTabsAndButtonsByRole()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
@@ -217,7 +217,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B2_DtProposesAndEmaeiDecidesTheMeasures()
+    Public Sub DtProposesAndEmaeiDecidesTheMeasures()
         Using data As New TestData()
             Ui.Run(Sub()
                        SinalizarEPropor(data)
@@ -249,7 +249,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B3_EditingLockedByDocumentsIsUnlockedOnRequest()
+    Public Sub EditingLockedByDocumentsIsUnlockedOnRequest()
         Using data As New TestData()
             Ui.Run(Sub()
                        SinalizarEPropor(data)
@@ -280,7 +280,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B4_TeachersTextsAreInsertedIntoTheReasons()
+    Public Sub TeachersTextsAreInsertedIntoTheReasons()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
@@ -308,7 +308,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B5_MeasuresUsedByDisciplinesListThem()
+    Public Sub MeasuresUsedByDisciplinesListThem()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "dt")
@@ -329,7 +329,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub B11_SaveAsksToConfirmMissingLowerLevels()
+    Public Sub SaveAsksToConfirmMissingLowerLevels()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = SinalizarEPropor(data)
@@ -346,7 +346,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub A1_TeacherSeesOnlyTheFlagsHeMade()
+    Public Sub TeacherSeesOnlyTheFlagsHeMade()
         Using data As New TestData()
             Ui.Run(Sub() SinalizarEPropor(data))
             Ui.Run(Sub()

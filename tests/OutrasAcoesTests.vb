@@ -1,7 +1,7 @@
 Imports System.Threading
 Imports SWF = System.Windows.Forms
 
-''' <summary>The list's "Outras ações" (jobs A6–A10): import of last year's records, mass printing, special-education teacher, publishing, change log.</summary>
+''' <summary>The list's "Outras ações": import of last year's records, mass printing, special-education teacher, publishing, change log.</summary>
 Public Class OutrasAcoesTests
 
 #Region "Helpers"
@@ -43,7 +43,7 @@ Public Class OutrasAcoesTests
 #End Region
 
     <Fact>
-    Public Sub A6_ImportsLastYearsRecords()
+    Public Sub ImportsLastYearsRecords()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = Abrir(data, "emaei")
@@ -78,7 +78,7 @@ Public Class OutrasAcoesTests
     End Sub
 
     <Fact>
-    Public Sub A7_MassPrintingWritesTheDocumentOfEachChosenProcess()
+    Public Sub MassPrintingWritesTheDocumentOfEachChosenProcess()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = AbrirComImportados(data, "emaei", Afonso, Goncalo, Guilherme)
@@ -101,7 +101,7 @@ Public Class OutrasAcoesTests
     End Sub
 
     <Fact>
-    Public Sub A8_SpecialEducationTeacherIsAssignedAndRemoved()
+    Public Sub SpecialEducationTeacherIsAssignedAndRemoved()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = AbrirComImportados(data, "emaei", Afonso, Carolina, Guilherme)
@@ -142,7 +142,7 @@ Public Class OutrasAcoesTests
     End Sub
 
     <Fact>
-    Public Sub A9_HomologatedRtpIsPublishedToTheGuardian()
+    Public Sub HomologatedRtpIsPublishedToTheGuardian()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = AbrirComImportados(data, "emaei", Afonso, Carolina)
@@ -173,7 +173,7 @@ Public Class OutrasAcoesTests
     End Sub
 
     <Fact>
-    Public Sub A10_ChangeLogShowsStudentsAlsoAfterTheirFlagIsDeleted()
+    Public Sub ChangeLogShowsStudentsAlsoAfterTheirFlagIsDeleted()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim menu = AbrirComImportados(data, "admin", Goncalo)

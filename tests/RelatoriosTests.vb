@@ -4,7 +4,7 @@ Imports SWF = System.Windows.Forms
 
 ''' <summary>
 ''' The RTP, PEI and PIT of the student record, the guardian's opinion and homologation, revisions,
-''' history, validation dates and printing (jobs B6–B10, B12–B16, B18), from the start's "DL 54" entry.
+''' history, validation dates and printing, from the start's "DL 54" entry.
 ''' Afonso's decided measures need an RTP; Beatriz's an RTP, a PEI and a PIT.
 ''' </summary>
 Public Class RelatoriosTests
@@ -95,7 +95,7 @@ Public Class RelatoriosTests
 #End Region
 
     <Fact>
-    Public Sub B6_CreateRtpOnlyWhereTheMeasuresNeedIt()
+    Public Sub CreateRtpOnlyWhereTheMeasuresNeedIt()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Afonso)
@@ -114,7 +114,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B7_RtpAnswersResponsiblesAndTeacherAreKept()
+    Public Sub RtpAnswersResponsiblesAndTeacherAreKept()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Afonso)
@@ -146,7 +146,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B8_PeiAnswersAndDateAreKept()
+    Public Sub PeiAnswersAndDateAreKept()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Beatriz)
@@ -165,7 +165,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B9_PitWithWorkPlacementIsKept()
+    Public Sub PitWithWorkPlacementIsKept()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Beatriz)
@@ -192,7 +192,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B10_HomologationNeedsFavourableOpinionAndClosesTheProcess()
+    Public Sub HomologationNeedsFavourableOpinionAndClosesTheProcess()
         Using data As New TestData()
             Ui.Run(Sub()
                        Lista(data, "emaei")
@@ -227,7 +227,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B12_RevisionIsAnEditableCopy()
+    Public Sub RevisionIsAnEditableCopy()
         Using data As New TestData()
             Ui.Run(Sub()
                        Lista(data, "emaei")
@@ -250,7 +250,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B13_OlderRevisionIsShownReadOnly()
+    Public Sub OlderRevisionIsShownReadOnly()
         Using data As New TestData()
             Ui.Run(Sub()
                        Lista(data, "emaei")
@@ -272,7 +272,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B14_CoordinatorDeletesTheRevision()
+    Public Sub CoordinatorDeletesTheRevision()
         Using data As New TestData()
             Ui.Run(Sub()
                        Lista(data, "emaei")
@@ -292,7 +292,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B15_HistoryOfTheCurrentRevisionOrOfAll()
+    Public Sub HistoryOfTheCurrentRevisionOrOfAll()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Afonso)
@@ -319,7 +319,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B16_ValidationDateIsChanged()
+    Public Sub ValidationDateIsChanged()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim aluno = Registo(data, "emaei", Afonso)
@@ -342,7 +342,7 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
-    Public Sub B18_PrintButtonsWriteTheStudentsDocuments()
+    Public Sub PrintButtonsWriteTheStudentsDocuments()
         Using data As New TestData()
             Ui.Run(Sub()
                        Lista(data, "emaei")
@@ -376,16 +376,16 @@ Public Class RelatoriosTests
                        Store.Dados.ResponsaveisDL54.Add(New ResponsavelDL54 With {.Id = 1, .IdProcesso = p.Id, .Lista = "PIT", .Nome = "Rui"})
                        p.RTP_Publicado = True
                        DL54_Service.AddRevisao(p.IdSinalizacao, "Teste", "")
-                       Dim r = Processo(Beatriz)
+                       Dim revisao = Processo(Beatriz)
                        Assert.False(p.Ativo)
-                       Assert.Equal({4, 1, 1, 1}, {Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = r.Id).Count, Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = r.Id).Count,
-                                                   Store.Dados.EstagiosDL54.Where(Function(x) x.IdProcesso = r.Id).Count, Store.Dados.ResponsaveisDL54.Where(Function(x) x.IdProcesso = r.Id).Count})
-                       Assert.False(r.RTP_Publicado)
-                       Assert.Equal({r.Id, p.Id}, DL54_Service.GetListaRevisoesDaSinalizacao(p.IdSinalizacao).Select(Function(x) x.Id))
+                       Assert.Equal({4, 1, 1, 1}, {Store.Dados.ProcessoMedidasDL54.Where(Function(x) x.IdProcesso = revisao.Id).Count, Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = revisao.Id).Count,
+                                                   Store.Dados.EstagiosDL54.Where(Function(x) x.IdProcesso = revisao.Id).Count, Store.Dados.ResponsaveisDL54.Where(Function(x) x.IdProcesso = revisao.Id).Count})
+                       Assert.False(revisao.RTP_Publicado)
+                       Assert.Equal({revisao.Id, p.Id}, DL54_Service.GetListaRevisoesDaSinalizacao(p.IdSinalizacao).Select(Function(x) x.Id))
 
-                       DL54_Service.DeleteRevisao(p.IdSinalizacao, r.Id, "Teste", "")
+                       DL54_Service.DeleteRevisao(p.IdSinalizacao, revisao.Id, "Teste", "")
                        Assert.True(p.Ativo)
-                       Assert.Empty(Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = r.Id))
+                       Assert.Empty(Store.Dados.RelatoriosDL54.Where(Function(x) x.IdProcesso = revisao.Id))
                        DL54_Service.DeleteRevisao(p.IdSinalizacao, p.Id, "Teste", "")
                        Assert.Same(p, Processo(Beatriz))
                        Assert.Contains(Store.Dados.RegistosProcessoDL54, Function(x) x.IdProcesso = p.Id AndAlso x.Grupo = "Revisões" AndAlso x.Tipo = "Remoção")

@@ -1,5 +1,3 @@
-Imports DL54.Host
-
 Public Class StartTests
 
     <Fact>

@@ -2,8 +2,8 @@ Imports InovarMais.Core.Shared
 Imports SWF = System.Windows.Forms
 
 ''' <summary>
-''' The student's sub-measures per discipline: from the record's "Submedidas" (B17) and from the
-''' start's "Submedidas do aluno" entry (F1–F3); then the rules they rest on.
+''' The student's sub-measures per discipline: from the record's "Submedidas" and from the
+''' start's "Submedidas do aluno" entry; then the rules they rest on.
 ''' </summary>
 Public Class SubMedidasTests
 
@@ -68,7 +68,7 @@ Public Class SubMedidasTests
 #End Region
 
     <Fact>
-    Public Sub B17_EmaeiTicksSubMeasuresPerDisciplineAndTheMeasuresFollow()
+    Public Sub EmaeiTicksSubMeasuresPerDisciplineAndTheMeasuresFollow()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Entrar(data, "emaei")
@@ -108,7 +108,7 @@ Public Class SubMedidasTests
     End Sub
 
     <Fact>
-    Public Sub F1_ListsTheDisciplinesWithSubMeasures()
+    Public Sub ListsTheDisciplinesWithSubMeasures()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Entrar(data, "prof")
@@ -133,7 +133,7 @@ Public Class SubMedidasTests
     End Sub
 
     <Fact>
-    Public Sub F2_TeacherMarksSubMeasuresAndTheRecordIsCreatedAndRemoved()
+    Public Sub TeacherMarksSubMeasuresAndTheRecordIsCreatedAndRemoved()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Entrar(data, "prof")
@@ -169,7 +169,7 @@ Public Class SubMedidasTests
     End Sub
 
     <Fact>
-    Public Sub F3_HistoryListsTheChangesPerDiscipline()
+    Public Sub HistoryListsTheChangesPerDiscipline()
         Using data As New TestData()
             Ui.Run(Sub()
                        Dim w = Entrar(data, "prof")
@@ -239,7 +239,7 @@ Public Class SubMedidasTests
                        Ctl(Of SWF.TextBox)(j, "txtFundamentacao").Text = "Vem do ano anterior."
                        Clicar(j, "btnSave")
                        Assert.Equal(14, DoAno.Single.IdProfessor)
-                       Assert.Contains(DL54_AcomodacoesAlunoLogService.GetLogs(CInt(AppItem.EMAEI), 2601, 3, 1, 1), Function(x) x.Descricao.StartsWith("Confirmada a submedida importada"))
+                       Assert.Contains(DL54_AcomodacoesAlunoLogService.GetLogs(AppItem.EMAEI, 2601, 3, 1, 1), Function(x) x.Descricao.StartsWith("Confirmada a submedida importada"))
                        Assert.True(MedidaAcomodacoes().Proposta)
                    End Sub)
         End Using
