@@ -5,7 +5,7 @@ Imports InovarMais.Core.Shared
 Namespace DL54
 
     ''' <summary>The change log of the students' sub-measures per discipline, kept per enrolment and discipline.</summary>
-    Partial Public Class DL54_AcomodacoesAlunoLogService
+    Public Class DL54_AcomodacoesAlunoLogService
 
         Friend Const TipoInsercao As String = "Inserção"
         Friend Const TipoAlteracao As String = "Alteração"

@@ -104,18 +104,18 @@ Namespace DL54
         End Function
 
         ''' <summary>Stores the order of the given sub-measures (two that swapped places).</summary>
-        Public Shared Sub UpdateOrdem(list As List(Of DL54_Medida), user As String, ip As String)
-            DL54_MedidasService.GravarOrdem(list, DL54_ConfigLogService.GrupoSubMedidas, "submedidas", user, ip)
+        Public Shared Sub UpdateOrdem(medidas As List(Of DL54_Medida), user As String, ip As String)
+            DL54_MedidasService.GravarOrdem(medidas, DL54_ConfigLogService.GrupoSubMedidas, "submedidas", user, ip)
         End Sub
 
         ''' <summary>Stores the order of the given sections (two that swapped places).</summary>
-        Public Shared Sub UpdateOrdemCategorias(list As List(Of DL54_Categoria), user As String, ip As String)
-            If Not list.Any Then Return
-            For Each c In list
+        Public Shared Sub UpdateOrdemCategorias(categorias As List(Of DL54_Categoria), user As String, ip As String)
+            If Not categorias.Any Then Return
+            For Each c In categorias
                 Store.Dados.SeccoesDL54.First(Function(x) x.Id = c.Id).Ordem = c.Ordem
             Next
-            DL54_ConfigLogService.Registar(list(0).AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
-                     "Alterada a ordem das secções: " & String.Join(", ", list.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
+            DL54_ConfigLogService.Registar(categorias(0).AnoLetivo, DL54_ConfigLogService.GrupoSeccoes, DL54_ConfigLogService.TipoAlteracao,
+                     "Alterada a ordem das secções: " & String.Join(", ", categorias.OrderBy(Function(x) x.Ordem).Select(Function(x) """" & x.Descricao & """ (" & x.Ordem & ")")) & ".", user, ip)
         End Sub
 
         ''' <summary>The order a new sub-measure of the section takes.</summary>

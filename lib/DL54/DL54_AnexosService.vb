@@ -9,7 +9,7 @@ Namespace DL54
     ''' beside the data file (named after it, "dados.anexos" for "dados.xml") and recorded in the
     ''' data file.
     ''' </summary>
-    Partial Public Class DL54_AnexosService
+    Public Class DL54_AnexosService
 
         ''' <summary>The record's attachments.</summary>
         Public Shared Function GetListAnexos(tableName As String, id As Integer) As List(Of DL54_Anexos)

@@ -12,7 +12,7 @@ Namespace DL54
     ''' teacher of a discipline rates, for each student of his whose measures the EMAEI validated,
     ''' how effective they were. While no rating is saved, the student's grade proposals suggest one.
     ''' </summary>
-    Partial Public Class DL54_AvaliacaoMedidasService
+    Public Class DL54_AvaliacaoMedidasService
 
         Private Const GrupoLog As String = "Avaliação das medidas"
 
@@ -213,8 +213,8 @@ Namespace DL54
         End Function
 
         Private Shared Function NomeMomento(idMomento As Integer) As String
-            Dim x = Store.Dados.PeriodosAvaliacao.FirstOrDefault(Function(p) p.Id = idMomento)
-            Return If(x Is Nothing, "", x.Designacao)
+            Dim periodo = Store.Dados.PeriodosAvaliacao.FirstOrDefault(Function(x) x.Id = idMomento)
+            Return If(periodo Is Nothing, "", periodo.Designacao)
         End Function
 
     End Class

@@ -9,7 +9,7 @@ Namespace DL54
     ''' code, or of the same description), the texts, the chosen documents, and the sub-measures of
     ''' those measures, which each teacher is then to confirm.
     ''' </summary>
-    Partial Public Class DL54_ImportService
+    Public Class DL54_ImportService
 
         ''' <summary>What an import did.</summary>
         Public Class DL54_ImportResult
@@ -50,12 +50,12 @@ Namespace DL54
         Public Shared Function GetAlunosParaImportar(anoOrigem As Integer, anoDestino As Integer, filtro As ProcessoTipoFiltroEnum, idsAlunoIgnorar As List(Of Integer)) As List(Of DL54_ProcessoParaImportar)
             Dim d = Store.Dados
             Dim res As New List(Of DL54_ProcessoParaImportar)
-            For Each x In DL54_Service.GetProcessosComTurma(anoOrigem, anoDestino, filtro)
-                Dim idAluno = x.Processo.IdAluno
+            For Each registo In DL54_Service.GetProcessosComTurma(anoOrigem, anoDestino, filtro)
+                Dim idAluno = registo.Processo.IdAluno
                 If idsAlunoIgnorar.Contains(idAluno) OrElse DL54_Service.ExisteSinalizacao(idAluno, anoDestino) OrElse
                    Not DL54_Service.IsMatriculado(DL54_Service.MatriculaDoAno(idAluno, anoDestino)) Then Continue For
-                Dim p = d.ProcessosDL54.First(Function(o) o.Id = x.Processo.Id)
-                res.Add(New DL54_ProcessoParaImportar With {.Processo = x.Processo, .DadosTurma = x.DadosTurma, .NomeAluno = x.NomeAluno,
+                Dim p = d.ProcessosDL54.First(Function(o) o.Id = registo.Processo.Id)
+                res.Add(New DL54_ProcessoParaImportar With {.Processo = registo.Processo, .DadosTurma = registo.DadosTurma, .NomeAluno = registo.NomeAluno,
                     .Estado = If(Not p.RTPAprovadoPorEE.HasValue, DL54_ProcessoEstado.SemParecerAnoTransato,
                                  If(p.RTPAprovadoPorEE.Value, DL54_ProcessoEstado.AprovadoAnoTransato, DL54_ProcessoEstado.NaoAprovadoAnoTransato)),
                     .TemSubMedidas = SubMedidasValidadas(p, idAluno, anoOrigem).Any})

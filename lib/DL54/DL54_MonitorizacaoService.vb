@@ -4,7 +4,7 @@ Imports InovarDal.IdentOrmModel
 Namespace DL54
 
     ''' <summary>The school's DL 54 records of a year, for management to follow.</summary>
-    Partial Public Class DL54_MonitorizacaoService
+    Public Class DL54_MonitorizacaoService
 
         ''' <summary>
         ''' One row per student flagged in the year (apenasAFrequentar leaves out those who no

@@ -8,7 +8,7 @@ Namespace DL54
     ''' The questionnaires of the RTP, PEI and PIT (from the data file), with the process's answers
     ''' to them.
     ''' </summary>
-    Partial Public Class DL54_QuestionarioService
+    Public Class DL54_QuestionarioService
 
         Public Shared Function GetQuestionarioRTP(processo As DL54_ProcessoCompleto) As QQuestionario
             Return Questionario(DL54_TipoQuestionario.RTP, processo.RTP)

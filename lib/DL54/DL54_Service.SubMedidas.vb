@@ -56,15 +56,14 @@ Namespace DL54
             Dim log = Sub(tipo As String, descricao As String) DL54_ProcessoLogService.Registar(p, DL54_ProcessoLogService.GrupoMedidas, tipo, descricao, user, idUtilizador, ip, False)
             Dim comSubMedidas = MedidasComSubMedidas(idAluno, anoLetivo)
             For Each idMedida In idsMedida.Distinct.ToList
-                Dim id = idMedida
-                Dim pm = d.ProcessoMedidasDL54.FirstOrDefault(Function(x) x.IdProcesso = p.Id AndAlso x.IdMedida = id)
-                If comSubMedidas.Contains(id) Then
+                Dim pm = d.ProcessoMedidasDL54.FirstOrDefault(Function(x) x.IdProcesso = p.Id AndAlso x.IdMedida = idMedida)
+                If comSubMedidas.Contains(idMedida) Then
                     If pm Is Nothing Then
-                        pm = New ProcessoMedidaDL54 With {.Id = Store.NextId(d.ProcessoMedidasDL54, Function(x) x.Id), .IdProcesso = p.Id, .IdMedida = id,
-                            .IdCategoria = d.MedidasDL54.First(Function(x) x.Id = id).IdCategoria, .Proposta = True, .Decidida = decidir,
+                        pm = New ProcessoMedidaDL54 With {.Id = Store.NextId(d.ProcessoMedidasDL54, Function(x) x.Id), .IdProcesso = p.Id, .IdMedida = idMedida,
+                            .IdCategoria = d.MedidasDL54.First(Function(x) x.Id = idMedida).IdCategoria, .Proposta = True, .Decidida = decidir,
                             .DataValidacao = If(decidir, Today, CType(Nothing, Date?))}
                         d.ProcessoMedidasDL54.Add(pm)
-                        log(DL54_ProcessoLogService.TipoInsercao, "Medida " & NomeMedida(id) & ": " & EstadoMedida(pm) & " (submedidas por disciplina).")
+                        log(DL54_ProcessoLogService.TipoInsercao, "Medida " & NomeMedida(idMedida) & ": " & EstadoMedida(pm) & " (submedidas por disciplina).")
                     ElseIf Not pm.Proposta OrElse (decidir AndAlso Not pm.Decidida) Then
                         Dim antes = EstadoMedida(pm)
                         pm.Proposta = True
@@ -72,11 +71,11 @@ Namespace DL54
                             pm.Decidida = True
                             pm.DataValidacao = Today
                         End If
-                        log(DL54_ProcessoLogService.TipoAlteracao, "Medida " & NomeMedida(id) & ": de " & antes & " para " & EstadoMedida(pm) & " (submedidas por disciplina).")
+                        log(DL54_ProcessoLogService.TipoAlteracao, "Medida " & NomeMedida(idMedida) & ": de " & antes & " para " & EstadoMedida(pm) & " (submedidas por disciplina).")
                     End If
                 ElseIf pm IsNot Nothing AndAlso (decidir OrElse Not pm.Decidida) Then
                     d.ProcessoMedidasDL54.Remove(pm)
-                    log(DL54_ProcessoLogService.TipoRemocao, "Retirada a medida " & NomeMedida(id) & ", que deixou de ter submedidas por disciplina.")
+                    log(DL54_ProcessoLogService.TipoRemocao, "Retirada a medida " & NomeMedida(idMedida) & ", que deixou de ter submedidas por disciplina.")
                 End If
             Next
         End Sub

@@ -7,7 +7,7 @@ Namespace DL54
     ''' The measures the EMAEI approved, written into the global syntheses of professional classes
     ''' (field "Observações"); the text is the one of DL54_SintesesGlobaisService.
     ''' </summary>
-    Partial Public Class DL54_SintesesGlobaisProfissionalService
+    Public Class DL54_SintesesGlobaisProfissionalService
 
         ''' <summary>Appends their approved measures to the term's field of every other student of the class (all but idMatricula).</summary>
         Public Shared Sub AplicarMedidasTurmaPeriodos(anoLetivo As Integer, idTurma As Integer, periodo As Integer, idMatricula As Integer, utilizadorLog As String, intercalar As Boolean, pkMomentoAvaliacaoIntercalar As String)

@@ -8,7 +8,7 @@ Namespace DL54
     ''' The measures the EMAEI approved (decided) in a student's process, written into the global
     ''' syntheses of regular classes (field "Medidas de Apoio").
     ''' </summary>
-    Partial Public Class DL54_SintesesGlobaisService
+    Public Class DL54_SintesesGlobaisService
 
         Public Const TituloMedidas As String = "Medidas de suporte à aprendizagem e à inclusão aprovadas pela EMAEI:"
 

@@ -25,11 +25,10 @@ Namespace DL54
                 Dim comSubMedidas = New HashSet(Of Integer)(d.MedidasDL54.Where(Function(x) idsSubMedida.Contains(x.Id)).Select(Function(x) x.IdMedidaParent).
                     Concat(linhas.Where(Function(x) x.Item2.Id = 0 AndAlso Not x.Item2.Deleted).Select(Function(x) x.Item1)))
                 For Each idMedida In alteradas
-                    Dim id = idMedida
-                    medidas.RemoveAll(Function(x) x.IdMedida = id)
-                    If comSubMedidas.Contains(id) Then
-                        medidas.Add(New DL54_ProcessoMedidas With {.IdProcesso = idProcesso, .IdMedida = id, .Proposta = True, .Decidida = True,
-                                                                   .IdCategoria = d.MedidasDL54.First(Function(x) x.Id = id).IdCategoria})
+                    medidas.RemoveAll(Function(x) x.IdMedida = idMedida)
+                    If comSubMedidas.Contains(idMedida) Then
+                        medidas.Add(New DL54_ProcessoMedidas With {.IdProcesso = idProcesso, .IdMedida = idMedida, .Proposta = True, .Decidida = True,
+                                                                   .IdCategoria = d.MedidasDL54.First(Function(x) x.Id = idMedida).IdCategoria})
                     End If
                 Next
             End If

@@ -43,8 +43,8 @@ Namespace DL54
         End Function
 
         ''' <summary>The lower levels missing under the measures given (universal before selective); empty when none is.</summary>
-        Public Shared Function CheckMedidasSemPrecedencia(decididas As List(Of DL54_ProcessoMedidas)) As List(Of DL54_Medida_Categoria)
-            Dim categorias = New HashSet(Of Integer)(decididas.Select(Function(x) x.IdCategoria))
+        Public Shared Function CheckMedidasSemPrecedencia(medidas As List(Of DL54_ProcessoMedidas)) As List(Of DL54_Medida_Categoria)
+            Dim categorias = New HashSet(Of Integer)(medidas.Select(Function(x) x.IdCategoria))
             Dim res As New List(Of DL54_Medida_Categoria)
             If categorias.Contains(DL54_Medida_Categoria.Seletivas.Id) OrElse categorias.Contains(DL54_Medida_Categoria.Adicionais.Id) Then
                 If Not categorias.Contains(DL54_Medida_Categoria.Universais.Id) Then res.Add(DL54_Medida_Categoria.Universais)

@@ -35,7 +35,7 @@ Namespace EnsinoBasico
 
         ''' <summary>A warning with an OK button.</summary>
         Public Shared Sub W(mensagem As String)
-            W(mensagem, "Aviso", CType(Nothing, Action))
+            W(mensagem, "Aviso", Nothing)
         End Sub
 
         ''' <summary>A warning; aoFechar runs after OK.</summary>
@@ -44,7 +44,7 @@ Namespace EnsinoBasico
         End Sub
 
         Public Shared Sub W(mensagem As String, titulo As String)
-            W(mensagem, titulo, CType(Nothing, Action))
+            W(mensagem, titulo, Nothing)
         End Sub
 
         Public Shared Sub W(aviso As MyWarnings)
@@ -153,8 +153,8 @@ Namespace EnsinoBasico
             Text = titulo
             _lblMensagem.Text = mensagem
             ' Long messages get a taller window, so that all their text shows.
-            Dim texto = SWF.TextRenderer.MeasureText(mensagem, _lblMensagem.Font, New Size(ClientSize.Width - 24, 0), SWF.TextFormatFlags.WordBreak)
-            ClientSize = New Size(ClientSize.Width, Math.Max(ClientSize.Height, texto.Height + 24 + _pnlBotoes.Height + 12))
+            Dim tamanhoTexto = SWF.TextRenderer.MeasureText(mensagem, _lblMensagem.Font, New Size(ClientSize.Width - 24, 0), SWF.TextFormatFlags.WordBreak)
+            ClientSize = New Size(ClientSize.Width, Math.Max(ClientSize.Height, tamanhoTexto.Height + 24 + _pnlBotoes.Height + 12))
         End Sub
 
         ''' <summary>Adds an answer; its action is read when the button is clicked.</summary>

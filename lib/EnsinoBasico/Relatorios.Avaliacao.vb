@@ -104,16 +104,16 @@ Namespace EnsinoBasico
                 Next
                 Dim linhas As New List(Of Object())
                 For Each o In DL54_AvaliacaoMedidasService.GetDisciplinasParaAvaliar(t.App, t.Id, False)
-                    Dim a = DL54_AvaliacaoMedidasService.GetAvaliacoesPorDisciplina(t.App, ano, t.Id, o.IDDisciplina, o.IDsOfertaTurno.ToList, o.IDGrupoOpcaoDisciplinar, o.IdTipo,
-                                                                                   o.IDMatrizCurricular, cfg.momentos, cfg.MomentoAtivo, cfg.IsSemestres).
+                    Dim avaliacaoAluno = DL54_AvaliacaoMedidasService.GetAvaliacoesPorDisciplina(t.App, ano, t.Id, o.IDDisciplina, o.IDsOfertaTurno.ToList, o.IDGrupoOpcaoDisciplinar, o.IdTipo,
+                                                                                                o.IDMatrizCurricular, cfg.momentos, cfg.MomentoAtivo, cfg.IsSemestres).
                         FirstOrDefault(Function(x) x.Aluno.IdMatricula = m.Id)
-                    If a Is Nothing Then Continue For
-                    Dim l As New List(Of Object) From {o.Disciplina}
-                    For Each v In a.Avaliacoes
-                        l.Add(If(v.EficaciaMedidas Is Nothing, "", v.EficaciaMedidas.Descricao))
-                        l.Add(If(v.Obs, ""))
+                    If avaliacaoAluno Is Nothing Then Continue For
+                    Dim linha As New List(Of Object) From {o.Disciplina}
+                    For Each v In avaliacaoAluno.Avaliacoes
+                        linha.Add(If(v.EficaciaMedidas Is Nothing, "", v.EficaciaMedidas.Descricao))
+                        linha.Add(If(v.Obs, ""))
                     Next
-                    linhas.Add(l.ToArray)
+                    linhas.Add(linha.ToArray)
                 Next
                 doc.Tabela(cabecalhos, linhas)
             Next

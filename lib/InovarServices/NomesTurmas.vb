@@ -9,8 +9,8 @@ Namespace InovarServices
     Friend Module NomesTurmas
 
         Function GetTurmas(app As AppItem, ids As IEnumerable(Of Integer)) As IEnumerable(Of TurmaEscolar)
-            Dim set_ As New HashSet(Of Integer)(ids)
-            Return Store.Dados.Turmas.Where(Function(t) t.App = app AndAlso set_.Contains(t.Id))
+            Dim procurados As New HashSet(Of Integer)(ids)
+            Return Store.Dados.Turmas.Where(Function(t) t.App = app AndAlso procurados.Contains(t.Id))
         End Function
 
         ''' <summary>"8.º A" with the year, "A" without; a professional class may add its course.</summary>
