@@ -51,7 +51,7 @@ Public Class DL54AcomodacoesSeccoesConfigVM
             newRowIndex += 1
         End If
 
-        Dim otherCategoria = _Categorias.FirstOrDefault(Function(x) x.Ordem = newOrdem)
+        Dim otherCategoria = Categorias.FirstOrDefault(Function(x) x.Ordem = newOrdem)
         ' Swaps the two orders, for example 3 and 2, and saves both sections in one call before
         ' the grid row is moved.
         If otherCategoria IsNot Nothing Then
@@ -68,7 +68,7 @@ Public Class DL54AcomodacoesSeccoesConfigVM
 #Region "Remove"
     Friend Sub Remove(m As DL54_Categoria)
         DL54_AcomodacoesService.DeleteCategoria( m, True, _user, _ip)
-        _Categorias.Remove(m)
+        Categorias.Remove(m)
     End Sub
 #End Region
 
@@ -115,8 +115,8 @@ Public Class DL54AcomodacoesSeccoesConfigVM
         If c.Id =0 Then
             ' Orders 1, 2 and 5 give 6; an empty list gives 1. The section is added to the list
             ' before SaveCategoria runs.
-            c.Ordem = If(Not _Categorias.Any, 1, _Categorias.Max(Function(x) x.Ordem) +1)
-            _Categorias.Add( c)
+            c.Ordem = If(Not Categorias.Any, 1, Categorias.Max(Function(x) x.Ordem) +1)
+            Categorias.Add( c)
         End If
 
         c = DL54_AcomodacoesService.SaveCategoria( c, _user, _ip, True)

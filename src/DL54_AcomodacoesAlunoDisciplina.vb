@@ -19,8 +19,8 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
     Private _onSave As Action
     Private _reloadAfterSave As Boolean
     Private _isDocente As Boolean
-    Private _processo As Integer
-    Private _crtFundamentacao As New DL54_FundamentacaoControl With {.Dock = DockStyle.Top}
+    Private _numeroProcesso As Integer
+    Private _ctrFundamentacao As New DL54_FundamentacaoControl With {.Dock = DockStyle.Top}
 #End Region
 
     ''' <summary>
@@ -51,7 +51,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
         _onSave = onSave
         _reloadAfterSave = reloadAfterSave
         _isDocente = isDocente
-        _processo = numeroProcesso
+        _numeroProcesso = numeroProcesso
 
         LoadDados()
         SetReadOnly(isReadonly)
@@ -73,7 +73,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
     Private Sub SetReadOnly(isReadonly As Boolean)
         pnlSave.Visible = Not isReadonly
 
-        _crtFundamentacao.EnableDisable(Not isReadonly)
+        _ctrFundamentacao.EnableDisable(Not isReadonly)
 
 
     End Sub
@@ -107,25 +107,25 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
         Dim res As New List(Of DL54_AlunoAcomodacoes)
         For Each dg As MyDataGridViewNoFocus In Me.mainPnl.GetControlsOfType(GetType(MyDataGridViewNoFocus))
             For Each dr As DataGridViewRow In dg.Rows
-                Dim value As DL54_AlunoAcomodacoes = dr.Tag
-                If value IsNot Nothing Then
+                Dim acomodacao As DL54_AlunoAcomodacoes = dr.Tag
+                If acomodacao IsNot Nothing Then
                     ' Cell 2 is the check box column added third in AddGrid. Its state, not the
                     ' entity, decides what gets saved.
                     Dim selected As Boolean = CBool(dr.Cells(2).Value)
                     If selected Then
                         ' Id <= 0 means the row was never stored, so the current teacher and time
                         ' are stamped on it before saving.
-                        If value.Id <= 0 Then
-                            value.Data = Now
-                            value.IdProfessor = _idProfessor
+                        If acomodacao.Id <= 0 Then
+                            acomodacao.Data = Now
+                            acomodacao.IdProfessor = _idProfessor
                         End If
-                        res.Add(value)
+                        res.Add(acomodacao)
                     Else
                         ' Unticking a stored row marks it Deleted so the removal is sent.
                         ' Unticking a row that was never stored simply drops it.
-                        If Not selected AndAlso value.Id > 0 Then
-                            value.Deleted = True
-                            res.Add(value)
+                        If Not selected AndAlso acomodacao.Id > 0 Then
+                            acomodacao.Deleted = True
+                            res.Add(acomodacao)
                         End If
                     End If
                 End If
@@ -145,13 +145,13 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
             '       É para manter igual ao JAVA -->  ver AcomodacoesEditController.saveAcomodacoesMap(...)
 
             If Not acomodacoes.Any(Function(x) Not x.Deleted) AndAlso
-               Not String.IsNullOrEmpty(_crtFundamentacao.GetFundamentacao()) AndAlso
-               Not String.IsNullOrEmpty(_crtFundamentacao.GetEstrategias()) Then
+               Not String.IsNullOrEmpty(_ctrFundamentacao.GetFundamentacao()) AndAlso
+               Not String.IsNullOrEmpty(_ctrFundamentacao.GetEstrategias()) Then
 
                 ' Reached only when no sub-measure stays ticked but both the justification and the
                 ' strategies texts are filled. Nothing is saved.
-                MyMsg.W($"Para preencher a secção '{_crtFundamentacao.lblFundamentacao.Text}' ou '{_crtFundamentacao.lblEstrategias.Text}', precisa de ter alguma medida assinalada.")
-                mainPnl.ScrollControlIntoView(_crtFundamentacao)
+                MyMsg.W($"Para preencher a secção '{_ctrFundamentacao.lblFundamentacao.Text}' ou '{_ctrFundamentacao.lblEstrategias.Text}', precisa de ter alguma medida assinalada.")
+                mainPnl.ScrollControlIntoView(_ctrFundamentacao)
                 Exit Sub
             End If
 
@@ -160,8 +160,8 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
                                       DL54_Service.GetIdProcessoAtivo(_dadosAlunoDisciplina.IdAluno, _dadosAlunoDisciplina.AnoLetivo),
                                       _dadosAlunoDisciplina.AnoLetivo,
                                       acomodacoes,
-                                      _crtFundamentacao.GetFundamentacao,
-                                      _crtFundamentacao.lblFundamentacao.Text)
+                                      _ctrFundamentacao.GetFundamentacao,
+                                      _ctrFundamentacao.lblFundamentacao.Text)
 
             ' Validation failure stops here, before anything is written.
             If Not validationResult.IsValid Then
@@ -183,43 +183,43 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
                 ac.Data = Now
             Next
 
-            Dim n_result As DL54_ResultadoGravacaoAcomodacoes =
+            Dim resultado As DL54_ResultadoGravacaoAcomodacoes =
                 DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndCheckEstadoProcesso(
                     _idProfessor,
                     user.ID,
                     _dadosAlunoDisciplina,
                     acomodacoesToSave,
-                    _crtFundamentacao.GetFundamentacao(),
-                    _crtFundamentacao.GetEstrategias(),
+                    _ctrFundamentacao.GetFundamentacao(),
+                    _ctrFundamentacao.GetEstrategias(),
                     user.Nome,
                     ip,
                     user.ID
                 )
 
-            'Caso haja alterações no _crtFundamentacao, é necessário guardar na bd para conseguir validar com a que está na bd e não avisar ao guardar uma Medida
-            If _crtFundamentacao.GetHasChanges() Then DL54_FundamentacaoProfessorService.Save(_dadosAlunoDisciplina,
-                    _crtFundamentacao.GetFundamentacao(),
-                    _crtFundamentacao.GetEstrategias(),
+            'Caso haja alterações no _ctrFundamentacao, é necessário guardar na bd para conseguir validar com a que está na bd e não avisar ao guardar uma Medida
+            If _ctrFundamentacao.GetHasChanges() Then DL54_FundamentacaoProfessorService.Save(_dadosAlunoDisciplina,
+                    _ctrFundamentacao.GetFundamentacao(),
+                    _ctrFundamentacao.GetEstrategias(),
                     _idProfessor,
                     user.Nome,
                     ip)
 
-            Dim STR As String = ""
+            Dim mensagem As String = ""
 
             ' SENT_TO_DOCENT and REMOVED_EA also publish a change message with the returned
             ' IdSinalizacao. Other results publish nothing.
-            If n_result.TipoResultado = DL54_TipoResultadoGravacaoAcomodacoes.SENT_TO_DOCENT Then
-                STR = $"Foi criado um registo para este aluno em 'Área Docente » DL 54'."
-                Bus.Publish(Of SinalizacaoAlteradaMessage)(New SinalizacaoAlteradaMessage(Me.SessionId, n_result.IdSinalizacao, SinalizacaoAlteradaMessage.TipoAlteracaoEnum.Criada))
-            ElseIf n_result.TipoResultado = DL54_TipoResultadoGravacaoAcomodacoes.REMOVED_EA Then
-                STR = $"Foi eliminado o registo deste aluno em 'Área Docente » DL 54'."
-                Bus.Publish(Of SinalizacaoAlteradaMessage)(New SinalizacaoAlteradaMessage(Me.SessionId, n_result.IdSinalizacao, SinalizacaoAlteradaMessage.TipoAlteracaoEnum.Apagada))
+            If resultado.TipoResultado = DL54_TipoResultadoGravacaoAcomodacoes.SENT_TO_DOCENT Then
+                mensagem = $"Foi criado um registo para este aluno em 'Área Docente » DL 54'."
+                Bus.Publish(Of SinalizacaoAlteradaMessage)(New SinalizacaoAlteradaMessage(Me.SessionId, resultado.IdSinalizacao, SinalizacaoAlteradaMessage.TipoAlteracaoEnum.Criada))
+            ElseIf resultado.TipoResultado = DL54_TipoResultadoGravacaoAcomodacoes.REMOVED_EA Then
+                mensagem = $"Foi eliminado o registo deste aluno em 'Área Docente » DL 54'."
+                Bus.Publish(Of SinalizacaoAlteradaMessage)(New SinalizacaoAlteradaMessage(Me.SessionId, resultado.IdSinalizacao, SinalizacaoAlteradaMessage.TipoAlteracaoEnum.Apagada))
             End If
 
             ' When a message is shown, FinishSave runs only once it is closed, so the control
             ' stays dirty until then.
-            If Not String.IsNullOrEmpty(STR) Then
-                MyMsg.W(STR, AddressOf FinishSave)
+            If Not String.IsNullOrEmpty(mensagem) Then
+                MyMsg.W(mensagem, AddressOf FinishSave)
             Else
                 FinishSave()
             End If
@@ -284,7 +284,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
 
         Using vis As New DL54_JLogViewer
             vis.ShowDialog()
-            vis.Populate(logs, True, False, CStr(_processo))
+            vis.Populate(logs, True, False, CStr(_numeroProcesso))
         End Using
     End Sub
 
@@ -302,7 +302,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
     Public Sub BuildControl(source As IEnumerable(Of DL54_AlunoAcomodacoes), isReadOnly As Boolean)
 
         mainPnl.SuspendLayout()
-        ' Clearing also removes _crtFundamentacao, which is why BuildControl adds it again further
+        ' Clearing also removes _ctrFundamentacao, which is why BuildControl adds it again further
         ' down.
         mainPnl.Controls.Clear()
 
@@ -315,8 +315,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
             ' Headers and grids use Dock Top and BringToFront, so they stack top to bottom in this
             ' category/measure order. The justification control ends up last.
             For Each med In medidas.OrderBy(Function(x) x.Categoria.Ordem).ThenBy(Function(x) x.Ordem)
-                Dim idMed = med.Id
-                Dim lst = lookup(idMed)
+                Dim lst = lookup(med.Id)
                 ' Skips a measure group when, for a teacher, every sub-measure in it would be
                 ' filtered out by FillGrid. This avoids a header over an empty grid.
                 If lst.Any AndAlso lst.Any(Function(x) x.Id > 0 OrElse Not (_isDocente) OrElse x.Acomodacao.DisponivelDocentes) Then
@@ -329,11 +328,11 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
             Next
 
             ' Edits in the justification control mark this control dirty.
-            _crtFundamentacao.PopulateByAlunoDisciplina(_dadosAlunoDisciplina, Sub()
+            _ctrFundamentacao.PopulateByAlunoDisciplina(_dadosAlunoDisciplina, Sub()
                                                                                    dirtyWarning.IsInEditMode = True
                                                                                End Sub)
-            mainPnl.Controls.Add(_crtFundamentacao)
-            _crtFundamentacao.BringToFront()
+            mainPnl.Controls.Add(_ctrFundamentacao)
+            _ctrFundamentacao.BringToFront()
 
             If Me.mainPnl.Controls.Count > 0 Then
                 Me.mainPnl.Controls(Me.mainPnl.Controls.Count - 1).Focus()
@@ -390,14 +389,14 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
 
     Private Function AddGrid(isReadOnly As Boolean) As DataGridView
 
-        Dim col3 As New DataGridViewTextBoxColumn With {
+        Dim colSeccao As New DataGridViewTextBoxColumn With {
             .HeaderText = "Tipo",
             .Name = "colSeccao",
             .ReadOnly = True,
             .Width = 200
         }
 
-        Dim col4 As New DataGridViewTextBoxColumn With {
+        Dim colDescr As New DataGridViewTextBoxColumn With {
            .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill,
            .HeaderText = "Medida",
            .Name = "colDescr",
@@ -406,7 +405,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
 
         ' The column is read-only so the grid never toggles it on its own. DataGridView_CellClick
         ' does the toggling.
-        Dim col5 As New DataGridViewCheckBoxColumn With {
+        Dim colSelect As New DataGridViewCheckBoxColumn With {
             .HeaderText = " ",
             .Name = "colSelect",
             .Width = 50,
@@ -418,7 +417,7 @@ Partial Public Class DL54_AcomodacoesAlunoDisciplina
         dg.AllowDrag = False
         dg.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
 
-        dg.Columns.AddRange(New DataGridViewColumn() {col3, col4, col5})
+        dg.Columns.AddRange(New DataGridViewColumn() {colSeccao, colDescr, colSelect})
         dg.CustomTemplate = "TemporarioNovoStyle"
         dg.Dock = DockStyle.Top
         dg.Location = New Point(0, 31)

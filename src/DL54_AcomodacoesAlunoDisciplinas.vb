@@ -38,11 +38,11 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
     ''' While True, the radio button and class combo handlers do nothing, so setting their values
     ''' during a load does not trigger a rebuild.
     ''' </summary>
-    Private _inicio As Boolean = False
+    Private _aCarregar As Boolean = False
 
     Private _idMatricAplicacaoSelecionada As Tuple(Of Integer, AppItem)
 
-    Private _crtFundamentacao As New DL54_FundamentacaoControl With {
+    Private _ctrFundamentacao As New DL54_FundamentacaoControl With {
         .Dock = DockStyle.Top
     }
 
@@ -105,13 +105,13 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
     Private Sub SetReadOnly(isReadonly As Boolean)
         btnSave.Visible = Not isReadonly
         cbxApenasSelecionadas.Visible = Not isReadonly
-        _crtFundamentacao.EnableDisable(Not isReadonly)
+        _ctrFundamentacao.EnableDisable(Not isReadonly)
     End Sub
 
     Private Sub LoadDados()
         ' rbMatricAtual is forced on here, so every load starts on the current enrolment with the
         ' class panel hidden.
-        _inicio = True
+        _aCarregar = True
         rbMatricAtual.Checked = True
         pnlTurma.Visible = False
         _subMedidasAluno = DL54_AcomodacoesAlunoService.GetAcomodacoesAlunoDisciplinas(_idAluno, _anoLetivo)
@@ -126,17 +126,17 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
         pnlTop.Visible = False
         If subMedidas.Any Then
             pnlTop.Visible = True
-            Dim tDados = GetTurmasDistintasFromSubMedidas(subMedidas)
+            Dim turmas = GetTurmasDistintasFromSubMedidas(subMedidas)
             ' The handler is detached while the combo is filled, so filling it does not rebuild
             ' the grids.
             RemoveHandler cmbTurma.SelectedValueChanged, AddressOf cmbTurma_SelectedValueChanged
-            Gui.FillCombo(cmbTurma, tDados, "Value", "Key")
+            Gui.FillCombo(cmbTurma, turmas, "Value", "Key")
             BuildControl(_isReadonly)
             AddHandler cmbTurma.SelectedValueChanged, AddressOf cmbTurma_SelectedValueChanged
         Else
             BuildControl(_isReadonly)
         End If
-        _inicio = False
+        _aCarregar = False
     End Sub
 
     Public Function CheckIsDirty() As Boolean
@@ -149,13 +149,13 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
             ' Validation only applies to the current enrolment. SaveOutrasMatriculas sends
             ' removals without it.
             Dim validacao = DL54_ValidadorProcessoMedidas.ValidateSubMedidasEMAEI(_idProcesso, _anoLetivo,
-                                                                                  medidasParaGravar, _crtFundamentacao.GetFundamentacao(), _crtFundamentacao.lblFundamentacao.Text,
-                                                                                  _crtFundamentacao.GetInsuficienciaMedidas(), _crtFundamentacao.lblInsuficienciaMedidas.Text)
+                                                                                  medidasParaGravar, _ctrFundamentacao.GetFundamentacao(), _ctrFundamentacao.lblFundamentacao.Text,
+                                                                                  _ctrFundamentacao.GetInsuficienciaMedidas(), _ctrFundamentacao.lblInsuficienciaMedidas.Text)
             If Not validacao.IsValid Then
                 MyMsg.W(validacao.Message)
                 Exit Sub
             End If
-            Dim userHelper = SessionHelper.GetFromSession().User
+            Dim user = SessionHelper.GetFromSession().User
             Dim ip As String = Me.GetCallerIP()
             Dim medidasParaGravarFiltered = New List(Of DL54_SubMedidasAlunoDisciplina)
             ' Only changes are sent. Unsaved rows that were unticked are dropped, and new rows and
@@ -182,15 +182,15 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
                     medidasParaGravarFiltered.Add(m)
                 End If
             Next
-            DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI(medidasParaGravarFiltered, userHelper.Nome, ip, userHelper.ID)
-            Dim insuficiencia As String = _crtFundamentacao.GetInsuficienciaMedidas()
+            DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI(medidasParaGravarFiltered, user.Nome, ip, user.ID)
+            Dim insuficiencia As String = _ctrFundamentacao.GetInsuficienciaMedidas()
             ' This check runs after the sub-measures were saved, so it sees the state just
             ' written. Insufficiency text is blanked when the process has no decided additional
             ' measures.
             If Not String.IsNullOrWhiteSpace(insuficiencia) AndAlso Not DL54_Service.TemMedidasAdicionaisDecididas(_idProcesso) Then
                 insuficiencia = String.Empty
             End If
-            DL54_Service.UpdateFundamentacoesProcesso(_idProcesso, _crtFundamentacao.GetFundamentacao(), _crtFundamentacao.GetEstrategias(), insuficiencia, userHelper.Nome, ip)
+            DL54_Service.UpdateFundamentacoesProcesso(_idProcesso, _ctrFundamentacao.GetFundamentacao(), _ctrFundamentacao.GetEstrategias(), insuficiencia, user.Nome, ip)
             FinishSave()
         End If
     End Sub
@@ -198,7 +198,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
     Public Sub SaveOutrasMatriculas()
         If Not _isReadonly Then
             Dim medidasParaGravar = GetMedidasParaValidar()
-            Dim userHelper = SessionHelper.GetFromSession().User
+            Dim user = SessionHelper.GetFromSession().User
             Dim ip As String = Me.GetCallerIP()
             Dim medidasParaGravarFiltered = New List(Of DL54_SubMedidasAlunoDisciplina)
             For Each m In medidasParaGravar
@@ -218,7 +218,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
                     medidasParaGravarFiltered.Add(m)
                 End If
             Next
-            DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI(medidasParaGravarFiltered, userHelper.Nome, ip, userHelper.ID)
+            DL54_AcomodacoesAlunoService.SaveAcomodacoesAlunoAndAtualizaMedidasEMAEI(medidasParaGravarFiltered, user.Nome, ip, user.ID)
             FinishSave()
         End If
     End Sub
@@ -230,8 +230,8 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
             Dim dgCols = dg.Columns.OfType(Of DataGridViewCheckBoxColumn)()
             For Each row As DataGridViewRow In dg.Rows
 
-                Dim idArea = CType(row.Tag, DL54_Medida)
-                If idArea Is Nothing Then Continue For
+                Dim subMedida = CType(row.Tag, DL54_Medida)
+                If subMedida Is Nothing Then Continue For
                 Dim medidasAlunos = New List(Of DL54_Sub_MedidaAlunoDisciplina)
                 For Each dgCol As DataGridViewCheckBoxColumn In dgCols
                     Dim tdgCol = DirectCast(dgCol.Tag, Tuple(Of DL54_DisciplinaComNome, Boolean))
@@ -241,30 +241,30 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
                     ' A ticked cell keeps an existing record or creates one with Id 0, which Save
                     ' treats as new. An unticked cell only matters when a record exists, and that
                     ' record is flagged Deleted.
-                    Dim tipo = CBool(row.Cells(dgCol.Index).Value)
+                    Dim selecionado = CBool(row.Cells(dgCol.Index).Value)
                     ' The lookup covers the loaded records of the enrolment on screen, matched by
                     ' sub-measure id and subject.
-                    Dim task2 = _subMedidasAluno.Find(Function(x) x.IdAcomodacao = idArea.Id AndAlso
+                    Dim subMedidaAluno = _subMedidasAluno.Find(Function(x) x.IdAcomodacao = subMedida.Id AndAlso
                                                               d.Disciplina.IsEqual(x.DadosAlunoDisciplina.Disciplina) AndAlso
                                                               x.DadosAlunoDisciplina.IdMatricula = _idMatricAplicacaoSelecionada.Item1 AndAlso
                                                               x.DadosAlunoDisciplina.AplicacaoOrigem = _idMatricAplicacaoSelecionada.Item2)
-                    If tipo Then 'gravar
-                        If task2 Is Nothing Then
-                            Dim dadosProfessor As New DadosAlunoDisciplina(_idAluno, _anoLetivo, _idTurma, _aplicacao, _idMatricula, d.Disciplina)
-                            task2 = New DL54_Sub_MedidaAlunoDisciplina(0, idArea.Id, _idProfessor, Now, dadosProfessor, False, Nothing, "")
+                    If selecionado Then 'gravar
+                        If subMedidaAluno Is Nothing Then
+                            Dim dadosAlunoDisciplina As New DadosAlunoDisciplina(_idAluno, _anoLetivo, _idTurma, _aplicacao, _idMatricula, d.Disciplina)
+                            subMedidaAluno = New DL54_Sub_MedidaAlunoDisciplina(0, subMedida.Id, _idProfessor, Now, dadosAlunoDisciplina, False, Nothing, "")
                         End If
-                        medidasAlunos.Add(task2)
+                        medidasAlunos.Add(subMedidaAluno)
                     Else 'remove
-                        If Not tipo AndAlso task2 IsNot Nothing Then
+                        If Not selecionado AndAlso subMedidaAluno IsNot Nothing Then
                             ' The flag is set on the object held in _subMedidasAluno, so it stays
                             ' set until LoadDados reloads the list.
-                            task2.Deleted = True
-                            medidasAlunos.Add(task2)
+                            subMedidaAluno.Deleted = True
+                            medidasAlunos.Add(subMedidaAluno)
                         End If
                     End If
                 Next
                 If medidasAlunos.Any Then
-                    medidasParaValidar.Add(New DL54_SubMedidasAlunoDisciplina(idArea, medidasAlunos))
+                    medidasParaValidar.Add(New DL54_SubMedidasAlunoDisciplina(subMedida, medidasAlunos))
                 End If
             Next
         Next
@@ -347,7 +347,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
 
     End Sub
 
-    Private Sub DL54_AcomodacoesAlunoDisciplina_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DL54_AcomodacoesAlunoDisciplinas_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Not DesignMode Then
             dirtyWarning.SetWarningCostumeTemplate("AlertGravarGrande")
             ' The save button is the control that shows the unsaved-changes warning.
@@ -364,9 +364,9 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
         If Not rbMatricAtual.Checked Then
             ' The earlier-enrolments view needs a class selected in cmbTurma. Its value is
             ' (IdMatricula, AplicacaoOrigem), as built by GetTurmasDistintasFromSubMedidas.
-            Dim task = CType(cmbTurma.SelectedValue, Tuple(Of Integer, AppItem))
-            idMatricula = task.Item1
-            app = task.Item2
+            Dim matriculaAplicacao = CType(cmbTurma.SelectedValue, Tuple(Of Integer, AppItem))
+            idMatricula = matriculaAplicacao.Item1
+            app = matriculaAplicacao.Item2
             matriculaAtual = False
         End If
         _idMatricAplicacaoSelecionada = Tuple.Create(idMatricula, app)
@@ -386,15 +386,15 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
             _subMedidas = DL54_AcomodacoesService.LoadAtivas(_anoLetivo, subMedidasAlunoFiltered.Select(Function(x) x.IdAcomodacao).Distinct.ToList, Nothing)
         End If
         Dim medidas = DL54_MedidasService.LoadByIds(_subMedidas.Select(Function(x) x.IdMedidaParent).Distinct)
-        Dim subMedidasCatId = _subMedidas.ToLookup(Function(x) x.IdMedidaParent)
+        Dim subMedidasPorMedida = _subMedidas.ToLookup(Function(x) x.IdMedidaParent)
         Dim disciplinas = New List(Of DL54_DisciplinaComNome)
         If matriculaAtual Then
             ' The list is copied so that AddRange below does not grow _disciplinasMatricula.
             disciplinas = New List(Of DL54_DisciplinaComNome)(_disciplinasMatricula) 'registos nas disciplinas da matricula selecionada
             'disciplinas que têm medidas do aluno, mas já não estão associadas
-            Dim mainDisciplinas As List(Of DL54_Disciplina) = subMedidasAlunoFiltered.Where(Function(x) Not disciplinas.Any(Function(z) x.DadosAlunoDisciplina.Disciplina.Id = z.Disciplina.Id)).Select(Function(x) x.DadosAlunoDisciplina.Disciplina).ToList()
-            If mainDisciplinas.Any Then
-                disciplinas.AddRange(DL54_Service_PorAplicacao.GetDisciplinasComNome(app, mainDisciplinas))
+            Dim disciplinasForaDaMatricula As List(Of DL54_Disciplina) = subMedidasAlunoFiltered.Where(Function(x) Not disciplinas.Any(Function(z) x.DadosAlunoDisciplina.Disciplina.Id = z.Disciplina.Id)).Select(Function(x) x.DadosAlunoDisciplina.Disciplina).ToList()
+            If disciplinasForaDaMatricula.Any Then
+                disciplinas.AddRange(DL54_Service_PorAplicacao.GetDisciplinasComNome(app, disciplinasForaDaMatricula))
             End If
         Else
             disciplinas = DL54_Service_PorAplicacao.GetDisciplinasComNome(app, subMedidasAlunoFiltered.Select(Function(x) x.DadosAlunoDisciplina.Disciplina).ToList)
@@ -405,14 +405,13 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
         ' body grids beneath it.
         BuildGrid(isReadOnly, True, True, pnlHeaders, disciplinas) 'headers
         For Each area In medidas.OrderBy(Function(x) x.Categoria.Ordem).ThenBy(Function(x) x.Ordem)
-            Dim idSubMedida = area.Id
-            Dim tasks = subMedidasCatId(idSubMedida)
-            If tasks.Any Then
+            Dim subMedidasDaMedida = subMedidasPorMedida(area.Id)
+            If subMedidasDaMedida.Any Then
                 Dim areaText = String.Format("{0}: {1}", area.Categoria.Descricao, area.Descricao)
                 ' One header and one grid are built per measure and sub-measure category pair. For
                 ' example, an area with sub-measures in two categories produces two
                 ' header-and-grid pairs.
-                For Each item In tasks.OrderBy(Function(x) x.Categoria.Ordem) _
+                For Each item In subMedidasDaMedida.OrderBy(Function(x) x.Categoria.Ordem) _
                                       .GroupBy(Function(x) x.Categoria.Id)
                     Dim tCategoria = item.First.Categoria
                     Dim catText As String = If(Not String.IsNullOrWhiteSpace(tCategoria.Descricao), areaText & " » " & tCategoria.Descricao, areaText)
@@ -426,12 +425,12 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
         ' Justifications exist only for the current enrolment. With Dock = Top, each BringToFront
         ' places a control below the ones added before it, so this block ends up last.
         If matriculaAtual Then
-            _crtFundamentacao.PopulateByAluno(_anoLetivo, _idAluno, _fundamentacao, _estrategiasDificuldades, _insuficienciaMedidas, True, Not isReadOnly,
+            _ctrFundamentacao.PopulateByAluno(_anoLetivo, _idAluno, _fundamentacao, _estrategiasDificuldades, _insuficienciaMedidas, True, Not isReadOnly,
             Sub()
                 dirtyWarning.IsInEditMode = True
             End Sub)
-            mainPnl.Controls.Add(_crtFundamentacao)
-            _crtFundamentacao.BringToFront()
+            mainPnl.Controls.Add(_ctrFundamentacao)
+            _ctrFundamentacao.BringToFront()
         End If
         If mainPnl.Controls.Count > 0 Then
             ' The last index holds the earliest-added control, which is the top-most one.
@@ -454,14 +453,14 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
 
         For Each sm In subMedidas.OrderBy(Function(x) x.Categoria.Ordem) _
                                .ThenBy(Function(x) x.Ordem)
-            Dim mDesc As New List(Of Object) From {
+            Dim valoresLinha As New List(Of Object) From {
                  sm.Descricao
             }
             Dim sa = subMedidasIdAluno(sm.Id).ToList
             For Each dis In disciplinas
-                mDesc.Add(sa.Any(Function(x) Not x.Deleted AndAlso x.DadosAlunoDisciplina.Disciplina.IsEqual(dis.Disciplina)))
+                valoresLinha.Add(sa.Any(Function(x) Not x.Deleted AndAlso x.DadosAlunoDisciplina.Disciplina.IsEqual(dis.Disciplina)))
             Next
-            Dim idx = dg.Rows.Add(mDesc.ToArray())
+            Dim idx = dg.Rows.Add(valoresLinha.ToArray())
             Dim row = dg.Rows(idx)
             Dim isReadOnly As Boolean = False
             If _isDocente AndAlso Not sm.DisponivelDocentes Then
@@ -471,15 +470,13 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
                 If Not sm.Ativa OrElse Not matriculaAtual Then
                     isReadOnly = True
                 End If
-                Dim dgCells As IEnumerable(Of DataGridViewCheckBoxCell) = row.Cells.OfType(Of DataGridViewCheckBoxCell)()
-                For Each c As DataGridViewCheckBoxCell In dgCells
+                For Each c As DataGridViewCheckBoxCell In row.Cells.OfType(Of DataGridViewCheckBoxCell)()
                     Dim isChecked As Boolean = CBool(c.Value)
                     Dim isValidForMatricula = True
                     ' On earlier enrolments every column flag is False (see BuildGrid), so the
                     ' no-longer-enrolled marking is skipped there.
                     If matriculaAtual Then
-                        Dim col = c.OwningColumn
-                        Dim md = DirectCast(col.Tag, Tuple(Of DL54_DisciplinaComNome, Boolean))
+                        Dim md = DirectCast(c.OwningColumn.Tag, Tuple(Of DL54_DisciplinaComNome, Boolean))
                         isValidForMatricula = md.Item2
                     End If
                     If Not isValidForMatricula Then
@@ -518,17 +515,17 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
 
     Friend Function BuildGrid(ByVal isReadOnly As Boolean, ByVal withScrollColumn As Boolean, ByVal showHeaders As Boolean, ByVal container As Panel, ByVal disciplinas As List(Of DL54_DisciplinaComNome)) As DataGridView
         Dim cols As New List(Of DataGridViewColumn)
-        Dim col As New DataGridViewTextBoxColumn
-        With col
+        Dim colDescr As New DataGridViewTextBoxColumn
+        With colDescr
             .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             .HeaderText = "Medida"
             .Name = "colDescr"
             .ReadOnly = True
         End With
-        cols.Add(col)
+        cols.Add(colDescr)
         For Each dm In disciplinas
-            Dim colm As New DataGridViewCheckBoxColumn
-            With colm
+            Dim colDisciplina As New DataGridViewCheckBoxColumn
+            With colDisciplina
                 .HeaderText = dm.Sigla
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.NotSet
                 .Width = 40
@@ -541,18 +538,18 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
             ' The flag is True only for subjects in the current enrolment. Subjects added only
             ' because of old records get False, which FillGrid shows in yellow as remove-only.
             Dim disciplinaNaMatricula As Boolean = IsMatriculaAtual() AndAlso _disciplinasMatricula.Any(Function(x) x.Disciplina.Id = idDisciplina)
-            colm.Tag = Tuple.Create(dm, disciplinaNaMatricula)
-            cols.Add(colm)
+            colDisciplina.Tag = Tuple.Create(dm, disciplinaNaMatricula)
+            cols.Add(colDisciplina)
         Next
         If withScrollColumn Then 'esta coluna serve apenas para ter espaco para o scrollbar
-            Dim col2 As New DataGridViewTextBoxColumn
-            With col2
+            Dim colScroll As New DataGridViewTextBoxColumn
+            With colScroll
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.NotSet
                 .Width = 21
                 .HeaderText = " "
                 .ReadOnly = True
             End With
-            cols.Add(col2)
+            cols.Add(colScroll)
         End If
         Dim dg As New MyDataGridViewNoFocus
         DirectCast(dg, ISupportInitialize).BeginInit()
@@ -653,7 +650,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
     End Function
 
     Private Sub cmbTurma_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbTurma.SelectedValueChanged
-        If _inicio Then Exit Sub
+        If _aCarregar Then Exit Sub
         If cmbTurma.SkipSelectedValueChanged(Of Tuple(Of Integer, AppItem))(False) Then Exit Sub
         BuildControl(_isReadonly)
     End Sub
@@ -663,7 +660,7 @@ Public Class DL54_AcomodacoesAlunoDisciplinas
     ''' checks) and the grids are rebuilt each time.
     ''' </summary>
     Private Sub rbMatricAtual_CheckedChanged(sender As Object, e As EventArgs) Handles rbMatricAtual.CheckedChanged, rbMatricAnteriores.CheckedChanged
-        If _inicio Then Exit Sub
+        If _aCarregar Then Exit Sub
         pnlTurma.Visible = rbMatricAnteriores.Checked
         BuildControl(_isReadonly)
     End Sub

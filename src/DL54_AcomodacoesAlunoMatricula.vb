@@ -22,7 +22,7 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
     Dim _isReadonly As Boolean = False
     Dim _isAdmin As Boolean = False
     Dim _isDT As Boolean = False
-    Dim _processo As Integer
+    Dim _numeroProcesso As Integer
 
     Public Sub Populate(isReadonly As Boolean, idProfessor As Integer, dadosAlunoDisciplinaSelecionado As DadosAlunoDisciplina, isAdmin As Boolean, isDT As Boolean)
 
@@ -35,7 +35,7 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
         _isReadonly = isReadonly
 
         Dim aluno As DTOAlunoIdentSimples = New GLOBAL_.AlunoService().GetIdentificacaoSimples(dadosAlunoDisciplinaSelecionado.IdAluno)
-        _processo = aluno.Processo
+        _numeroProcesso = aluno.Processo
         _dadosAlunoDisciplina = dadosAlunoDisciplinaSelecionado
         _numeroNomeAlunoParaTitulo = $" ({aluno.Processo} - {aluno.Nome})"
 
@@ -100,16 +100,16 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
 
             ' Editable rows show the edit icon, others the view icon. Both icons are set in Load,
             ' so Load must run before Populate.
-            Dim colIcone = dg.Item(colEdit.Index, idxRow)
+            Dim celIcone = dg.Item(colEdit.Index, idxRow)
 
             If a.IsEnabled Then
 
-                colIcone.Value = _iconEdit
-                colIcone.ToolTipText = "Editar"
+                celIcone.Value = _iconEdit
+                celIcone.ToolTipText = "Editar"
             Else
 
-                colIcone.Value = _iconView
-                colIcone.ToolTipText = "Consultar"
+                celIcone.Value = _iconView
+                celIcone.ToolTipText = "Consultar"
             End If
 
             ' The measure object stays on the row so a click can open it.
@@ -152,11 +152,11 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
 
         End If
 
-        Dim objAcomod = DirectCast(dg.Rows(e.RowIndex).Tag, DL54_AlunoAcomodacoesDisciplina)
+        Dim acomodacao = DirectCast(dg.Rows(e.RowIndex).Tag, DL54_AlunoAcomodacoesDisciplina)
 
         ' True here means editable, so it is negated when passed on.
-        Dim isReadonly = Not _isReadonly AndAlso objAcomod.IsEnabled
-        ShowAddEdit(Not isReadonly, objAcomod.DadosAlunoEDisciplina)
+        Dim podeEditar = Not _isReadonly AndAlso acomodacao.IsEnabled
+        ShowAddEdit(Not podeEditar, acomodacao.DadosAlunoEDisciplina)
 
 
     End Sub
@@ -165,9 +165,9 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
     Private Sub ShowAddEdit(isReadonly As Boolean, d As DadosAlunoDisciplina)
 
         Using j As New DL54_JAcomodacoesAlunoDisciplina
-            CType(j, Form).ShowDialog()
+            j.ShowDialog()
             ' LoadDados is the callback run when the editor closes through CloseAndDispose.
-            j.Populate(_numeroNomeAlunoParaTitulo, _idProfessor, isReadonly, d, AddressOf LoadDados, True, _processo)
+            j.Populate(_numeroNomeAlunoParaTitulo, _idProfessor, isReadonly, d, AddressOf LoadDados, True, _numeroProcesso)
         End Using
     End Sub
 
@@ -184,11 +184,11 @@ Partial Public Class DL54_AcomodacoesAlunoMatricula
             disProfSemDireitos = _disciplinasProf
         End If
         Using j As New DL54_JLogAcomodacoesAlunoViewer()
-            CType(j, Form).ShowDialog()
-            j.Populate(_dadosAlunoDisciplina.AplicacaoOrigem, _dadosAlunoDisciplina.IdMatricula, disProfSemDireitos, _processo)
+            j.ShowDialog()
+            j.Populate(_dadosAlunoDisciplina.AplicacaoOrigem, _dadosAlunoDisciplina.IdMatricula, disProfSemDireitos, _numeroProcesso)
             ' With no change records, the viewer is closed and a warning shown instead.
             If Not j.TemRegistos Then
-                CType(j, Form).Close()
+                j.Close()
                 MyMsg.W("Não existem registos de alteração")
             End If
         End Using

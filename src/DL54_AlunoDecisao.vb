@@ -9,12 +9,12 @@ Public Class DL54_AlunoDecisao
     Inherits Gizmox.WebGUI.Forms.UserControl
     Implements IDL54_MenuAlunoControl
 
-    Public Property IsReadOnly As [Boolean] Implements IDL54_MenuAlunoControl.IsReadOnly
+    Public Property IsReadOnly As Boolean Implements IDL54_MenuAlunoControl.IsReadOnly
     Public Property User As DL54_MenuAlunoUser Implements IDL54_MenuAlunoControl.User
     Public Property OnDirtyChanged As System.Action Implements IDL54_MenuAlunoControl.OnDirtyChanged
     Public Property DirtyWarning As New WarningOnDirty() Implements IDL54_MenuAlunoControl.DirtyWarning
     Public Property OnShouldReload As System.Action Implements IDL54_MenuAlunoControl.OnShouldReload
-    Public Property OnAprovacaoEEChanged As Action(Of [Boolean])
+    Public Property OnAprovacaoEEChanged As Action(Of Boolean)
     Private _processo As DL54_ProcessoCompleto
     Private Const EMPTY_DATE_STRING As String = "__-__-____"
 
@@ -61,12 +61,12 @@ Public Class DL54_AlunoDecisao
     ''' </summary>
     Private Sub CheckSetReadOnly()
         ' Se não existir nenhuma medida que careça de parecer não exibe o componente
-        Dim temMedidasUniversais = _processo.Medidas.Any(Function(x) x.Decidida AndAlso x.IdCategoria <> CType(DL54_Medida_Categoria.Universais, DL54_Categoria).Id)
+        Dim temMedidasNaoUniversais = _processo.Medidas.Any(Function(x) x.Decidida AndAlso x.IdCategoria <> DL54_Medida_Categoria.Universais.Id)
 
         ' The content shows only when at least one decided measure is outside the Universais
         ' category. Otherwise the info text replaces it.
-        pnlContent.Visible = temMedidasUniversais
-        pnlInfo.Visible = Not temMedidasUniversais
+        pnlContent.Visible = temMedidasNaoUniversais
+        pnlInfo.Visible = Not temMedidasNaoUniversais
 
         chkNSE.AutoCheck = False
         chkPEI.AutoCheck = False
@@ -97,7 +97,7 @@ Public Class DL54_AlunoDecisao
         End If
     End Sub
 
-    Private Sub SetCheckBoxStyle(c As CheckBox, aprovado As [Boolean])
+    Private Sub SetCheckBoxStyle(c As CheckBox, aprovado As Boolean)
         If c.Checked AndAlso Not aprovado Then
             c.BorderColor = System.Drawing.Color.Red
             c.ForeColor = System.Drawing.Color.DarkRed
@@ -180,7 +180,7 @@ Public Class DL54_AlunoDecisao
         End If
     End Sub
 
-    Private Sub CheckBloquearComAprovacaoEE(aprovado As [Boolean])
+    Private Sub CheckBloquearComAprovacaoEE(aprovado As Boolean)
         lblDataHomologacao.Enabled = aprovado
 
         ' Tem que verificar as 2 situações porque quando alterar o aprovado tem também de verificar a data de homologação
@@ -201,7 +201,7 @@ Public Class DL54_AlunoDecisao
         CheckBloquearComAprovacaoEE(chkAprovadoEE_Sim.Checked)
     End Sub
 
-    Private Function TemHomologacao() As [Boolean]
+    Private Function TemHomologacao() As Boolean
         Return lblDataHomologacao.Text <> EMPTY_DATE_STRING
     End Function
 

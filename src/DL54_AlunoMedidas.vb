@@ -192,10 +192,9 @@ Public Class DL54_AlunoMedidas
             End If
 
             If m.Ativa = False Then
-                Dim ttDesativada = "Esta medida foi desativada"
                 ' With no other tooltip this leaves a trailing line break, for example "Esta
                 ' medida foi desativada" followed by an empty line.
-                tooltip = String.Join(Environment.NewLine, ttDesativada, tooltip)
+                tooltip = String.Join(Environment.NewLine, "Esta medida foi desativada", tooltip)
                 dg(0, rowIndex).Style.ForeColor = Drawing.Color.DarkRed
             End If
 
@@ -220,9 +219,7 @@ Public Class DL54_AlunoMedidas
         dg.Height = newHeight
 
         If rows > 0 Then
-            With dg
-                .Height += 10
-            End With
+            dg.Height += 10
         End If
     End Sub
 
@@ -271,7 +268,7 @@ Public Class DL54_AlunoMedidas
             Dim decidida As Boolean = CBool(row.Cells(2).Value)
 
             If proposta OrElse decidida Then
-                Dim data As Tuple(Of Int32, DL54_ProcessoMedidas) = row.Tag
+                Dim data As Tuple(Of Integer, DL54_ProcessoMedidas) = row.Tag
                 Dim idMedida As Integer = data.Item1
                 Dim medida = data.Item2
 
@@ -379,8 +376,6 @@ Public Class DL54_AlunoMedidas
     Public Function CanSave() As DL54_MenuAluno.DL54_MenuAlunoCanSaveResult Implements DL54_MenuAluno.IDL54_MenuAlunoControl.CanSave
         Dim selected = GetSelected()
 
-        Dim selectedNaBD = If(_processo.Medidas, New List(Of DL54_ProcessoMedidas))
-
         'NOVA VALIDACAO (09-2019): Se for EMAEI, passou a ser possível mudar tudo sem precedências
 
         If _isEMAEI Then
@@ -392,18 +387,18 @@ Public Class DL54_AlunoMedidas
             Dim noProcessoIds = _processo.Medidas.Select(Function(x) x.Id)
 
             ' The report service is consulted only when the process already has a report.
-            Dim lvl = If(_processo.TemRTP OrElse _processo.TemPEI OrElse _processo.TemPIT,
+            Dim estadoMedidas = If(_processo.TemRTP OrElse _processo.TemPEI OrElse _processo.TemPIT,
                          DL54_Service.VerificaEstadoProcessoMedidas(_processo.Sinalizacao.AnoLetivo, GetSelected),
                          Nothing)
 
-            If lvl IsNot Nothing Then
+            If estadoMedidas IsNot Nothing Then
                 Dim removedRelatorios As New List(Of String)
 
                 ' Lists each report that exists now but would no longer be supported by the new
                 ' selection.
-                If _processo.TemRTP AndAlso Not lvl.RTP Then removedRelatorios.Add("RTP")
-                If _processo.TemPEI AndAlso Not lvl.PEI Then removedRelatorios.Add("PEI")
-                If _processo.TemPIT AndAlso Not lvl.PIT Then removedRelatorios.Add("PIT")
+                If _processo.TemRTP AndAlso Not estadoMedidas.RTP Then removedRelatorios.Add("RTP")
+                If _processo.TemPEI AndAlso Not estadoMedidas.PEI Then removedRelatorios.Add("PEI")
+                If _processo.TemPIT AndAlso Not estadoMedidas.PIT Then removedRelatorios.Add("PIT")
 
                 If removedRelatorios.Any Then
                     ' The save is still allowed with this message, and returning here skips the
@@ -422,12 +417,12 @@ Public Class DL54_AlunoMedidas
             Dim medidasDecididasNovas As List(Of DL54_ProcessoMedidas) = selected.Where(Function(x) x.Decidida).ToList
 
             ' Lists the categories of decided measures that have no lower-tier measure decided.
-            Dim temNivel As List(Of DL54_Medida_Categoria) = DL54_ValidadorProcessoMedidas.CheckMedidasSemPrecedencia(medidasDecididasNovas)
+            Dim categoriasSemPrecedencia As List(Of DL54_Medida_Categoria) = DL54_ValidadorProcessoMedidas.CheckMedidasSemPrecedencia(medidasDecididasNovas)
 
-            If temNivel.Any Then
-                Dim n = $"Este aluno não tem medidas de nível inferior ({String.Join(" e ", temNivel.Select(Function(x) x.DescricaoPlural.ToLower))}) assinaladas."
+            If categoriasSemPrecedencia.Any Then
+                Dim aviso = $"Este aluno não tem medidas de nível inferior ({String.Join(" e ", categoriasSemPrecedencia.Select(Function(x) x.DescricaoPlural.ToLower))}) assinaladas."
 
-                Return DL54_MenuAluno.DL54_MenuAlunoCanSaveResult.ValidResult(True, n)
+                Return DL54_MenuAluno.DL54_MenuAlunoCanSaveResult.ValidResult(True, aviso)
             End If
         End If
 

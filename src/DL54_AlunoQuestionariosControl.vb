@@ -49,7 +49,7 @@ Public Class DL54_AlunoQuestionariosControl
 
         ' Can only become True here, never False, so once a process is closed or the user lacks
         ' the role the instance stays read-only for later Populate calls.
-        IsReadOnly = IsReadOnly OrElse processo.IsProcessoEncerrado() OrElse Not Me._User.IsAdminOuEMAEIOuDT(processo.Sinalizacao.DadosTurma)
+        IsReadOnly = IsReadOnly OrElse processo.IsProcessoEncerrado() OrElse Not Me.User.IsAdminOuEMAEIOuDT(processo.Sinalizacao.DadosTurma)
         Me._userQuestionarios = New QUtilizador(Me.User.IdUser, Me.User.Nome)
 
         ' The date label and its panel are built once and reused on every Populate; the click
@@ -63,7 +63,7 @@ Public Class DL54_AlunoQuestionariosControl
             _lblData.Cursor = Cursors.Hand
             _lblData.CustomTemplate = "TemporarioMaskedTextBox"
             _lblData.Font = New Font("Arial", 8.25!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
-            _lblData.ForeColor = Color.FromArgb(CType(CType(40, Byte), Integer), CType(CType(81, Byte), Integer), CType(CType(122, Byte), Integer))
+            _lblData.ForeColor = Color.FromArgb(40, 81, 122)
             _lblData.Size = New Size(81, 21)
             _lblData.TabIndex = 12
             _lblData.Text = EMPTY_DATE_STRING
@@ -82,7 +82,7 @@ Public Class DL54_AlunoQuestionariosControl
     End Sub
 
     Private Sub Init()
-        If _Tipo = DL54_TipoQuestionario.RTP Then
+        If Tipo = DL54_TipoQuestionario.RTP Then
             If Not CheckAndSetMostraQuestionario(_processo.EstadoMedidas.RTP, _processo.TemRTP, Not _processo.IsHomologadoPeloDiretor()) Then
                 Return
             End If
@@ -90,13 +90,13 @@ Public Class DL54_AlunoQuestionariosControl
             ' RTP carries the implementation responsibles and the special-education teacher; PIT
             ' only its drafting responsibles; PEI neither.
             FillQuestionarioViewer(quest, _processo.RTP, IsReadOnly, True, "Responsáveis pela implementação das medidas", _processo.ResponsaveisImplementacaoMedidas, True)
-        ElseIf _Tipo = DL54_TipoQuestionario.PEI Then
+        ElseIf Tipo = DL54_TipoQuestionario.PEI Then
             If Not CheckAndSetMostraQuestionario(_processo.EstadoMedidas.PEI, _processo.TemPEI, Not _processo.IsHomologadoPeloDiretor()) Then
                 Return
             End If
             Dim quest = DL54_QuestionarioService.GetQuestionarioPEI(_processo)
             FillQuestionarioViewer(quest, _processo.PEI, IsReadOnly)
-        ElseIf _Tipo = DL54_TipoQuestionario.PIT Then
+        ElseIf Tipo = DL54_TipoQuestionario.PIT Then
             If Not CheckAndSetMostraQuestionario(_processo.EstadoMedidas.PIT, _processo.TemPIT, Not _processo.IsHomologadoPeloDiretor()) Then
                 Return
             End If
@@ -144,7 +144,7 @@ Public Class DL54_AlunoQuestionariosControl
         DirtyWarning.SetWarningsToEnableTo(True)
         DirtyWarning.AddControlsToHandlerWhenDirty(Viewer)
 
-        If _Tipo = DL54_TipoQuestionario.PIT Then
+        If Tipo = DL54_TipoQuestionario.PIT Then
             If _ctrEstagios Is Nothing Then
                 _ctrEstagios = New DL54_Estagios
             End If
@@ -236,7 +236,7 @@ Public Class DL54_AlunoQuestionariosControl
         Dim listPerguntas = Me.Viewer.GetPerguntas2()
         ' Only the document of this tab's Tipo is written, and only if it exists on the process;
         ' responsibles, teacher and internships only if their controls were created.
-        If Me._Tipo = DL54_TipoQuestionario.RTP AndAlso Me._processo.RTP IsNot Nothing Then
+        If Me.Tipo = DL54_TipoQuestionario.RTP AndAlso Me._processo.RTP IsNot Nothing Then
             Me._processo.RTP.ApplyQuestionario(listPerguntas, Me._userQuestionarios)
             ' The saved date is read back from the label text, not from a separate field.
             Me._processo.RTP.Data = _lblData.Text.CDateMinhaNullable
@@ -246,10 +246,10 @@ Public Class DL54_AlunoQuestionariosControl
             If _ctrUserEducEspecial IsNot Nothing Then
                 _processo.IdUtilizadorEducacaoEspecial = _ctrUserEducEspecial.GetIdUtilizadorEducacaoEspecial()
             End If
-        ElseIf Me._Tipo = DL54_TipoQuestionario.PEI AndAlso Me._processo.PEI IsNot Nothing Then
+        ElseIf Me.Tipo = DL54_TipoQuestionario.PEI AndAlso Me._processo.PEI IsNot Nothing Then
             Me._processo.PEI.ApplyQuestionario(listPerguntas, Me._userQuestionarios)
             Me._processo.PEI.Data = _lblData.Text.CDateMinhaNullable
-        ElseIf Me._Tipo = DL54_TipoQuestionario.PIT AndAlso Me._processo.PIT IsNot Nothing Then
+        ElseIf Me.Tipo = DL54_TipoQuestionario.PIT AndAlso Me._processo.PIT IsNot Nothing Then
             Me._processo.PIT.ApplyQuestionario(listPerguntas, Me._userQuestionarios)
             Me._processo.PIT.Data = _lblData.Text.CDateMinhaNullable
             If _ctrResponsaveis IsNot Nothing Then
@@ -262,8 +262,8 @@ Public Class DL54_AlunoQuestionariosControl
     End Sub
 
     Friend Sub ForceApplyCustomTemplate()
-        Me._Viewer.ForceApplyCustomTemplate(True)
-        Me._Viewer.RemoveBoldFromLabels()
+        Me.Viewer.ForceApplyCustomTemplate(True)
+        Me.Viewer.RemoveBoldFromLabels()
     End Sub
 
 #End Region

@@ -20,7 +20,7 @@ Public Class DL54_Anexos
     Private _Module As GalmelioModule
     Private _user As String
     Private _ip As String
-    Private _list As List(Of DL54.DL54_Anexos)
+    Private _anexos As List(Of DL54.DL54_Anexos)
     Private _onSave As Action(Of Boolean, Object)
     ''' <summary> GammaBL.TemporarioAnexos </summary>
     Private _tableName As String
@@ -39,28 +39,28 @@ Public Class DL54_Anexos
     End Sub
 
     Private Sub LoadAttachData(tableName As String, id As Integer)
-        _list = DL54_AnexosService.GetListAnexos(tableName, id)
+        _anexos = DL54_AnexosService.GetListAnexos(tableName, id)
         PopulateGrid()
     End Sub
 #End Region
 
 #Region "Grid"
     Private Sub PopulateGrid()
-        ' The grid shows rows in the order of _list, so sorting must happen before the rows are
+        ' The grid shows rows in the order of _anexos, so sorting must happen before the rows are
         ' rebuilt.
-        UiExtensions.Sort( _list)
+        UiExtensions.Sort( _anexos)
         UiExtensions.Clear( dgAnexos)
 
-        For Each a In _list
-            Dim row = dgAnexos.Rows.Add( a.Filename, a.date_created.To_ddmmyyyy & " " & a.date_created.ToShortTimeString)
-            dgAnexos.Rows(row).Tag = a
+        For Each a In _anexos
+            Dim rowIndex = dgAnexos.Rows.Add( a.Filename, a.date_created.To_ddmmyyyy & " " & a.date_created.ToShortTimeString)
+            dgAnexos.Rows(rowIndex).Tag = a
             ' Checked shows only attachments with Available True, unchecked only those with
             ' Available False. The checkbox is visible only to system administrators, so other
             ' users only ever see what the unchecked state shows.
             If chkAvailable.Checked Then
-                dgAnexos.Rows(row).Visible = a.Available
+                dgAnexos.Rows(rowIndex).Visible = a.Available
             Else
-                dgAnexos.Rows(row).Visible = not  a.Available
+                dgAnexos.Rows(rowIndex).Visible = not  a.Available
             end if
         Next
     End Sub
@@ -84,7 +84,7 @@ Public Class DL54_Anexos
         ' The list and the grid change only when CanDelete returns True, and both change together
         ' so they stay in step.
         if DL54_AnexosService.CanDelete(a, _user, _ip) Then
-            _list.Remove( a)
+            _anexos.Remove( a)
             dgAnexos.Rows.RemoveAt(rIndex)
         end if
     End Sub
