@@ -46,39 +46,39 @@ Public Class DL54_ControlEquipaEMAEI
         UiExtensions.Clear( dg)
         ' Newest start date first. A member is green when today falls within Inicio to Termo;
         ' otherwise the row gets a tooltip saying the member is not currently active.
-        For Each e In _elementos.OrderByDescending(function(x) x.Inicio)
-            Dim rIndex = dg.Rows.Add(e.Nome, e.Inicio.To_ddmmyyyy_ZeroPadded, e.Termo.To_ddmmyyyy_ZeroPadded)
-            if UiExtensions.IsBetween( Now.Date, e.Inicio.Date, e.Termo.Date) then
+        For Each elemento In _elementos.OrderByDescending(function(x) x.Inicio)
+            Dim rIndex = dg.Rows.Add(elemento.Nome, elemento.Inicio.To_ddmmyyyy_ZeroPadded, elemento.Termo.To_ddmmyyyy_ZeroPadded)
+            if UiExtensions.IsBetween( Now.Date, elemento.Inicio.Date, elemento.Termo.Date) then
                 dg.Rows( rIndex).DefaultCellStyle.ForeColor = Color.Green
             Else
                 UiExtensions.ToolTipText(  dg.Rows( rIndex), "Utilizador inativo atualmente")
             end if
-            dg.Rows( rIndex).Tag = e
+            dg.Rows( rIndex).Tag = elemento
         Next
     End Sub
 
-    Private Sub ShowAddEdit(e As DL54_EquipaEMAEI)
+    Private Sub ShowAddEdit(elemento As DL54_EquipaEMAEI)
         Dim jAddEdit As New DL54_JEquipaEMAEI
-        jAddEdit.Populate(_elementos, e, _isCoordenadores, _anoLetivo, _minDate, _maxDate, _user, _ip, AddressOf OnAddEdit)
+        jAddEdit.Populate(_elementos, elemento, _isCoordenadores, _anoLetivo, _minDate, _maxDate, _user, _ip, AddressOf OnAddEdit)
         jAddEdit.ShowDialog()
     End Sub
 
-    Private Sub OnAddEdit(callback As DL54_EquipaEMAEI)
+    Private Sub OnAddEdit(elemento As DL54_EquipaEMAEI)
         ' An edited record whose Id is already listed is not added again; only the grid is
         ' redrawn.
-        If Not _elementos.Any(function(x) x.Id = callback.Id) Then
-            _elementos.Add( callback)
+        If Not _elementos.Any(function(x) x.Id = elemento.Id) Then
+            _elementos.Add( elemento)
         End If
         FillGrid()
     End Sub
 
     Private Sub DeleteRegisto(rIndex As Integer)
-        Dim e = CType( dg.Rows( rIndex).Tag, DL54_EquipaEMAEI)
-        If e IsNot Nothing Then
+        Dim elemento = CType( dg.Rows( rIndex).Tag, DL54_EquipaEMAEI)
+        If elemento IsNot Nothing Then
             ' The service deletion runs first, so if it throws, the list and the grid keep the
             ' row.
-            DL54_EquipaEMAEIService.DeleteEquipaEMAEI( e.Id, e.Nome, e.IsCoordenador, _anoLetivo, _user, _ip)
-            _elementos.Remove( e)
+            DL54_EquipaEMAEIService.DeleteEquipaEMAEI( elemento.Id, elemento.Nome, elemento.IsCoordenador, _anoLetivo, _user, _ip)
+            _elementos.Remove( elemento)
             dg.Rows.RemoveAt(rIndex)
         End If
     End Sub

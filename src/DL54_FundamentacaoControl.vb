@@ -7,7 +7,7 @@ Public Class DL54_FundamentacaoControl
 
     Private _anoLetivo As Integer
     Private _idAluno As Integer
-    Private _onDirtyChanged As [Action]
+    Private _onDirtyChanged As Action
 
 
     Private _fundamentacao As String = ""
@@ -20,7 +20,7 @@ Public Class DL54_FundamentacaoControl
     ''' Wrappers are created only on the first call, so they keep the first onDirtyChanged. Later
     ''' callbacks reach only _onDirtyChanged.
     ''' </summary>
-    Private Sub BuildControls(onDirtyChanged As [Action])
+    Private Sub BuildControls(onDirtyChanged As Action)
         If Not _controlsAlreadyBuilt Then
             EnsinoBasico.TextBoxWithPopup.CreateWrapper(txtEstrategias, onDirtyChanged, lblEstrategias.Text)
             EnsinoBasico.TextBoxWithPopup.CreateWrapper(txtFundamentacao, onDirtyChanged, lblFundamentacao.Text)
@@ -30,7 +30,7 @@ Public Class DL54_FundamentacaoControl
     End Sub
 
     Public Sub PopulateByAlunoDisciplina(dados As DadosAlunoDisciplina,
-                                         onDirtyChanged As [Action])
+                                         onDirtyChanged As Action)
 
         Dim fundamentacao = GetByAlunoDisciplina(dados)
         ' Year and student are 0 here, and buttons and the insufficiency panel are hidden.
@@ -39,7 +39,7 @@ Public Class DL54_FundamentacaoControl
 
     Public Sub PopulateByAluno(anoLetivo As Integer, idAluno As Integer,
                    fundamentacao As String, estrategias As String, insuficienciaMedidas As String,
-                   showInsuficiencia As Boolean, showButtons As Boolean, onDirtyChanged As [Action])
+                   showInsuficiencia As Boolean, showButtons As Boolean, onDirtyChanged As Action)
 
         BuildControls(onDirtyChanged)
 
@@ -125,12 +125,12 @@ Public Class DL54_FundamentacaoControl
     Private Sub ShowPropostas(tipo As DL54_JPropostasFundamentacao.Tipo,
                               txtDestino As TextBox, title As String)
         ' A disabled or read-only target opens the suggestions in read-only mode.
-        Dim readOnly2 = (Not txtDestino.Enabled OrElse txtDestino.ReadOnly)
+        Dim isReadOnly = (Not txtDestino.Enabled OrElse txtDestino.ReadOnly)
 
         Using f As New DL54_JPropostasFundamentacao()
             f.Text = title
             f.ShowDialog()
-            f.Populate(_anoLetivo, _idAluno, tipo, readOnly2,
+            f.Populate(_anoLetivo, _idAluno, tipo, isReadOnly,
                        Sub(x) UpdateTxt(txtDestino, x))
         End Using
     End Sub

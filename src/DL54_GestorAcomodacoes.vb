@@ -59,7 +59,7 @@ Partial Public Class DL54_GestorAcomodacoes
             .GroupBy(Function(x) x.Id) _
             .ToDictionary(Function(x) x.Key, Function(z) z.First.Categoria.Descricao + " - " + z.First.Descricao)
 
-        Gui.FillCombo(Of KeyValuePair(Of Integer, String))(Me.cmbMedidas, medidas.ToList.AsEnumerable, "Value", "Key")
+        Gui.FillCombo(Of KeyValuePair(Of Integer, String))(Me.cmbMedidas, medidas, "Value", "Key")
         cmbMedidas.TrySetAutoDropDownWidthAccurate(Of KeyValuePair(Of Integer, String))(10)
         ' With no measures, _idMedida keeps its previous value, which is 0 on first load.
         If medidas.Any Then
@@ -79,7 +79,7 @@ Partial Public Class DL54_GestorAcomodacoes
         dg.Clear()
 
         ' Popular dados: Secção, Descrição, Docentes, Ativa
-        Dim intCount = 0
+        Dim groupIndex = 0
         ' Sections are grouped by Categoria.Ordem, not by Id, so two sections with the same Ordem
         ' are listed as one block. Rows within a section are sorted by Ordem, and Move depends on
         ' that adjacency.
@@ -102,13 +102,13 @@ Partial Public Class DL54_GestorAcomodacoes
 
                 With dg.Rows(idx)
                     .Tag = acomodacao
-                    If intCount Mod 2 <> 0 Then .DefaultCellStyle.BackColor = _altColor
+                    If groupIndex Mod 2 <> 0 Then .DefaultCellStyle.BackColor = _altColor
                 End With
 
             Next
             ' The counter advances per section, not per row, so shading alternates by section. For
             ' example, all rows of the 2nd and 4th sections are shaded.
-            intCount += 1
+            groupIndex += 1
         Next
     End Sub
 
@@ -216,15 +216,15 @@ Partial Public Class DL54_GestorAcomodacoes
             nextRowIndex += 1
         End If
 
-        Dim next_m = _acomodacoes.FirstOrDefault(Function(x) x.Categoria.Id = m.Categoria.Id AndAlso x.Ordem = nextOrdem)
-        If next_m Is Nothing Then Exit Sub
-        If next_m.Categoria.Id <> m.Categoria.Id Then Exit Sub
+        Dim other = _acomodacoes.FirstOrDefault(Function(x) x.Categoria.Id = m.Categoria.Id AndAlso x.Ordem = nextOrdem)
+        If other Is Nothing Then Exit Sub
+        If other.Categoria.Id <> m.Categoria.Id Then Exit Sub
 
         ' Swap ordem
-        next_m.Ordem = m.Ordem
+        other.Ordem = m.Ordem
         ' Both entries are saved together so the section never holds two rows with the same Ordem.
         m.Ordem = nextOrdem
-        DL54_AcomodacoesService.UpdateOrdem({m, next_m}.ToList, _user, _ip)
+        DL54_AcomodacoesService.UpdateOrdem({m, other}.ToList, _user, _ip)
 
         dg.MoveRowAndSelect(rowIndex, nextRowIndex)
     End Sub

@@ -52,7 +52,7 @@ Public Class DL54_GestorMedidas
     Private Sub FillGrid()
         dg.Clear()
 
-        Dim rowIndex = 0
+        Dim groupIndex = 0
 
         ' Groups are ordered by type Id and rows within a group by Ordem, so Move's neighbour
         ' lookup by Ordem matches the row above or below in the grid.
@@ -73,17 +73,17 @@ Public Class DL54_GestorMedidas
 
                 With dg.Rows(index)
                     .Tag = m
-                    ' rowIndex counts type groups, not rows, so every row of an odd-numbered group
+                    ' groupIndex counts type groups, not rows, so every row of an odd-numbered group
                     ' gets the alternate colour and the shading changes from one type to the next.
                     ' The Integer Mod result converts to True when nonzero.
-                    If rowIndex Mod 2 Then
+                    If groupIndex Mod 2 Then
                         .DefaultCellStyle.BackColor = _altColor
                     End If
                 End With
 
             Next
 
-            rowIndex += 1
+            groupIndex += 1
         Next
 
     End Sub

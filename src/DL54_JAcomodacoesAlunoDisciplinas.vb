@@ -60,7 +60,7 @@ Public Class DL54_JAcomodacoesAlunoDisciplinas
         menuAcomodacoes.Save()
     End Sub
 
-    Private Sub DL54_JAcomodacoesAlunoDisciplina_FormClosing(sender As Object, e As Gizmox.WebGUI.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub DL54_JAcomodacoesAlunoDisciplinas_FormClosing(sender As Object, e As Gizmox.WebGUI.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' A close by the user with unsaved changes is cancelled and turned into a yes/no question;
         ' answering no discards the changes and still runs the onSave callback.
         If Not _forceClose AndAlso menuAcomodacoes.CheckIsDirty() Then

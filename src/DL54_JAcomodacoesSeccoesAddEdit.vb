@@ -58,7 +58,7 @@ Public Class DL54_JAcomodacoesSeccoesAddEdit
         Save()
     End Sub
 
-    Private Sub DL54_JAddAcomodacao_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub DL54_JAcomodacoesSeccoesAddEdit_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Not Me.DesignMode Then
             dirtyWarning.SetWarningCostumeTemplate("AlertGravarGrande")
             dirtyWarning.SetWarningControl(Me.btnSave, True)

@@ -29,15 +29,15 @@ Public Class DL54_JAcomodacoesSeccoesConfig
         ' Categorias.
         For Each m In _vm.Categorias.OrderBy(Function(x) x.Ordem)
             With dg
-                Dim row = .Rows.Add({m.Descricao, m.Ativa})
+                Dim rowIndex = .Rows.Add({m.Descricao, m.Ativa})
                 ' Official sections get no edit or delete icons. The click handler checks Oficial
                 ' again because clicks on those empty cells still arrive.
                 If Not m.Oficial Then
-                    EnsinoBasico.UiExtensions.SetToolTipAndIcon(dg(Me.dgColEdit.Index, row), "Editar", _iconEdit)
-                    EnsinoBasico.UiExtensions.SetToolTipAndIcon(dg(Me.dgColDelete.Index, row), "Eliminar", _iconDelete)
+                    EnsinoBasico.UiExtensions.SetToolTipAndIcon(dg(Me.dgColEdit.Index, rowIndex), "Editar", _iconEdit)
+                    EnsinoBasico.UiExtensions.SetToolTipAndIcon(dg(Me.dgColDelete.Index, rowIndex), "Eliminar", _iconDelete)
                 End If
                 ' The click handler reads the section back from this Tag.
-                dg.Rows(row).Tag = m
+                dg.Rows(rowIndex).Tag = m
             End With
         Next
     End Sub
@@ -63,9 +63,9 @@ Public Class DL54_JAcomodacoesSeccoesConfig
     End Sub
 
     Private Sub ShowAddEdit(ByVal m As DL54_Categoria)
-        Dim a As New DL54_JAcomodacoesSeccoesAddEdit
-        a.Populate(_vm, m)
-        a.ShowDialog
+        Dim jAddEdit As New DL54_JAcomodacoesSeccoesAddEdit
+        jAddEdit.Populate(_vm, m)
+        jAddEdit.ShowDialog
     End Sub
     Private Sub Edit(ByVal m As DL54_Categoria)
         If m.Oficial Then Exit Sub

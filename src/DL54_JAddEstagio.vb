@@ -64,7 +64,7 @@ Public Class DL54_JAddEstagio
         Confirm()
     End Sub
 
-    Private Sub DL54_JEstagio_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub DL54_JAddEstagio_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Not DesignMode Then
             dirtyWarning.SetWarningCostumeTemplate("AlertGravarGrande")
             dirtyWarning.SetWarningControl(btnSave, True)

@@ -101,8 +101,8 @@ Public Class DL54_JAddMedidaOuAcomodacao
 
         ' The edit is accepted only when the value returned here is 0.9 or more. Anything lower
         ' blocks saving a measure that is in use.
-        Dim distancia As Double = InovarMais.Core.TextSimilarity.LevenshteinDistance(antigaDescricao, novaDescricao)
-        Return distancia >= 0.9
+        Dim similaridade As Double = InovarMais.Core.TextSimilarity.LevenshteinDistance(antigaDescricao, novaDescricao)
+        Return similaridade >= 0.9
     End Function
 
     Private Function NormalizeText(text As String) As String
@@ -153,8 +153,8 @@ Public Class DL54_JAddMedidaOuAcomodacao
     Private Function GetSeccao() As DL54_Categoria
         If cmbCategorias.SelectedValue Is Nothing Then Return Nothing
 
-        Dim ug As New UtilService
-        Dim idCategoria As Integer = ug.CInteger(CStr(cmbCategorias.SelectedValue))
+        Dim util As New UtilService
+        Dim idCategoria As Integer = util.CInteger(CStr(cmbCategorias.SelectedValue))
 
         Return _categorias.FirstOrDefault(Function(x) x.Id = idCategoria)
     End Function
@@ -229,19 +229,18 @@ Public Class DL54_JAddMedidaOuAcomodacao
 
     Private Function GetCategoriasByTipo(anoLetivo As Integer) As List(Of DL54_Categoria)
         If _isAcomodacao Then
-            Dim r As List(Of DL54_Categoria) = DL54_AcomodacoesService.LoadCategorias(anoLetivo, _acomodacao.IdMedidaParent, True)
-            Dim list = r.OrderBy(Function(x) x.Ordem).ToList
+            Dim categorias = DL54_AcomodacoesService.LoadCategorias(anoLetivo, _acomodacao.IdMedidaParent, True).OrderBy(Function(x) x.Ordem).ToList
 
             ' The section with an empty description is shown as "<sem secção>". If there is none,
             ' a placeholder with Id 0 is put first, and it is only stored when chosen on save.
-            Dim c As DL54_Categoria = list.Find(Function(x) String.IsNullOrEmpty(x.Descricao))
+            Dim c As DL54_Categoria = categorias.Find(Function(x) String.IsNullOrEmpty(x.Descricao))
             If c Is Nothing Then
-                list.Insert(0, New DL54_Categoria(0, "<sem secção>", True, True, 0, _acomodacao.AnoLetivo, _acomodacao.IdMedidaParent))
+                categorias.Insert(0, New DL54_Categoria(0, "<sem secção>", True, True, 0, _acomodacao.AnoLetivo, _acomodacao.IdMedidaParent))
             Else
                 c.Descricao = "<sem secção>"
             End If
 
-            Return list
+            Return categorias
         Else
             Return DL54_Medida_Categoria.GetAll()
         End If
@@ -269,7 +268,7 @@ Public Class DL54_JAddMedidaOuAcomodacao
         Save()
     End Sub
 
-    Private Sub DL54_JAddAcomodacao_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub DL54_JAddMedidaOuAcomodacao_Load(sender As Object, e As EventArgs) Handles Me.Load
         If Not DesignMode Then
             dirtyWarning.SetWarningCostumeTemplate("AlertGravarGrande")
             dirtyWarning.SetWarningControl(btnSave, True)

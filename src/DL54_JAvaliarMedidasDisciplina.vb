@@ -149,22 +149,19 @@ Public Class DL54_JAvaliarMedidasDisciplina
     End Sub
 
     Private Sub dg_CellClick(sender As Object, e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dg.CellClick
-        Dim dgE = Me.dg
-        If dgE.SkipCellClick(e) Then Return
+        If dg.SkipCellClick(e) Then Return
 
-        Dim al As DL54_AvaliacaoAlunoDisciplinaMomento = dgE.Rows(e.RowIndex).Tag
+        Dim al As DL54_AvaliacaoAlunoDisciplinaMomento = dg.Rows(e.RowIndex).Tag
         UiExtensions.SetAlunoFotoFromCache(PbAluno, al.Aluno.Id)
 
-        Dim c = dgE(e.ColumnIndex, e.RowIndex)
-
-        Dim isPopulated As Boolean
-        If dgE.Columns(e.ColumnIndex).Name.StartsWith(_colMedidasPrefix) Then
-            isPopulated = CBoolean(dgE(e.ColumnIndex, e.RowIndex).Value)
+        Dim isChecked As Boolean
+        If dg.Columns(e.ColumnIndex).Name.StartsWith(_colMedidasPrefix) Then
+            isChecked = CBoolean(dg(e.ColumnIndex, e.RowIndex).Value)
             'desmarcar as outras checkboxes desta linha 
-            If isPopulated Then
+            If isChecked Then
 
-                With dgE.Rows(e.RowIndex)
-                    For Each col As Gizmox.WebGUI.Forms.DataGridViewColumn In dgE.Columns
+                With dg.Rows(e.RowIndex)
+                    For Each col As Gizmox.WebGUI.Forms.DataGridViewColumn In dg.Columns
                         If col.Index <> e.ColumnIndex AndAlso col.Name.StartsWith(_colMedidasPrefix) Then
                             .Cells(col.Index).Value = False
                         End If
@@ -173,19 +170,19 @@ Public Class DL54_JAvaliarMedidasDisciplina
 
             End If
 
-            Dim tme As DL54_AvaliacaoMedidas = dgE.Columns(e.ColumnIndex).Tag
+            Dim tme As DL54_AvaliacaoMedidas = dg.Columns(e.ColumnIndex).Tag
             ' Notes can only be edited while the checked column is a real rating, as IsAvaliacao
             ' decides.
-            EnableDisableObs(e.RowIndex, isPopulated AndAlso DL54_AvaliacaoMedidas.IsAvaliacao(tme.Id), al.Avaliacao.Obs)
+            EnableDisableObs(e.RowIndex, isChecked AndAlso DL54_AvaliacaoMedidas.IsAvaliacao(tme.Id), al.Avaliacao.Obs)
         End If
 
-        If dgE.Columns(e.ColumnIndex).Name.StartsWith("colObs") Then
+        If dg.Columns(e.ColumnIndex).Name.StartsWith("colObs") Then
             ' A Nothing value means the row has no rating, so no editor is opened.
-            If dgE(e.ColumnIndex, e.RowIndex).Value Is Nothing Then Return
+            If dg(e.ColumnIndex, e.RowIndex).Value Is Nothing Then Return
 
-            Using nf As New JTextBox
-                nf.Populate("Observações".ToUpper, al.Avaliacao.Obs, Sub(x) SetObservacao(e.RowIndex, e.ColumnIndex, x), True)
-                nf.ShowDialog()
+            Using jObs As New JTextBox
+                jObs.Populate("Observações".ToUpper, al.Avaliacao.Obs, Sub(x) SetObservacao(e.RowIndex, e.ColumnIndex, x), True)
+                jObs.ShowDialog()
             End Using
         End If
 
@@ -221,15 +218,15 @@ Public Class DL54_JAvaliarMedidasDisciplina
             Dim al As DL54_AvaliacaoAlunoDisciplinaMomento = r.Tag
             Dim aval As DL54_AvaliacaoMedidasMomento = al.Avaliacao
 
-            Dim ava As DL54_AvaliacaoMedidas = DL54_AvaliacaoMedidas.NaoAvaliado
+            Dim eficacia As DL54_AvaliacaoMedidas = DL54_AvaliacaoMedidas.NaoAvaliado
             For Each c As Gizmox.WebGUI.Forms.DataGridViewColumn In dg.Columns
                 If c.Name.StartsWith(_colMedidasPrefix) AndAlso CBoolean(r.Cells(c.Index).Value) Then
-                    ava = c.Tag
+                    eficacia = c.Tag
                     Exit For
                 End If
             Next
 
-            aval.EficaciaMedidas = ava
+            aval.EficaciaMedidas = eficacia
             aval.IdProfessor = _idProfessor
 
             als.Add(al)

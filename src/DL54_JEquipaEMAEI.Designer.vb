@@ -56,7 +56,7 @@ Partial Class DL54_JEquipaEMAEI
         '
         Me.dtpTermo.Anchor = CType((Gizmox.WebGUI.Forms.AnchorStyles.Top Or Gizmox.WebGUI.Forms.AnchorStyles.Right), Gizmox.WebGUI.Forms.AnchorStyles)
         Me.dtpTermo.CalendarFirstDayOfWeek = Gizmox.WebGUI.Forms.Day.Sunday
-        Me.dtpInicio.CustomFormat = "dd-MM-yyyy"
+        Me.dtpTermo.CustomFormat = "dd-MM-yyyy"
         Me.dtpTermo.CustomTemplate = "TemporarioDateTimePicker"
         Me.dtpTermo.Format = Gizmox.WebGUI.Forms.DateTimePickerFormat.Short
         Me.dtpTermo.Location = New System.Drawing.Point(282, 51)

@@ -151,7 +151,7 @@ Public Class DL54_JEquipaEMAEI
 
     End Sub
 
-    Private Sub DL54_JCoordenadorEMAEI_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DL54_JEquipaEMAEI_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         If Me.DesignMode Then Exit Sub
 
