@@ -8,7 +8,6 @@ Imports EnsinoBasico
 Public Class DL54_JImportarProcessos
     Inherits FormBase
 
-#Region "whatever"
     Const _infoSoRelatorios As String = "Os registos importáveis são os de alunos matriculados com RTP no ano transato. Destacam-se, a cor, os que não tenham tido a aprovação do EE."
     Const _infoSoMedidas As String = "Os registos importáveis são os de alunos matriculados com RTP no ano transato. Destacam-se, a cor, os que não tenham tido a aprovação do EE."
 
@@ -86,10 +85,10 @@ Public Class DL54_JImportarProcessos
             dg.Item(colTurma.Index, i).Value = prc.DadosTurma.NomeTurmaComAno
             dg.Item(colNome.Index, i).Value = prc.NomeAluno
             dg.Item(colEstado.Index, i).Value = prc.Estado.ToString
-            CheckCellVisibilityAndSetValue(dg.Item(colRTP.Index, i), prc.Processo.RTP)
-            CheckCellVisibilityAndSetValue(dg.Item(colPEI.Index, i), prc.Processo.PEI)
-            CheckCellVisibilityAndSetValue(dg.Item(colPIT.Index, i), prc.Processo.PIT)
-            CheckCellVisibilityAndSetValue(dg.Item(colSubMedidas.Index, i), prc.TemSubMedidas)
+            SetCellValueAndReadOnly(dg.Item(colRTP.Index, i), prc.Processo.RTP)
+            SetCellValueAndReadOnly(dg.Item(colPEI.Index, i), prc.Processo.PEI)
+            SetCellValueAndReadOnly(dg.Item(colPIT.Index, i), prc.Processo.PIT)
+            SetCellValueAndReadOnly(dg.Item(colSubMedidas.Index, i), prc.TemSubMedidas)
 
             With dg.Rows(i)
                 ' Records not approved in the previous year stay importable; they are only
@@ -106,7 +105,7 @@ Public Class DL54_JImportarProcessos
         Next
     End Sub
 
-    Private Sub CheckCellVisibilityAndSetValue(cell As DataGridViewCell, value As Boolean)
+    Private Sub SetCellValueAndReadOnly(cell As DataGridViewCell, value As Boolean)
         ' A report or sub-measure set the student does not have stays unticked and read-only, so
         ' staff can only untick what exists, never add to it.
         cell.ReadOnly = Not value
@@ -155,20 +154,19 @@ Public Class DL54_JImportarProcessos
         MyMsg.W(res.GetAsString)
         If _onImport IsNot Nothing Then _onImport.Invoke(res)
     End Sub
-#End Region
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         ' Zero stops before any dialog; one and many differ only in the wording of the
         ' confirmation.
-        Dim ni = GetTotalSelected()
-        If ni = 0 Then
+        Dim nSel = GetTotalSelected()
+        If nSel = 0 Then
             MyMsg.W("Não selecionou qualquer registo.")
             Exit Sub
-        ElseIf ni = 1 Then
+        ElseIf nSel = 1 Then
             MyMsg.YN("Pretende importar o registo do aluno selecionado?", AddressOf ImportAsync)
             Exit Sub
         End If
-        MyMsg.YN("Pretende importar os registos dos {0} alunos selecionados?".FormatWith(ni), AddressOf ImportAsync)
+        MyMsg.YN("Pretende importar os registos dos {0} alunos selecionados?".FormatWith(nSel), AddressOf ImportAsync)
     End Sub
 
 

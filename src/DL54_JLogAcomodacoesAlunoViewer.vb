@@ -40,15 +40,15 @@ Public Class DL54_JLogAcomodacoesAlunoViewer
 
         If _logs IsNot Nothing AndAlso _logs.Any Then
 
-            Dim dict As List(Of Tuple(Of String, String)) = _logs.GroupBy(Function(x) x.Grupo).Select(Function(x) Tuple.Create(x.Key, x.First().GrupoReduzido)).ToList
+            Dim disciplinas As List(Of Tuple(Of String, String)) = _logs.GroupBy(Function(x) x.Grupo).Select(Function(x) Tuple.Create(x.Key, x.First().GrupoReduzido)).ToList
 
             ' "Todas" is added only when there is more than one subject, so index 0 is either
             ' "Todas" or the only subject.
-            If dict.Count > 1 Then
-                dict.Insert(0, Tuple.Create("Todas", "Todas"))
+            If disciplinas.Count > 1 Then
+                disciplinas.Insert(0, Tuple.Create("Todas", "Todas"))
             End If
 
-            Gui.FillCombo(cmbDisciplina, dict, "Item1", "Item2")
+            Gui.FillCombo(cmbDisciplina, disciplinas, "Item1", "Item2")
             cmbDisciplina.SelectedIndex = 0
             Filter()
 

@@ -34,10 +34,10 @@ Public Class DL54_JMedidasDataValidacao
         _medidas = medidas
         _onSave = onSave
 
-        For Each x In medidas.GroupBy(Function(lista) lista.IdCategoria)
-            Dim categoriaName As String = DirectCast(DL54_Medida_Categoria.FromID(x.Key), DL54_Categoria).Descricao
+        For Each grupo In medidas.GroupBy(Function(m) m.IdCategoria)
+            Dim categoriaName As String = DL54_Medida_Categoria.FromID(grupo.Key).Descricao
 
-            For Each medida In x
+            For Each medida In grupo
                 ' The cell keeps the dd/mm/yyyy text; the save step parses this same text back, so
                 ' both formats must match.
                 Dim rowIdx = dg.Rows.Add(categoriaName, medida.Descricao, If(medida.DataValidacao.HasValue, medida.DataValidacao.To_ddmmyyyy_ZeroPadded(""), ""))
@@ -85,7 +85,7 @@ Public Class DL54_JMedidasDataValidacao
         '
         ' Obter dados das linhas alteradas
         '
-        Dim nMedidasAlteradas As New List(Of DL54_ProcessoMedidas)
+        Dim medidasAlteradas As New List(Of DL54_ProcessoMedidas)
         For Each row As DataGridViewRow In dg.Rows
             Dim medida = DirectCast(row.Tag, DL54_ProcessoMedidas)
             Dim dataVal = InovarServices.GLOBAL_.UtilService.CDateMinhaNullable(CStr(row.Cells(colData.Index).Value))
@@ -94,15 +94,15 @@ Public Class DL54_JMedidasDataValidacao
             ' existing date does count.
             If medida.DataValidacao.GetValueOrDefault <> dataVal.GetValueOrDefault Then
                 medida.DataValidacao = dataVal
-                nMedidasAlteradas.Add(medida)
+                medidasAlteradas.Add(medida)
             End If
         Next
 
         '
         ' Gravar medidasAlteradas
         '
-        If nMedidasAlteradas.Any Then
-            DL54_Service.SaveDataValidacaoMedidas(nMedidasAlteradas, _user, _ip)
+        If medidasAlteradas.Any Then
+            DL54_Service.SaveDataValidacaoMedidas(medidasAlteradas, _user, _ip)
             MyMsg.W("Dados gravados com sucesso",
                     Sub()
                         CloseAndDispose(True)

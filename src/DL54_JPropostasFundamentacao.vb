@@ -12,17 +12,17 @@ Public Class DL54_JPropostasFundamentacao
     Public Sub Populate(anoLetivo As Integer, idAluno As Integer, tipo As Tipo, isReadOnly As Boolean, onSelected As Action(Of List(Of String)))
         Me._onSelected = onSelected
 
-        Dim author As List(Of DL54_FundamentacaoAlunoDisciplina) = DL54_FundamentacaoProfessorService.GetByAluno(anoLetivo:=anoLetivo,
+        Dim propostas As List(Of DL54_FundamentacaoAlunoDisciplina) = DL54_FundamentacaoProfessorService.GetByAluno(anoLetivo:=anoLetivo,
                                                                                                                  idAluno:=idAluno)
-        Dim isThereAnyAuthor As Boolean = False
+        Dim existemPropostas As Boolean = False
         If tipo = Tipo.Fundamentacao Then
             ' Only non-blank texts count, so proposals with empty text still lead to the warning.
-            isThereAnyAuthor = author.Any(Function(x) Not String.IsNullOrWhiteSpace(x.Fundamentacao))
+            existemPropostas = propostas.Any(Function(x) Not String.IsNullOrWhiteSpace(x.Fundamentacao))
         Else
-            isThereAnyAuthor = author.Any(Function(x) Not String.IsNullOrWhiteSpace(x.EstrategiasDificuldades))
+            existemPropostas = propostas.Any(Function(x) Not String.IsNullOrWhiteSpace(x.EstrategiasDificuldades))
         End If
 
-        If isThereAnyAuthor = False Then
+        If existemPropostas = False Then
             Me.Close()
             Me.Dispose()
             EnsinoBasico.MyMsg.W("Não existem propostas.")
@@ -33,7 +33,7 @@ Public Class DL54_JPropostasFundamentacao
         colSelect.Visible = Not isReadOnly
         pnlBottom.Visible = Not isReadOnly
 
-        For Each a In author
+        For Each a In propostas
             Dim txt As String = Nothing
             If tipo = Tipo.Fundamentacao Then
                 txt = a.Fundamentacao

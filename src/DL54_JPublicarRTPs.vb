@@ -6,7 +6,7 @@ Imports InovarMais.Core.Extensions
 
 Public Class DL54_JPublicarRTPs
 
-    Private Class Helper
+    Private Class AlunoPublicar
 
         Public Property IdProcesso As Integer
 
@@ -25,7 +25,7 @@ Public Class DL54_JPublicarRTPs
 
 #Region "privates"
     Private _allAlunos As New List(Of DL54_Sinalizacao)
-    Private _alunos As New List(Of Helper)
+    Private _alunos As New List(Of AlunoPublicar)
     Private _user As String = ""
     Private _ip As String = ""
     Private _onSave As Action
@@ -39,7 +39,6 @@ Public Class DL54_JPublicarRTPs
                                   onSave As Action,
                                   user As String, ip As String)
         _tipo = DL54_TipoQuestionario.RTP
-        _tipo.ToString()
         Text = $"DL 54 - Disponibilizar documentos ao encarregado de educação"
         _onSave = onSave
         _ip = ip
@@ -123,21 +122,21 @@ Public Class DL54_JPublicarRTPs
 
         For Each d In _alunos
             If Not String.IsNullOrWhiteSpace(_ctrPesquisa.SearchText) Then
-                Dim su = _ctrPesquisa.SearchText.ToLower()
+                Dim textToSearch = _ctrPesquisa.SearchText.ToLower()
                 ' A name matches when it contains every space-separated word, ignoring case and
                 ' accents. For example, "ana sil" matches "Ana Silva". Repeated spaces give empty
                 ' words, which always match.
-                Dim words() = Split(su.StripAccents, " ")
+                Dim words() = Split(textToSearch.StripAccents, " ")
                 If Not ContainsAllStrings(d.Nome.ToLower.StripAccents, words) AndAlso
-                    Not d.Turma.ToLower.Contains(su) AndAlso
-                    Not d.Processo.ToString().Contains(su) Then
+                    Not d.Turma.ToLower.Contains(textToSearch) AndAlso
+                    Not d.Processo.ToString().Contains(textToSearch) Then
                     Continue For
                 End If
             End If
 
-            Dim num = dg.Rows.Add(False, d.Turma, d.Nome, d.NomeDocente)
-            ' The Helper travels with the row so CheckSave can read IdProcesso after filtering.
-            dg.Rows(num).Tag = d
+            Dim idxRow = dg.Rows.Add(False, d.Turma, d.Nome, d.NomeDocente)
+            ' The AlunoPublicar travels with the row so CheckSave can read IdProcesso after filtering.
+            dg.Rows(idxRow).Tag = d
 
         Next
 
@@ -151,7 +150,7 @@ Public Class DL54_JPublicarRTPs
 
     Private Sub FillAlunos(alunos As List(Of DL54_Sinalizacao))
 
-        Dim l As New List(Of Helper)
+        Dim l As New List(Of AlunoPublicar)
         For Each Sinalizacao In alunos.Where(Function(x As DL54_Sinalizacao) x.ProcessoAtivo IsNot Nothing AndAlso
                                                 x.ProcessoAtivo.Homologacao.HasValue
                                             )
@@ -167,13 +166,12 @@ Public Class DL54_JPublicarRTPs
                              (Not Sinalizacao.ProcessoAtivo.PIT OrElse
                               Sinalizacao.ProcessoAtivo.PIT_Publicado
                              ) Then Continue For
-            Dim it As New Helper With {
+            l.Add(New AlunoPublicar With {
             .IdProcesso = Sinalizacao.ProcessoAtivo.Id,
             .Turma = If(Sinalizacao.DadosTurma IsNot Nothing, Sinalizacao.DadosTurma.NomeTurmaComAno, ""),
             .Nome = Sinalizacao.AlunoNome,
             .Processo = Sinalizacao.NumeroProcesso
-            }
-            l.Add(it)
+            })
         Next
 
         _alunos = l
@@ -185,8 +183,7 @@ Public Class DL54_JPublicarRTPs
 
         For Each r As DataGridViewRow In dg.Rows
             If CBool(r.Cells(colCheck.Index).Value) Then
-                Dim it = DirectCast(r.Tag, Helper)
-                selected.Add(it.IdProcesso)
+                selected.Add(DirectCast(r.Tag, AlunoPublicar).IdProcesso)
             End If
         Next
 

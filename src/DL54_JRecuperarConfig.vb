@@ -37,7 +37,7 @@ Public Class DL54_JRecuperarConfig
             EnsinoBasico.MyMsg.W(result.Message)
             Exit Sub
         End If
-        EnsinoBasico.MyMsg.W(result.Message, New Action(AddressOf SendSucessActionAndClose))
+        EnsinoBasico.MyMsg.W(result.Message, AddressOf SendSucessActionAndClose)
     End Sub
 
     Private Sub SendSucessActionAndClose()

@@ -8,13 +8,13 @@ Partial Public Class DL54_JReports
 
     Private _registos As New List(Of DL54_ProcessoAlunoTurma)
     Private _anoLetivo As Integer
-    Private _selectedReport As Helper
+    Private _selectedReport As OpcaoRelatorio
 
     ''' <summary>
     ''' One combo entry: its Id is the combo value, and Filter picks which records are listed for
     ''' the report (Nothing lists all).
     ''' </summary>
-    Private Class Helper
+    Private Class OpcaoRelatorio
         Public Property Id As Integer
         Public Property Descricao As String
         Public Property ReportControl As IAmReportButton
@@ -44,20 +44,20 @@ Partial Public Class DL54_JReports
 
     Private Sub FillReports()
 
-        Dim q As New List(Of Helper)
+        Dim relatorios As New List(Of OpcaoRelatorio)
 
         ' Placeholder Id -1 must stay at or below zero so selecting it clears the grid. Real
         ' reports need positive Ids; list order here is display order, not Id order.
-        q.Add(New Helper(-1, Nothing, Nothing) With {.Descricao = "<Selecione um relatório>"})
-        q.Add(New Helper(1, New EnsinoBasico.EB209e, Nothing))
-        q.Add(New Helper(3, New EnsinoBasico.EB209f, Function(x) x.Processo.RTP))
-        q.Add(New Helper(4, New EnsinoBasico.EB209g, Function(x) x.Processo.PEI))
-        q.Add(New Helper(5, New EnsinoBasico.EB209h, Function(x) x.Processo.PIT))
-        q.Add(New Helper(2, New EnsinoBasico.EB209i, Nothing))
+        relatorios.Add(New OpcaoRelatorio(-1, Nothing, Nothing) With {.Descricao = "<Selecione um relatório>"})
+        relatorios.Add(New OpcaoRelatorio(1, New EnsinoBasico.EB209e, Nothing))
+        relatorios.Add(New OpcaoRelatorio(3, New EnsinoBasico.EB209f, Function(x) x.Processo.RTP))
+        relatorios.Add(New OpcaoRelatorio(4, New EnsinoBasico.EB209g, Function(x) x.Processo.PEI))
+        relatorios.Add(New OpcaoRelatorio(5, New EnsinoBasico.EB209h, Function(x) x.Processo.PIT))
+        relatorios.Add(New OpcaoRelatorio(2, New EnsinoBasico.EB209i, Nothing))
 
         ' Each report control is hidden on the form so its instance can be reused. Print casts it
         ' to IDL54ProcessoReport, so every listed report must implement that interface.
-        For Each r As Control In (From x In q Where x.ReportControl IsNot Nothing Select CType(x.ReportControl, Control))
+        For Each r As Control In (From x In relatorios Where x.ReportControl IsNot Nothing Select CType(x.ReportControl, Control))
             r.Visible = False
             Me.Controls.Add(r)
         Next
@@ -65,10 +65,10 @@ Partial Public Class DL54_JReports
         ' Detached while filling so loading items does not run FillGrid; the later SelectedIndex
         ' set goes through the handler.
         RemoveHandler cmbReport.SelectedValueChanged, AddressOf cmbReport_SelectedValueChanged
-        Gui.FillCombo(Of Helper)(cmbReport, q, "Descricao", "Id")
+        Gui.FillCombo(Of OpcaoRelatorio)(cmbReport, relatorios, "Descricao", "Id")
         ' Every Descricao must be non-Nothing or Length throws. The placeholder sets it in its
         ' initializer, the others in the constructor.
-        cmbReport.TrySetDropDownWidth(q.Select(Function(x) x.Descricao.Length).Max - 10)
+        cmbReport.TrySetDropDownWidth(relatorios.Select(Function(x) x.Descricao.Length).Max - 10)
         AddHandler cmbReport.SelectedValueChanged, AddressOf cmbReport_SelectedValueChanged
 
         cmbReport.SelectedIndex = 0
@@ -84,7 +84,7 @@ Partial Public Class DL54_JReports
         If CInt(cmbReport.SelectedValue) <= 0 Then
             _selectedReport = Nothing
         Else
-            _selectedReport = CType(cmbReport.SelectedItem, Helper)
+            _selectedReport = CType(cmbReport.SelectedItem, OpcaoRelatorio)
         End If
 
         FillGrid()
@@ -125,7 +125,7 @@ Partial Public Class DL54_JReports
 
     Private Function GetTotalSelected() As Integer
         Dim q As IEnumerable(Of Object) = From r In dg.Rows Where CBool(CType(r, DataGridViewRow).Cells(colSelect.Index).Value)
-        Return q.Select(Function(r) r).Count
+        Return q.Count
     End Function
 
     Private Sub Print()

@@ -6,7 +6,7 @@ Imports InovarServices
 
 Public Class DL54_JUserEducEspecialAlunos
 
-    Private Class Helper
+    Private Class AlunoDocente
         Property IdProcesso As Integer
         Property Turma As String
         Property Nome As String
@@ -14,7 +14,7 @@ Public Class DL54_JUserEducEspecialAlunos
         Property NomeDocente As String
     End Class
 
-    Private _alunos As New List(Of Helper)
+    Private _alunos As New List(Of AlunoDocente)
     Private _user As String = ""
     Private _ip As String = ""
     Private _onSave As Action
@@ -65,7 +65,7 @@ Public Class DL54_JUserEducEspecialAlunos
         ' drops earlier selections.
         dg.Clear()
 
-        For Each aluno As Helper In _alunos
+        For Each aluno As AlunoDocente In _alunos
             ' Students who already have a teacher are listed only when chkTodosAlunos is ticked.
             If (chkTodosAlunos.Checked OrElse String.IsNullOrWhiteSpace(aluno.NomeDocente)) Then
                 If Not String.IsNullOrWhiteSpace(_ctrPesquisa.SearchText) Then
@@ -97,20 +97,20 @@ Public Class DL54_JUserEducEspecialAlunos
     End Function
 
     Private Sub FillAlunos(alunos As List(Of DL54_Sinalizacao), docentes As Dictionary(Of Integer, String))
-        Dim docentesAlunos As New List(Of Helper)
+        Dim docentesAlunos As New List(Of AlunoDocente)
 
         ' Only processes flagged RTP become rows.
         For Each sinalizacao In alunos.Where(Function(x) x.ProcessoAtivo IsNot Nothing AndAlso x.ProcessoAtivo.RTP)
-            Dim dadosHelper As New Helper With {
+            Dim aluno As New AlunoDocente With {
                 .IdProcesso = sinalizacao.ProcessoAtivo.Id,
                 .Turma = If(sinalizacao.DadosTurma IsNot Nothing, sinalizacao.DadosTurma.NomeTurmaComAno, ""),
                 .Nome = sinalizacao.AlunoNome,
                 .Processo = sinalizacao.NumeroProcesso
             }
             If Not sinalizacao.ProcessoAtivo.IdUtilizadorEducacaoEspecial Is Nothing Then
-                dadosHelper.NomeDocente = docentes.Try(sinalizacao.ProcessoAtivo.IdUtilizadorEducacaoEspecial.Value, "")
+                aluno.NomeDocente = docentes.Try(sinalizacao.ProcessoAtivo.IdUtilizadorEducacaoEspecial.Value, "")
             End If
-            docentesAlunos.Add(dadosHelper)
+            docentesAlunos.Add(aluno)
         Next
 
         _alunos = docentesAlunos
@@ -128,8 +128,7 @@ Public Class DL54_JUserEducEspecialAlunos
         ' never included.
         For Each row As DataGridViewRow In dg.Rows
             If CBool(row.Cells(colCheck.Index).Value) Then
-                Dim dados = DirectCast(row.Tag, Helper)
-                idsProcessos.Add(dados.IdProcesso)
+                idsProcessos.Add(DirectCast(row.Tag, AlunoDocente).IdProcesso)
             End If
         Next
 

@@ -50,12 +50,12 @@ Public Class DL54_LogViewer
 
     Public Sub ExportToExcel()
         Dim dt = dg.ToDataTableByHeaderText(False, Nothing)
-        Dim File As New ManageExcel.PretyXLS2007
-        File.AddShet(dt, 22, 9, "Folha1", False)
+        Dim xls As New ManageExcel.PretyXLS2007
+        xls.AddShet(dt, 22, 9, "Folha1", False)
 
         ' Dots are stripped so the only extension is ".xls".
         Dim fileName = String.Format("DL54_{0}_HistóricoAlterações_{1}", Now.ToString("yyyyMMdd_HH_mm_ss"), NomeFicheiroExcel.Replace(".", ""))
-        SendFile(File.AsByteArray(), fileName.ReplaceInvalidFileNameChars("") + ".xls", InovarMais.Core.[Shared].DownloadContentType.Excel)
+        SendFile(xls.AsByteArray(), fileName.ReplaceInvalidFileNameChars("") + ".xls", InovarMais.Core.[Shared].DownloadContentType.Excel)
     End Sub
 
 #End Region
