@@ -62,7 +62,7 @@ Public Class DL54_Menu
     Friend Class DefineAcesso
         Implements IConfigureAccess
 
-        Private confp As AcessoMenusAlunos.ConfiguracaoDeAcesso
+        Private _configuracao As AcessoMenusAlunos.ConfiguracaoDeAcesso
 
         Public ReadOnly Property Grupo As String Implements IConfigureAccess.Grupo
             Get
@@ -77,11 +77,11 @@ Public Class DL54_Menu
         End Property
 
         Public Sub Configure(container As DL54_Menu)
-            confp = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Grupo, NomeDescritivo)
+            _configuracao = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Grupo, NomeDescritivo)
         End Sub
 
         Public Function GetConfp() As AcessoMenusAlunos.ConfiguracaoDeAcesso
-            Return confp
+            Return _configuracao
         End Function
     End Class
 
@@ -212,17 +212,17 @@ Public Class DL54_Menu
 
             ' Rows are sorted by year ID, then class, then student name. Rows added later with
             ' InsertRowToDG or AddRowToDG bypass this order.
-            Dim filteredAlunos As List(Of DL54_Sinalizacao) = alunos.OrderBy(Function(x) x.DadosTurma.IdAno).ThenBy(Function(x) x.DadosTurma.Turma).ThenBy(Function(x) x.AlunoNome).ToList
+            Dim alunosOrdenados As List(Of DL54_Sinalizacao) = alunos.OrderBy(Function(x) x.DadosTurma.IdAno).ThenBy(Function(x) x.DadosTurma.Turma).ThenBy(Function(x) x.AlunoNome).ToList
 
-            dgAlunos.AutoPaginator(filteredAlunos.Count)
+            dgAlunos.AutoPaginator(alunosOrdenados.Count)
 
-            For Each a As DL54_Sinalizacao In filteredAlunos
+            For Each a As DL54_Sinalizacao In alunosOrdenados
                 AddRowToDG(a)
             Next
 
-            lblTotal.Text = "Alunos: " & filteredAlunos.Count
+            lblTotal.Text = "Alunos: " & alunosOrdenados.Count
             ' The first row of the sorted list is shown automatically in the detail pane.
-            Me.SelectAluno(filteredAlunos.FirstOrDefault, 0)
+            Me.SelectAluno(alunosOrdenados.FirstOrDefault, 0)
         End If
 
     End Sub
@@ -465,16 +465,16 @@ Public Class DL54_Menu
         ' IDs already listed are passed so the selector can exclude them.
         Dim alunosIn As List(Of Integer) = _alunos.Select(Function(x) x.IdAluno).ToList
 
-        Dim form As New JSelecionaAlunos
+        Dim jSel As New JSelecionaAlunos
 
 
         Dim useProgEMAEI As Boolean = _user.IsAdmin OrElse _user.IsEMAEI
         Dim dadosHead As DadosHeaderSession = _getDadosHeaderSessionFunc.Invoke
         Dim isDT As Boolean = _user.IsDT(dadosHead.ProgramaEscolhido, dadosHead.IDTurma)
-        form.PopulateForm(useProgEMAEI, isDT, dadosHead.IDProfessor, dadosHead.ProgramaEscolhido, dadosHead.IDTurma, dadosHead.IDDisciplina, dadosHead.IDOfertaTurno, dadosHead.IDsOfertaTurnoProfessor, alunosIn, AddressOf AddAlunos)
+        jSel.PopulateForm(useProgEMAEI, isDT, dadosHead.IDProfessor, dadosHead.ProgramaEscolhido, dadosHead.IDTurma, dadosHead.IDDisciplina, dadosHead.IDOfertaTurno, dadosHead.IDsOfertaTurnoProfessor, alunosIn, AddressOf AddAlunos)
 
 
-        form.ShowDialog()
+        jSel.ShowDialog()
     End Sub
 
     Private Sub AddAlunos(toAdd As IEnumerable(Of DTOAlunosDaDisciplinaDoProfessor))
@@ -531,7 +531,7 @@ Public Class DL54_Menu
         If dadosAdded Then SelectRowAndAluno(0)
     End Sub
 
-    Private Sub brnImport_Click(sender As Object, e As EventArgs)
+    Private Sub btnImport_Click(sender As Object, e As EventArgs)
         ShowImportarAlunos()
     End Sub
 
@@ -834,17 +834,17 @@ Public Class DL54_Menu
     End Sub
 
     ''' <summary>
-    ''' This handles Click, not CheckedChanged. The option changes the service query, so it reloads
+    ''' The option changes the service query, so it reloads
     ''' from the service and then refilters.
     ''' </summary>
-    Private Sub chkTodosAlunos_CheckedChanged(sender As Object, e As EventArgs) Handles chkTodosAlunos.Click
+    Private Sub chkTodosAlunos_Click(sender As Object, e As EventArgs) Handles chkTodosAlunos.Click
         LoadAlunos(True)
     End Sub
 
     ''' <summary>
     ''' These options only refilter the students already loaded, without querying the service again.
     ''' </summary>
-    Private Sub chkFiltros_CheckedChanged(sender As Object, e As EventArgs) Handles chkRTP.Click, chkPIT.Click, chkPEI.Click, chkRedutorTurma.Click, chkEducEspecialAlunos.Click
+    Private Sub chkFiltros_Click(sender As Object, e As EventArgs) Handles chkRTP.Click, chkPIT.Click, chkPEI.Click, chkRedutorTurma.Click, chkEducEspecialAlunos.Click
         FiltrarAlunos()
     End Sub
 

@@ -127,13 +127,13 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
 
         Public Function IsDT(aplicacao As InovarMais.Core.Shared.AppItem, idTurma As Integer) As Boolean
             ' A missing application key means the user is not DT for any class of it.
-            Return _IdsTurmaDiretorTurma.ContainsKey(aplicacao) AndAlso _IdsTurmaDiretorTurma.Item(aplicacao).Contains(idTurma)
+            Return IdsTurmaDiretorTurma.ContainsKey(aplicacao) AndAlso IdsTurmaDiretorTurma.Item(aplicacao).Contains(idTurma)
         End Function
 
         Public Function TemDirecoesTurmaEMAEI() As Boolean
             ' This is True if any class the user directs, in any application, is not excluded from
             ' EMAEI.
-            Return _IdsTurmaDiretorTurma.Any(Function(x) x.Value.Any(Function(z) DTPodeEMAEI(x.Key, z)))
+            Return IdsTurmaDiretorTurma.Any(Function(x) x.Value.Any(Function(z) DTPodeEMAEI(x.Key, z)))
         End Function
 
         Public Function IsDTAndEMAEI(dadosTurma As DL54_Turma) As Boolean
@@ -146,7 +146,7 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
 
         Public Function DTPodeEMAEI(aplicacao As InovarMais.Core.Shared.AppItem, idTurma As Integer) As Boolean
             ' A missing application key means no class of it is excluded.
-            Return Not _IdsTurmaDiretorTurmaNaoEMAEI.ContainsKey(aplicacao) OrElse Not _IdsTurmaDiretorTurmaNaoEMAEI.Item(aplicacao).Contains(idTurma)
+            Return Not IdsTurmaDiretorTurmaNaoEMAEI.ContainsKey(aplicacao) OrElse Not IdsTurmaDiretorTurmaNaoEMAEI.Item(aplicacao).Contains(idTurma)
         End Function
     End Class
 
@@ -312,15 +312,15 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
     End Sub
 
     Private Sub SetReports(rtp_pei_pit As Boolean)
-        Dim h = EnsinoBasico.SessionHelper.GetFromSession
+        Dim session = EnsinoBasico.SessionHelper.GetFromSession
         ' The report context is replaced, not merged, so the reports see only this enrolment.
-        h.Report.Matriculas = New Dictionary(Of Integer, Integer)
-        h.Report.Matriculas.Add(Me._processo.Sinalizacao.IdMatricula, Me._processo.Sinalizacao.IdAluno)
-        h.Report.FK_Aluno = Me._processo.Sinalizacao.IdAluno
-        h.Report.FK_Matricula = Me._processo.Sinalizacao.IdMatricula
-        h.Report.FK_Turma = Me._processo.Sinalizacao.DadosTurma.IdTurma
-        h.Report.AppItemTurma = Me._processo.Sinalizacao.DadosTurma.Aplicacao
-        h.SetToSession()
+        session.Report.Matriculas = New Dictionary(Of Integer, Integer)
+        session.Report.Matriculas.Add(Me._processo.Sinalizacao.IdMatricula, Me._processo.Sinalizacao.IdAluno)
+        session.Report.FK_Aluno = Me._processo.Sinalizacao.IdAluno
+        session.Report.FK_Matricula = Me._processo.Sinalizacao.IdMatricula
+        session.Report.FK_Turma = Me._processo.Sinalizacao.DadosTurma.IdTurma
+        session.Report.AppItemTurma = Me._processo.Sinalizacao.DadosTurma.Aplicacao
+        session.SetToSession()
 
         Dim isEb1 = Me._processo.Sinalizacao.DadosTurma.Aplicacao = InovarMais.Core.Shared.AppItem.EB1
 
@@ -421,7 +421,7 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
 
         If Me.dirtyWarning.IsInEditMode Then
 
-            Dim valids As New List(Of DL54_MenuAlunoCanSaveResult)
+            Dim invalidos As New List(Of DL54_MenuAlunoCanSaveResult)
             Dim confirmations As New List(Of DL54_MenuAlunoCanSaveResult)
 
             ForeachInterfaceInControls(Sub(control)
@@ -431,14 +431,14 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
                                            ' collected. Any invalid result blocks the save, and
                                            ' confirmations are only asked when nothing is invalid.
                                            If Not canSave.IsValid Then
-                                               valids.Add(canSave)
+                                               invalidos.Add(canSave)
                                            ElseIf canSave.NeedsUserConfirmation Then
                                                confirmations.Add(canSave)
                                            End If
                                        End Sub)
 
-            If valids.Any Then
-                EnsinoBasico.MyMsg.W(String.Join(Environment.NewLine, valids.Select(Function(x) x.Message).ToArray))
+            If invalidos.Any Then
+                EnsinoBasico.MyMsg.W(String.Join(Environment.NewLine, invalidos.Select(Function(x) x.Message).ToArray))
                 Return False
             ElseIf confirmations.Any Then
                 ShowConfirmation(confirmations, Sub() SaveWithoutCheck(reload, onOkCallbackAsync))
@@ -680,10 +680,10 @@ Public Class DL54_MenuAluno : Inherits InovarMais.Core.Web.UserControlBase
 
     Private Sub ShowDatasValidacao(saveFirst As Boolean)
         If Not saveFirst OrElse Save(True, Sub() ShowDatasValidacao(False)) Then
-            Dim semValidacao = GetControlByTypeInControls(Of DL54_AlunoMedidas)()
+            Dim alunoMedidas = GetControlByTypeInControls(Of DL54_AlunoMedidas)()
             Using datas = New DL54_JMedidasDataValidacao
                 datas.ShowDialog()
-                datas.Populate(_processo.Sinalizacao.AlunoNome, semValidacao.GetSelectedValidadas(), _user.Nome, _user.IP, AddressOf OnSubMedidasChanged)
+                datas.Populate(_processo.Sinalizacao.AlunoNome, alunoMedidas.GetSelectedValidadas(), _user.Nome, _user.IP, AddressOf OnSubMedidasChanged)
             End Using
         End If
     End Sub

@@ -79,9 +79,9 @@ Public Class DL54_MenuAvaliacao
         ' for secondary or CET levels.
         Me._usaPropostas = app = AppItem.SGP AndAlso ConfigMomentos.UsaPropostas
         If Me._app = AppItem.SGP Then
-            Dim helper = New TurmaServiceNovoLayout()
-            Dim nives = helper.VerificaNivelPeloAno(_idAno)
-            If nives(NivelEnsino.Secundario) OrElse nives(NivelEnsino.CET) Then
+            Dim turmaService = New TurmaServiceNovoLayout()
+            Dim niveis = turmaService.VerificaNivelPeloAno(_idAno)
+            If niveis(NivelEnsino.Secundario) OrElse niveis(NivelEnsino.CET) Then
                 Me._usaPropostas = False
             End If
         End If
@@ -166,18 +166,18 @@ Public Class DL54_MenuAvaliacao
         pnlHeaders.Controls.Clear()
 
         Dim groups As New List(Of SemestresDGHelper.GroupColunas)
-        Dim ggrupo1 As SemestresDGHelper.GroupColunas
+        Dim grupo As SemestresDGHelper.GroupColunas
 
-        ggrupo1 = New SemestresDGHelper.GroupColunas(Nothing)
+        grupo = New SemestresDGHelper.GroupColunas(Nothing)
 
         ' FillGrid writes number, name, situation and situation date in this order, so these four
         ' columns and the per-period pairs below must keep the same order.
-        ggrupo1.AddColumn("colNumero", "N.º", 70)
-        ggrupo1.AddColumn("colNome", "Nome", 100, , True, align:=DataGridViewContentAlignment.MiddleLeft)
-        ggrupo1.AddColumn("colSit", "Sit.", 40, "Situação")
-        ggrupo1.AddColumn("colDataSit", "Data Situação", 100, "Data da situação")
+        grupo.AddColumn("colNumero", "N.º", 70)
+        grupo.AddColumn("colNome", "Nome", 100, , True, align:=DataGridViewContentAlignment.MiddleLeft)
+        grupo.AddColumn("colSit", "Sit.", 40, "Situação")
+        grupo.AddColumn("colDataSit", "Data Situação", 100, "Data da situação")
 
-        groups.Add(ggrupo1)
+        groups.Add(grupo)
 
         Dim widthMedidas = 100
 
@@ -190,24 +190,24 @@ Public Class DL54_MenuAvaliacao
             groups.Add(SemestresDGHelper.GroupColunas.Separador(Me.ColumnName_Prefix_Separador & idPeriodo, 5))
             SeparadoresColumnNames.Add(Me.ColumnName_Prefix_Separador & idPeriodo)
 
-            Dim headerpro As Control
+            Dim header As Control
 
             If Not Me._usaPropostas Then
-                headerpro = SemestresDGHelper.GroupColunas.BuildHeaderControl(periodo.Designacao, True)
+                header = SemestresDGHelper.GroupColunas.BuildHeaderControl(periodo.Designacao, True)
             Else
-                Dim conga = Me.ConfigMomentos.GetConfigExtraPeriodo(idPeriodo)
-                headerpro = AvaliacoesSemestraisDGColumnHeader.CreateFromConfigForDisplay(False, periodo, conga)
+                Dim configExtra = Me.ConfigMomentos.GetConfigExtraPeriodo(idPeriodo)
+                header = AvaliacoesSemestraisDGColumnHeader.CreateFromConfigForDisplay(False, periodo, configExtra)
             End If
 
-            ggrupo1 = New SemestresDGHelper.GroupColunas(headerpro)
+            grupo = New SemestresDGHelper.GroupColunas(header)
 
-            groups.Add(ggrupo1)
+            groups.Add(grupo)
 
-            ggrupo1.AddColumn("colNota_" & idPeriodo, "Medidas", widthMedidas, periodo)
+            grupo.AddColumn("colNota_" & idPeriodo, "Medidas", widthMedidas, periodo)
 
             ' The active period's columns are tinted so the editable period stands out.
             If periodo.Id = ConfigMomentos.MomentoAtivo.Id Then
-                For Each col In ggrupo1.Colunas
+                For Each col In grupo.Colunas
                     col.BackColor = Color.FromArgb(227, 239, 255)
                 Next
             End If
@@ -234,31 +234,28 @@ Public Class DL54_MenuAvaliacao
         End If
 
 
-        Dim lst_alunos = GetAvaliacoes(dispSeleccionada)
+        Dim avaliacoes = GetAvaliacoes(dispSeleccionada)
 
-        For Each aval In lst_alunos
-            Dim situ = aval.Situacao
-            Dim datasit = (aval.DataSituacao)
-
+        For Each aval In avaliacoes
             Dim row = dg.Rows(dg.Rows.Add())
-            Dim lval As New List(Of Object)
+            Dim valores As New List(Of Object)
             ' Shows the process number when _showProcesso is set, otherwise the student's order
             ' number.
-            lval.Add(If(_showProcesso, aval.Aluno.Processo, aval.Aluno.NumeroOrdem))
-            lval.Add(aval.Aluno.Nome)
-            lval.AddRange({situ, datasit})
+            valores.Add(If(_showProcesso, aval.Aluno.Processo, aval.Aluno.NumeroOrdem))
+            valores.Add(aval.Aluno.Nome)
+            valores.AddRange({aval.Situacao, aval.DataSituacao})
             ' Values are placed by position, so Avaliacoes must have the same count and order as
             ' ConfigMomentos.momentos. Each period adds an empty value for its separator column
             ' and then the measure description. With 3 periods a row holds 4 + 3 × 2 = 10 values.
-            For Each valm In aval.Avaliacoes
-                lval.Add("")
+            For Each avaliacaoMomento In aval.Avaliacoes
+                valores.Add("")
                 Dim efic = ""
-                If valm.EficaciaMedidas IsNot Nothing Then
-                    efic = valm.EficaciaMedidas.Descricao
+                If avaliacaoMomento.EficaciaMedidas IsNot Nothing Then
+                    efic = avaliacaoMomento.EficaciaMedidas.Descricao
                 End If
-                lval.Add(efic)
+                valores.Add(efic)
             Next
-            row.SetValues(lval.ToArray)
+            row.SetValues(valores.ToArray)
             ' The row keeps its record so that click handlers can read the student back.
             dg.LastRow().Tag = aval
         Next
@@ -302,15 +299,15 @@ Public Class DL54_MenuAvaliacao
     Private Sub dg_CellClick(ByVal sender As Object, ByVal e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dg.CellClick
         If dg.SkipCellClick(e) Then Exit Sub
 
-        Dim aluno = CType(dg.Rows(e.RowIndex).Tag, DL54_AvaliacaoAlunoDisciplina)
+        Dim avaliacao = CType(dg.Rows(e.RowIndex).Tag, DL54_AvaliacaoAlunoDisciplina)
 
         Dim session = SessionHelper.GetFromSession
         ' The clicked student's enrolment is stored in the session's report state, and the session
         ' is written back.
-        session.Report.MatriculaStartAdd(aluno.Aluno.IdMatricula, aluno.Aluno.Id)
+        session.Report.MatriculaStartAdd(avaliacao.Aluno.IdMatricula, avaliacao.Aluno.Id)
         session.SetToSession()
 
-        Bus.Publish(New AlteraNomeFotoAluno(Me.SessionId, aluno.Aluno.Id))
+        Bus.Publish(New AlteraNomeFotoAluno(Me.SessionId, avaliacao.Aluno.Id))
 
     End Sub
 
@@ -327,13 +324,13 @@ Public Class DL54_MenuAvaliacao
                 Return
             End If
         End If
-        Dim lst_alunos = GetAvaliacoes()
+        Dim avaliacoes = GetAvaliacoes()
 
         ' Only enrolled students are sent to the dialog, each reduced to the active period.
-        Dim lst_avM = lst_alunos.Where(Function(x) x.IsMatriculado).Select(Function(x) x.ToAvalMomento(Me.ConfigMomentos.MomentoAtivo.Id)).ToList
+        Dim avaliacoesMomento = avaliacoes.Where(Function(x) x.IsMatriculado).Select(Function(x) x.ToAvalMomento(Me.ConfigMomentos.MomentoAtivo.Id)).ToList
 
         ' With no enrolled students no dialog is opened, and the user is warned instead.
-        If Not lst_avM.Any Then
+        If Not avaliacoesMomento.Any Then
             MyMsg.W("Não existem alunos passíveis de avaliação.")
             Exit Sub
         End If
@@ -341,7 +338,7 @@ Public Class DL54_MenuAvaliacao
         Using f As New DL54_JAvaliarMedidasDisciplina
             f.ShowDialog()
             ' The callback reloads the grid so saved changes show up.
-            f.Populate(Me._app, dispSeleccionada.Disciplina, dispSeleccionada.IDMatrizCurricular, Me._anoLetivo, Me._idProfessor, lst_avM, Me._usaPropostas, Sub()
+            f.Populate(Me._app, dispSeleccionada.Disciplina, dispSeleccionada.IDMatrizCurricular, Me._anoLetivo, Me._idProfessor, avaliacoesMomento, Me._usaPropostas, Sub()
 
                                                                                                                                                                        FillGrid()
                                                                                                                                                                    End Sub)
@@ -413,11 +410,11 @@ Public Class DL54_MenuAvaliacao
                                                                Me.ConfigMomentos.momentos,
                                                                Me.ConfigMomentos.MomentoAtivo,
                                                                Me.ConfigMomentos.IsSemestres, Me._showProcesso)
-        Dim _nomeTurma = API.Turmas.TurmaRegularService.TryGetNomeTurma(Me._app, Me._idTurma)
+        Dim nomeTurma = API.Turmas.TurmaRegularService.TryGetNomeTurma(Me._app, Me._idTurma)
 
         ' Spaces are removed from the class name and invalid file-name characters are replaced.
         ' For example, class "10 A" gives "10A-DL54 Avaliação medidas.xlsx".
-        Dim fullFileName = $"{_nomeTurma.Replace(" ", "")}-{"DL54 Avaliação medidas"}".ReplaceInvalidFileNameChars
+        Dim fullFileName = $"{nomeTurma.Replace(" ", "")}-DL54 Avaliação medidas".ReplaceInvalidFileNameChars
 
         Dim excelFile As New ManageExcel.PretyXLS2007
         excelFile.AddSheets(dts, 22, 9)
@@ -432,7 +429,7 @@ Public Class DL54_MenuAvaliacao
     Friend Class DefineAcesso
         Implements IConfigureAccess
 
-        Private confp As ConfiguracaoDeAcesso
+        Private _configuracao As ConfiguracaoDeAcesso
 
         ReadOnly Property Grupo As String Implements IConfigureAccess.Grupo
             Get
@@ -447,7 +444,7 @@ Public Class DL54_MenuAvaliacao
         End Property
 
         Sub Configure(container As DL54_Menu)
-            Me.confp = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
+            Me._configuracao = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
         End Sub
 
 
@@ -455,7 +452,7 @@ Public Class DL54_MenuAvaliacao
         ''' Returns Nothing until Configure has run.
         ''' </summary>
         Public Function GetConfp() As ConfiguracaoDeAcesso
-            Return confp
+            Return _configuracao
         End Function
     End Class
 

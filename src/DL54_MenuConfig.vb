@@ -22,7 +22,7 @@ Public Class DL54_MenuConfig
     Public Class DefineAcesso
         Implements IConfigureAccess
 
-        Private confp As AcessoMenusAlunos.ConfiguracaoDeAcesso
+        Private _configuracao As AcessoMenusAlunos.ConfiguracaoDeAcesso
 
         Public ReadOnly Property Grupo As String Implements IConfigureAccess.Grupo
             Get
@@ -37,11 +37,11 @@ Public Class DL54_MenuConfig
         End Property
 
         Public Sub Configure(container As DL54_MenuConfig)
-            Me.confp = EnsinoBasico.AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
+            Me._configuracao = EnsinoBasico.AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Me.Grupo, Me.NomeDescritivo)
         End Sub
 
         Public Function GetConfp() As AcessoMenusAlunos.ConfiguracaoDeAcesso
-            Return confp
+            Return _configuracao
         End Function
     End Class
 

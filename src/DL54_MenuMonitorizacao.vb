@@ -24,7 +24,7 @@ Public Class DL54_MenuMonitorizacao
     Private cmbProcesso As ComboBox
     Private cmbNome As ComboBox
     Private cmbMedidas As ComboBox
-    Private cmbNES As ComboBox
+    Private cmbNSE As ComboBox
     Private cmbPIT As ComboBox
     Private cmbPEI As ComboBox
     Private cmbRedutor As ComboBox
@@ -62,23 +62,23 @@ Public Class DL54_MenuMonitorizacao
         ' The filter row and columns are built only once, so calling Populate again does not add
         ' duplicate columns or filter combos.
         If Not _designAlreadyBuilt Then
-            Dim g As New List(Of SemestresDGHelper.GroupColunas)
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbAno), "colAno", "Ano", 50, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbTurma), "colTurma", "Turma", 60, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbProcesso), "colProcesso", "Processo", 70, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbNome), "colNome", "Nome", 70 _
+            Dim grupos As New List(Of SemestresDGHelper.GroupColunas)
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbAno), "colAno", "Ano", 50, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbTurma), "colTurma", "Turma", 60, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbProcesso), "colProcesso", "Processo", 70, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbNome), "colNome", "Nome", 70 _
                             , Nothing, True, DataGridViewContentAlignment.MiddleLeft))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbEstado), "colEstado", "Estado", 80, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbMedidas), "colMedidas", "Medidas", 150, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbNES), "colNES", "NSE", 40, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbPEI), "colPEI", "PEI", 40, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbPIT), "colPIT", "PIT", 40, Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbRedutor), "colRT", "RT", 40, "Redutor de turma", Nothing))
-            g.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetBtnClearFiltros(), "colClearFiltros", " ", 30, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbEstado), "colEstado", "Estado", 80, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbMedidas), "colMedidas", "Medidas", 150, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbNSE), "colNES", "NSE", 40, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbPEI), "colPEI", "PEI", 40, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbPIT), "colPIT", "PIT", 40, Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetComboboxFiltros(cmbRedutor), "colRT", "RT", 40, "Redutor de turma", Nothing))
+            grupos.Add(SemestresDGHelper.GroupColunas.SingleColumnGroup(GetBtnClearFiltros(), "colClearFiltros", " ", 30, Nothing))
 
             dg.Columns.Clear()
             pnlFiltros.Controls.Clear()
-            Call (New SemestresDGHelper).AddGroupedColumns(dg, pnlFiltros, g, False, 23)
+            Call (New SemestresDGHelper).AddGroupedColumns(dg, pnlFiltros, grupos, False, 23)
             _designAlreadyBuilt = True
         End If
     End Sub
@@ -86,7 +86,7 @@ Public Class DL54_MenuMonitorizacao
     Const _filterEmptyValue As String = " -- "
     Public Sub Populate()
         'aplicar as definições de acessos
-        pAcesso.Configure(Me)
+        _confAcesso.Configure(Me)
 
         BuildGrid()
 
@@ -134,7 +134,6 @@ Public Class DL54_MenuMonitorizacao
 
     Private Sub FillGrid(registos As List(Of DL54_DTOMonitorizacao))
         dg.Rows.Clear()
-        Dim t = registos.Count
 
         For Each r In registos
             Dim nr = dg.Rows.Add({r.DadosTurma.Ano _
@@ -150,7 +149,7 @@ Public Class DL54_MenuMonitorizacao
         Next
 
         ' The count is the number of rows shown, so after filtering it is the filtered total.
-        lblTotalRegistos.Text = $"Contagem de registos: {t}"
+        lblTotalRegistos.Text = $"Contagem de registos: {registos.Count}"
     End Sub
 
     Private Sub FilterEvent(sender As Object, e As EventArgs)
@@ -178,7 +177,7 @@ Public Class DL54_MenuMonitorizacao
         ' chosen category text anywhere.
         If IsFilterEmpty(cmbMedidas.Text) = False Then predicate = predicate.And(Function(r) r.DescricaoTiposMedidas.Contains(cmbMedidas.Text))
 
-        If IsFilterEmpty(cmbNES.Text) = False Then Dim v = BoolFromText(cmbNES.Text) : predicate = predicate.And(Function(r) r.NSE = v)
+        If IsFilterEmpty(cmbNSE.Text) = False Then Dim v = BoolFromText(cmbNSE.Text) : predicate = predicate.And(Function(r) r.NSE = v)
         If IsFilterEmpty(cmbPEI.Text) = False Then Dim v = BoolFromText(cmbPEI.Text) : predicate = predicate.And(Function(r) r.PEI = v)
         If IsFilterEmpty(cmbPIT.Text) = False Then Dim v = BoolFromText(cmbPIT.Text) : predicate = predicate.And(Function(r) r.PIT = v)
         If IsFilterEmpty(cmbRedutor.Text) = False Then Dim v = BoolFromText(cmbRedutor.Text) : predicate = predicate.And(Function(r) r.RedutorTurma = v)
@@ -243,7 +242,7 @@ Public Class DL54_MenuMonitorizacao
         FillComboWithDefault(cmbAno, anos)
         FillComboWithDefaultInteger(cmbProcesso, processos)
         FillComboWithDefaultInteger(cmbMedidas, medidas)
-        FillComboWithDefaultInteger(cmbNES, nse)
+        FillComboWithDefaultInteger(cmbNSE, nse)
         FillComboWithDefaultInteger(cmbPIT, pit)
         FillComboWithDefaultInteger(cmbPEI, pei)
         FillComboWithDefaultInteger(cmbRedutor, rt)
@@ -313,16 +312,16 @@ Public Class DL54_MenuMonitorizacao
     '"Área Aluno"
     'podemos definir aqui várias constantes para cada um
     Public Const MENU_NAME As String = "DL 54"
-    Private pAcesso As New DefineAcesso
+    Private _confAcesso As New DefineAcesso
     <ComponentModel.Browsable(False)> Public ReadOnly Property _Acesso() As IConfigureAccess
         Get
-            Return pAcesso
+            Return _confAcesso
         End Get
     End Property
     Friend Class DefineAcesso
         Implements IConfigureAccess
 
-        Private confp As AcessoMenusAlunos.ConfiguracaoDeAcesso
+        Private _configuracao As AcessoMenusAlunos.ConfiguracaoDeAcesso
 
         Public Sub New()
         End Sub
@@ -342,12 +341,10 @@ Public Class DL54_MenuMonitorizacao
         ''' <param name="container">O menu</param>
         ''' <remarks></remarks>
         Public Sub Configure(container As DL54_MenuMonitorizacao)
-            Dim session = SessionHelper.GetFromSession
-            Dim acessoPorJanela = AcessoPorJanelaHelper.GetFromAppState
-            confp = acessoPorJanela.DaConfiguracao(Grupo, NomeDescritivo)
+            _configuracao = AcessoPorJanelaHelper.GetFromAppState.DaConfiguracao(Grupo, NomeDescritivo)
         End Sub
         Public Function GetConfp() As AcessoMenusAlunos.ConfiguracaoDeAcesso
-            Return confp
+            Return _configuracao
         End Function
     End Class
 #End Region
@@ -355,7 +352,7 @@ Public Class DL54_MenuMonitorizacao
     ''' <summary>
     ''' Switching this option reloads from the service and rebuilds all filter lists.
     ''' </summary>
-    Private Sub chkMatriculados_CheckedChanged(sender As Object, e As EventArgs) Handles chkTodosAlunos.CheckedChanged
+    Private Sub chkTodosAlunos_CheckedChanged(sender As Object, e As EventArgs) Handles chkTodosAlunos.CheckedChanged
         LoadRegistos()
     End Sub
 End Class

@@ -74,10 +74,10 @@ Public Class DL54_Responsaveis
         RaiseDirtyChanged()
     End Sub
     Private Sub AddResponsavel(elemento As DTOElemento)
-        Dim row = dgResponsaveis.Rows.Add(elemento.NomeElemento, elemento.NomeDisciplina)
+        Dim rowIndex = dgResponsaveis.Rows.Add(elemento.NomeElemento, elemento.NomeDisciplina)
         ' The tag is what GetResponsaveis returns, so a row added without one is left out of the
         ' saved list.
-        dgResponsaveis.Rows(row).Tag = elemento
+        dgResponsaveis.Rows(rowIndex).Tag = elemento
         dgResponsaveis.Focus()
     End Sub
     Private Function ValidaResponsavel(elemento As DTOElemento) As String
@@ -115,15 +115,15 @@ Public Class DL54_Responsaveis
     End Sub
 
     Private Sub AddConselhoTurma()
-        Dim profTurma = DL54_Service_PorAplicacao.GetIdNomeProfessorDT(_app, _idTurma)
+        Dim diretorTurma = DL54_Service_PorAplicacao.GetIdNomeProfessorDT(_app, _idTurma)
         Dim profsEmAula = DL54_Service_PorAplicacao.GetProfessoresMatricula(_app, _idMatricula)
 
-        AddResponsavel(New DTOElemento(profTurma.Item1, profTurma.Item2, "Diretor de turma"))
+        AddResponsavel(New DTOElemento(diretorTurma.Item1, diretorTurma.Item2, "Diretor de turma"))
         For Each kvp In profsEmAula
             ' Skips non-positive ids and the class director's id, so the director added above does
             ' not get a second "Docente" row.
             If kvp.Key > 0 AndAlso
-                    kvp.Key <> profTurma.Item1 Then
+                    kvp.Key <> diretorTurma.Item1 Then
                 AddResponsavel(New DTOElemento(kvp.Key, kvp.Value, "Docente"))
             End If
         Next

@@ -107,11 +107,10 @@ Public Class DL54_SintesesGlobaisHelper
 
     Public Shared Sub ShowPopup(isProfissional As Boolean, actionAluno As Action, actionTurma As Action)
 
-        Dim txtq As String = GetTextoMensagemSinteses(isProfissional)
         Using diag As JEscolheUmaDeDuasOpcoes = New JEscolheUmaDeDuasOpcoes()
             ' The first button is labelled for this student and wired to actionAluno. The
             ' second is labelled for all students and wired to actionTurma.
-            diag.PopulateForm("Importar", txtq, "Este aluno", "Todos os alunos")
+            diag.PopulateForm("Importar", GetTextoMensagemSinteses(isProfissional), "Este aluno", "Todos os alunos")
             diag.OpcaoUmAction = actionAluno
             diag.OpcaoDoisAction = actionTurma
             diag.ShowDialog()

@@ -37,8 +37,7 @@ Public Class DL54_UserEducEspecial
         If cbmUserEducEspecial.SelectedValue Is Nothing Then
             Return Nothing
         End If
-        Dim utilService As InovarServices.GLOBAL_.UtilService = New InovarServices.GLOBAL_.UtilService()
-        Dim id As Integer = utilService.CInteger(cbmUserEducEspecial.SelectedValue.ToString())
+        Dim id As Integer = New InovarServices.GLOBAL_.UtilService().CInteger(cbmUserEducEspecial.SelectedValue.ToString())
         If id = 0 Then
             Return Nothing
         Else

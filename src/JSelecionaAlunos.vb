@@ -77,11 +77,11 @@ Public Class JSelecionaAlunos
 
         Me.Cursor = Cursors.WaitCursor
         DGSeleccaoAluno.Clear()
-        Dim idSit As New List(Of String)({"AM", "TR", "MT", "F", "EF"})
+        Dim situacoesNaoMatriculado As New List(Of String)({"AM", "TR", "MT", "F", "EF"})
         For Each m In lAlunos
             ' Rows whose situation is one of these codes (any case) are hidden; a blank situation
             ' is always shown.
-            If String.IsNullOrWhiteSpace(m.Situacao) OrElse Not idSit.Contains(m.Situacao, StringComparer.OrdinalIgnoreCase) Then
+            If String.IsNullOrWhiteSpace(m.Situacao) OrElse Not situacoesNaoMatriculado.Contains(m.Situacao, StringComparer.OrdinalIgnoreCase) Then
                 ' _idsAlunoIgnorar must be set by PopulateForm first, or this throws when the list
                 ' is not empty.
                 If Not _idsAlunoIgnorar.Contains(m.FK_Aluno) Then
@@ -96,15 +96,15 @@ Public Class JSelecionaAlunos
 
 
         ' Sorts by name when the configuration flag is set, otherwise by order number.
-        Dim _col As String = If(ApplicationHelper.GetFromApplication.Config.NumPautaTurmaProcesso, Nome.Name, colNumero.Name)
-        DGSeleccaoAluno.Sort(DGSeleccaoAluno.Columns(_col), System.ComponentModel.ListSortDirection.Ascending)
+        Dim colOrdenacao As String = If(ApplicationHelper.GetFromApplication.Config.NumPautaTurmaProcesso, Nome.Name, colNumero.Name)
+        DGSeleccaoAluno.Sort(DGSeleccaoAluno.Columns(colOrdenacao), System.ComponentModel.ListSortDirection.Ascending)
 
         If (inicio) Then
             If DGSeleccaoAluno.Rows.Count > 0 Then
                 DGSeleccaoAluno.CurrentCell = DGSeleccaoAluno.Rows(0).Cells(Nome.Name)
             End If
             ' Runs even on an empty grid so the published student is reset to 0.
-            DGSeleccaoAlunoCellClick(True)
+            PublicaAlunoAtual(True)
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -118,12 +118,12 @@ Public Class JSelecionaAlunos
         Dim row As DataGridViewRow = DGSeleccaoAluno.Rows(e.RowIndex)
         cAluno = CType(row.Tag, DTOAlunosDaDisciplinaDoProfessor)
 
-        DGSeleccaoAlunoCellClick(False)
+        PublicaAlunoAtual(False)
 
 
     End Sub
 
-    Private Sub DGSeleccaoAlunoCellClick(ByVal inicio As Boolean)
+    Private Sub PublicaAlunoAtual(ByVal inicio As Boolean)
 
         If DGSeleccaoAluno.Rows.Count = 0 Or DGSeleccaoAluno.CurrentRow Is Nothing Then
             Bus.Publish(New Msg.AlteraNomeFotoAluno(SessionId, 0))
@@ -149,18 +149,17 @@ Public Class JSelecionaAlunos
     End Sub
 
     Private Sub btnConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnConfirm.Click
-        Dim l As New List(Of DTOAlunosDaDisciplinaDoProfessor)
+        Dim selecionados As New List(Of DTOAlunosDaDisciplinaDoProfessor)
         For Each r As DataGridViewRow In Me.DGSeleccaoAluno.Rows
             ' Cells never ticked still hold the False added in FillGridAlunos.
             If (CBool(r.Cells(0).Value)) Then
-                Dim a = CType(r.Tag, DTOAlunosDaDisciplinaDoProfessor)
-                l.Add(a)
+                selecionados.Add(CType(r.Tag, DTOAlunosDaDisciplinaDoProfessor))
             End If
         Next
 
         ' The list is built before closing, since CloseAndDispose disposes the grid that holds the
         ' rows.
-        If Not l.Any Then
+        If Not selecionados.Any Then
             MyMsg.W("Não selecionou nenhum aluno.")
             Exit Sub
         End If
@@ -168,7 +167,7 @@ Public Class JSelecionaAlunos
 
         ' The form is already closed when the callback runs, so it must not touch this form.
         If OnAlunosSelectedAction IsNot Nothing Then
-            OnAlunosSelectedAction.Invoke(l)
+            OnAlunosSelectedAction.Invoke(selecionados)
         End If
     End Sub
 
