@@ -124,10 +124,16 @@ Namespace Gizmox.WebGUI.Forms
         End Sub
 
         Public Function PreFilterMessage(ByRef m As SWF.Message) As Boolean Implements SWF.IMessageFilter.PreFilterMessage
-            Const WM_KEYFIRST = &H100, WM_KEYLAST = &H109, WM_MOUSEFIRST = &H200, WM_LBUTTONDOWN = &H201, WM_MOUSELAST = &H20E
+            Const WM_KEYFIRST = &H100, WM_KEYDOWN = &H100, WM_KEYLAST = &H109, WM_MOUSEFIRST = &H200, WM_LBUTTONDOWN = &H201, WM_MOUSELAST = &H20E
             If Not ((m.Msg >= WM_KEYFIRST AndAlso m.Msg <= WM_KEYLAST) OrElse (m.Msg >= WM_MOUSEFIRST AndAlso m.Msg <= WM_MOUSELAST)) Then Return False
             Dim top = Shown.LastOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed)
             Dim window = TryCast(SWF.Control.FromChildHandle(m.HWnd)?.TopLevelControl, SWF.Form)
+            ' Esc closes the dialog, as the close button of the framework's dialog title does (without a
+            ' window manager the window has no title bar).
+            If window IsNot Nothing AndAlso window Is top AndAlso m.Msg = WM_KEYDOWN AndAlso CInt(m.WParam) = SWF.Keys.Escape Then
+                top.Close()
+                Return True
+            End If
             If top Is Nothing OrElse window Is Nothing OrElse window Is top OrElse window.Modal Then Return False
             ' A click on a window behind brings the dialog back to the front.
             If m.Msg = WM_LBUTTONDOWN Then top.Activate()
